@@ -1,0 +1,1 @@
+-- Corporate database (CLS_ConfigCorp, DbMinetraDataBase): the code reads no table from it.
