@@ -113,24 +113,6 @@ Friend NotInheritable Class TypeInfo
         End Get
     End Property
 
-    Public Shared Function Make(kind As ColumnKind, Optional precision As Integer = 18, Optional scale As Integer = 0) As TypeInfo
-        Dim n As String
-        Select Case kind
-            Case ColumnKind.Int : n = "int"
-            Case ColumnKind.BigInt : n = "bigint"
-            Case ColumnKind.Bit : n = "bit"
-            Case ColumnKind.Float : n = "float"
-            Case ColumnKind.Money : n = "money"
-            Case ColumnKind.Decimal : n = "decimal"
-            Case ColumnKind.DateTime : n = "datetime"
-            Case ColumnKind.NText : n = "nvarchar"
-            Case ColumnKind.VarBinary : n = "varbinary"
-            Case Else : n = "nvarchar"
-        End Select
-        Dim t = FromName(n, If(kind = ColumnKind.NText, -1, If(kind = ColumnKind.Decimal, precision, 0)), scale)
-        Return t
-    End Function
-
     ''' <summary>Type from its T-SQL name and parameters (length, or precision and scale).</summary>
     Public Shared Function FromName(name As String, Optional p1 As Integer = 0, Optional p2 As Integer = 0) As TypeInfo
         Dim t As New TypeInfo With {.Name = name.ToLowerInvariant()}
@@ -199,16 +181,12 @@ Friend NotInheritable Class TypeInfo
     ''' <summary>Type name for the SQLite table: gives the right column affinity.</summary>
     Public Function SqliteType() As String
         Select Case Kind
-            Case ColumnKind.Int, ColumnKind.BigInt, ColumnKind.Bit : Return "INTEGER"
+            Case ColumnKind.Int, ColumnKind.BigInt, ColumnKind.Bit : Return "INT" ' not INTEGER: that would make a one-column key the rowid
             Case ColumnKind.Float : Return "REAL"
             Case ColumnKind.Money, ColumnKind.Decimal : Return "NUMERIC"
             Case ColumnKind.VarBinary : Return "BLOB"
             Case Else : Return "TEXT"
         End Select
-    End Function
-
-    Public Function Clone() As TypeInfo
-        Return DirectCast(MemberwiseClone(), TypeInfo)
     End Function
 End Class
 
@@ -339,6 +317,16 @@ Friend NotInheritable Class Catalog
                 cmd.ExecuteNonQuery()
             End Using
         Next
+        Invalidate()
+    End Sub
+
+    Public Sub SetKey(table As String, temp As Boolean, column As String)
+        Using cmd = _conn.CreateCommand()
+            cmd.CommandText = $"UPDATE {If(temp, "temp", "main")}.__tsql_columns SET is_key = 1, nullable = 0 WHERE tbl = $t AND col = $c"
+            cmd.Parameters.AddWithValue("$t", table)
+            cmd.Parameters.AddWithValue("$c", column)
+            cmd.ExecuteNonQuery()
+        End Using
         Invalidate()
     End Sub
 

@@ -101,16 +101,29 @@ Public Class SqlSession
         Dim file = _engine.PrepareFile(database, create)
         Dim conn As New SqliteConnection(New SqliteConnectionStringBuilder With {.DataSource = file, .Pooling = False, .DefaultTimeout = 30}.ToString())
         conn.Open()
+        ' "x" is always an identifier (SQLite would otherwise take an unknown "x" for a string).
+        SQLitePCL.raw.sqlite3_db_config(conn.Handle, 1013, 0, Nothing)
+        SQLitePCL.raw.sqlite3_db_config(conn.Handle, 1014, 0, Nothing)
         If _conn IsNot Nothing Then _conn.Dispose()
         _conn = conn
         _database = IO.Path.GetFileNameWithoutExtension(file)
         Catalog = New Catalog(_conn)
         RegisterFunctions()
         ExecSql("PRAGMA busy_timeout=30000; PRAGMA synchronous=NORMAL; PRAGMA foreign_keys=ON; " & Catalog.CreateSql("temp") &
-                "CREATE TEMP VIEW sysobjects AS SELECT name, rowid AS id, CASE type WHEN 'view' THEN 'V' ELSE 'U' END AS xtype, " &
+                "CREATE TEMP VIEW sysobjects AS SELECT name COLLATE TSQL AS name, rowid AS id, CASE type WHEN 'view' THEN 'V' ELSE 'U' END AS xtype, " &
                 "CASE type WHEN 'view' THEN 'V' ELSE 'U' END AS type, 1 AS uid, 0 AS parent_obj FROM main.sqlite_master " &
                 "WHERE type IN ('table','view') AND substr(name, 1, 6) <> '__tsql' AND substr(name, 1, 7) <> 'sqlite_';" &
                 "CREATE TEMP VIEW sysusers AS SELECT 1 AS uid, 'dbo' AS name;")
+        Dim sysObjects As New TableMeta With {.Name = "sysobjects", .IsTemp = True}
+        For Each col In {"name:sysname", "id:int", "xtype:char", "type:char", "uid:smallint", "parent_obj:int"}
+            Dim parts = col.Split(":"c)
+            sysObjects.Columns.Add(New ColumnMeta With {.Name = parts(0), .Type = TypeInfo.FromName(parts(1), 2), .Nullable = False})
+        Next
+        Dim sysUsers As New TableMeta With {.Name = "sysusers", .IsTemp = True}
+        sysUsers.Columns.Add(New ColumnMeta With {.Name = "uid", .Type = TypeInfo.FromName("smallint"), .Nullable = False})
+        sysUsers.Columns.Add(New ColumnMeta With {.Name = "name", .Type = TypeInfo.FromName("sysname"), .Nullable = False})
+        Catalog.AddColumns(sysObjects)
+        Catalog.AddColumns(sysUsers)
         Using cmd = _conn.CreateCommand()
             cmd.CommandText = "SELECT sqlite_version()"
             SqliteVersion = CStr(cmd.ExecuteScalar())
@@ -138,7 +151,7 @@ Public Class SqlSession
             _pendingError = Nothing
             Catalog.Invalidate()
             If parameters IsNot Nothing Then
-                For Each p In parameters
+                For Each p As SqlParameterValue In parameters
                     Dim n = If(p.Name.StartsWith("@"), p.Name, "@" & p.Name)
                     _vars(n) = New Variable With {.Type = TypeInfo.FromClr(p.Value), .Value = ClrToStorage(p.Value)}
                 Next
@@ -223,8 +236,8 @@ Public Class SqlSession
         Dim hit As Match
         hit = Regex.Match(msg, "^no such table: (?:main\.|temp\.)?(.+)$")
         If hit.Success Then Return New SqlEngineException(208, $"Invalid object name '{hit.Groups(1).Value}'.")
-        hit = Regex.Match(msg, "^no such column: (.+)$")
-        If hit.Success Then Return New SqlEngineException(207, $"Invalid column name '{hit.Groups(1).Value.Split("."c).Last()}'.")
+        hit = Regex.Match(msg, "^no such column: (.+?)(?: - should this be .*)?$")
+        If hit.Success Then Return New SqlEngineException(207, $"Invalid column name '{hit.Groups(1).Value.Split("."c).Last().Trim(""""c)}'.")
         hit = Regex.Match(msg, "^ambiguous column name: (.+)$")
         If hit.Success Then Return New SqlEngineException(209, $"Ambiguous column name '{hit.Groups(1).Value.Split("."c).Last()}'.")
         hit = Regex.Match(msg, "^UNIQUE constraint failed: ([^.]+)\.([^,]+)")
@@ -361,13 +374,10 @@ Public Class SqlSession
                     Next
                     Dim t As New TableMeta With {.Name = meta.Name, .IsTemp = meta.IsTemp}
                     t.Columns.AddRange(added)
-                    For Each k In keys
-                        Dim c = meta.Find(k)
-                        If c IsNot Nothing Then
-                            t.Columns.Add(New ColumnMeta With {.Name = c.Name, .Type = c.Type, .IsIdentity = c.IsIdentity, .IsKey = True, .Nullable = False})
-                        End If
-                    Next
                     Catalog.AddColumns(t)
+                    For Each k In keys
+                        Catalog.SetKey(meta.Name, meta.IsTemp, k)
+                    Next
                 End Sub)
         ElseIf TypeOf s Is AlterTableDropTableElementStatement Then
             Dim st = DirectCast(s, AlterTableDropTableElementStatement)
@@ -670,12 +680,11 @@ Public Class SqlSession
         Using cmd = NewCommand(tr)
             Using r = cmd.ExecuteReader()
                 Dim n = r.FieldCount
-                Dim schema = r.GetSchemaTable()
                 For i = 0 To n - 1
                     names.Add(r.GetName(i))
-                    Dim row = schema.Rows(i)
-                    baseTables.Add(If(TypeOf row("BaseTableName") Is String, CStr(row("BaseTableName")), Nothing))
-                    baseCols.Add(If(TypeOf row("BaseColumnName") Is String, CStr(row("BaseColumnName")), Nothing))
+                    ' the table and column a result column comes from (SQLite column metadata)
+                    baseTables.Add(SQLitePCL.raw.sqlite3_column_table_name(r.Handle, i).utf8_to_string())
+                    baseCols.Add(SQLitePCL.raw.sqlite3_column_origin_name(r.Handle, i).utf8_to_string())
                 Next
                 If Not schemaOnly Then
                     While r.Read()

@@ -380,7 +380,7 @@ Friend NotInheritable Class TSqlTranslator
     Private Shared Function PartName(e As ScalarExpression) As String
         Dim cr = TryCast(e, ColumnReferenceExpression)
         If cr IsNot Nothing AndAlso cr.MultiPartIdentifier IsNot Nothing Then Return cr.MultiPartIdentifier.Identifiers.Last().Value.ToLowerInvariant()
-        Dim sl = TryCast(e, StringLiteral)
+        Dim sl = TryCast(e, Literal)
         If sl IsNot Nothing Then Return sl.Value.ToLowerInvariant()
         Throw Unsupported(e)
     End Function
@@ -681,6 +681,8 @@ Friend NotInheritable Class TSqlTranslator
             ' Strings compare case-insensitively and without trailing spaces; columns carry that
             ' collation themselves, other string expressions get it here.
             Dim lt = TypeOfExpr(cmp.FirstExpression, sc), rt = TypeOfExpr(cmp.SecondExpression, sc)
+            l = AsDate(l, lt, rt)
+            r = AsDate(r, rt, lt)
             If lt IsNot Nothing AndAlso rt IsNot Nothing AndAlso lt.IsString AndAlso rt.IsString AndAlso
                Not TypeOf cmp.FirstExpression Is ColumnReferenceExpression AndAlso Not TypeOf cmp.SecondExpression Is ColumnReferenceExpression Then
                 r = "(" & r & ") COLLATE TSQL"
@@ -699,7 +701,8 @@ Friend NotInheritable Class TSqlTranslator
         If isn IsNot Nothing Then Return "(" & Expr(isn.Expression, sc) & If(isn.IsNot, " IS NOT NULL)", " IS NULL)")
         Dim inp = TryCast(b, InPredicate)
         If inp IsNot Nothing Then
-            Dim list = If(inp.Subquery IsNot Nothing, Query(inp.Subquery.QueryExpression, sc, Nothing), String.Join(", ", inp.Values.Select(Function(v) Expr(v, sc))))
+            Dim it = TypeOfExpr(inp.Expression, sc)
+            Dim list = If(inp.Subquery IsNot Nothing, Query(inp.Subquery.QueryExpression, sc, Nothing), String.Join(", ", inp.Values.Select(Function(v) AsDate(Expr(v, sc), TypeOfExpr(v, sc), it))))
             Return "(" & Expr(inp.Expression, sc) & If(inp.NotDefined, " NOT IN (", " IN (") & list & "))"
         End If
         Dim lk = TryCast(b, LikePredicate)
@@ -709,8 +712,9 @@ Friend NotInheritable Class TSqlTranslator
         End If
         Dim bt = TryCast(b, BooleanTernaryExpression)
         If bt IsNot Nothing Then
+            Dim ft = TypeOfExpr(bt.FirstExpression, sc)
             Return "(" & Expr(bt.FirstExpression, sc) & If(bt.TernaryExpressionType = BooleanTernaryExpressionType.NotBetween, " NOT BETWEEN ", " BETWEEN ") &
-                Expr(bt.SecondExpression, sc) & " AND " & Expr(bt.ThirdExpression, sc) & ")"
+                AsDate(Expr(bt.SecondExpression, sc), TypeOfExpr(bt.SecondExpression, sc), ft) & " AND " & AsDate(Expr(bt.ThirdExpression, sc), TypeOfExpr(bt.ThirdExpression, sc), ft) & ")"
         End If
         Dim ex = TryCast(b, ExistsPredicate)
         If ex IsNot Nothing Then Return "EXISTS (" & Query(ex.Subquery.QueryExpression, sc, Nothing) & ")"
@@ -719,6 +723,12 @@ Friend NotInheritable Class TSqlTranslator
             Return "(" & Expr(sqc.Expression, sc) & " IN (" & Query(sqc.Subquery.QueryExpression, sc, Nothing) & "))"
         End If
         Throw Unsupported(b)
+    End Function
+
+    ''' <summary>A string compared with a date is read as a date (SQL Server converts it; dates are kept as ISO text).</summary>
+    Private Shared Function AsDate(sql As String, t As TypeInfo, other As TypeInfo) As String
+        If t IsNot Nothing AndAlso other IsNot Nothing AndAlso t.IsString AndAlso other.Kind = ColumnKind.DateTime Then Return "tsql_conv(" & sql & ", " & TypeDesc(other) & ")"
+        Return sql
     End Function
 
     ' ------------------------------------------------------------------ static types
@@ -1295,7 +1305,11 @@ Friend NotInheritable Class TSqlTranslator
                 End If
             Next
             If Not c.Nullable Then sb.Append(" NOT NULL")
-            If cd.DefaultConstraint IsNot Nothing Then sb.Append(" DEFAULT ").Append(DefaultSql(cd.DefaultConstraint.Expression, c.Type))
+            If cd.DefaultConstraint IsNot Nothing Then
+                Dim dflt = DefaultSql(cd.DefaultConstraint.Expression, c.Type)
+                If dflt.StartsWith("(") AndAlso Not Double.TryParse(dflt.Trim("("c, ")"c), NumberStyles.Float, Inv, Nothing) Then Throw Unsupported(cd.DefaultConstraint)
+                sb.Append(" DEFAULT ").Append(dflt)
+            End If
             If c.Type.IsString Then sb.Append(" COLLATE TSQL")
             result.Insert(0, sb.ToString())
             added.Add(c)

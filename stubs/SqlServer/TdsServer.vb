@@ -77,7 +77,6 @@ Friend Class TdsConnection
             Loop
         Catch ex As Exception When TypeOf ex Is IO.IOException OrElse TypeOf ex Is SocketException OrElse TypeOf ex Is ObjectDisposedException
             ' client went away
-            If Environment.GetEnvironmentVariable("TDS_DEBUG") IsNot Nothing Then Console.Error.WriteLine("tds connection " & Spid & ": " & ex.ToString())
         Catch ex As Exception
             Console.Error.WriteLine("tds connection " & Spid & ": " & ex.ToString())
         Finally
@@ -91,7 +90,6 @@ Friend Class TdsConnection
 
     ''' <summary>Answers one client message; False closes the connection.</summary>
     Private Function Handle(message As TdsMessage) As Boolean
-        If Environment.GetEnvironmentVariable("TDS_DEBUG") = "2" Then Console.Error.WriteLine("in: type " & message.Type & " status " & message.Status & " length " & message.Data.Length)
         Select Case message.Type
             Case PacketPrelogin
                 SendPreloginReply()
@@ -128,7 +126,6 @@ Friend Class TdsConnection
     End Function
 
     Private Sub Send(out As TdsWriter)
-        If Environment.GetEnvironmentVariable("TDS_DEBUG") = "2" Then Console.Error.WriteLine("out: " & BitConverter.ToString(out.ToArray()))
         out.Send(_stream, PacketReply, _packetSize, Spid, _packetId)
     End Sub
 
@@ -249,7 +246,6 @@ Friend Class TdsConnection
         ' Browse mode (TABNAME/COLINFO for CommandBehavior.KeyInfo) may be on from an earlier batch, or be turned on and
         ' off again within this one, as the client does: "SET NO_BROWSETABLE ON; ... SELECT ... SET NO_BROWSETABLE OFF;".
         Dim browseMode = _session.BrowseMode OrElse BrowseOnPattern.IsMatch(sql)
-        If Environment.GetEnvironmentVariable("TDS_DEBUG") = "2" Then Console.Error.WriteLine("sql (browse " & browseMode & "): " & sql)
         Try
             results = _session.Execute(sql, parameters)
         Catch ex As SqlEngineException

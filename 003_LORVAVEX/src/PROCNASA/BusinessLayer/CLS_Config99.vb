@@ -5,7 +5,7 @@ Namespace PROCNASA.BusinessLayer
     ''' Project configuration: an XML file "&lt;name&gt;.xml" in the program's folder holding the server, the
     ''' database names, the credentials, the project and the licence identifiers.
     ''' </summary>
-    Public Class CLS_Config99
+    Partial Public Class CLS_Config99
         Private Const TableName As String = "CONFIGURACION"
         Private Shared ReadOnly Fields As String() = {"Server", "DbEstuder", "DbPass", "DbSystem", "UserId", "Password",
             "ProjectName", "ProjectCode", "ProjectStatus", "LicenseSerial", "LicenseCode", "LicenseObjectId"}

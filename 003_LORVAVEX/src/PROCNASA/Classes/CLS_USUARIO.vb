@@ -4,7 +4,7 @@ Namespace PROCNASA.Classes
     ''' <summary>
     ''' A user of the Pass database (dbUSUARIOS).
     ''' </summary>
-    Public Class CLS_USUARIO
+    Partial Public Class CLS_USUARIO
         Public Property ID As Integer
         Public Property Login As String = ""
         Public Property Password As String = ""

@@ -4,7 +4,7 @@ Namespace MINETRA.CoreFoundation.Estuder.BusinessLayer
     ''' <summary>
     ''' The menu tree (dbNIVMEN00) of the Estuder database.
     ''' </summary>
-    Public Class CLS_MENU
+    Partial Public Class CLS_MENU
 
         ''' <summary>Deletes a menu item with its sub-items, their option files and their permissions.</summary>
         Public Sub Delete(ByVal id As Integer)
