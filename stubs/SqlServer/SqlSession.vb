@@ -59,6 +59,7 @@ Public Class SqlSession
     Private _fetchStatus As Long = -1
     Private _tranCount As Integer
     Private _error As Long
+    Private _raised As Long
     Private _noCount As Boolean
     Private _fmtOnly As Boolean
     Private _browseMode As Boolean
@@ -156,6 +157,10 @@ Public Class SqlSession
                     _vars(n) = New Variable With {.Type = TypeInfo.FromClr(p.Value), .Value = ClrToStorage(p.Value)}
                 Next
             End If
+            ' With parameters the batch is the body of sp_executesql: as in SQL Server, SET options made
+            ' inside it (SqlClient sends "SET FMTONLY ON;..." there) end with it.
+            Dim scoped = parameters IsNot Nothing AndAlso parameters.Count > 0
+            Dim saved = (_noCount, _fmtOnly, _browseMode, DateFormat, _identityInsert)
             Try
                 Dim script = Parse(sql)
                 For Each b In script.Batches
@@ -166,6 +171,9 @@ Public Class SqlSession
                 Throw
             Finally
                 _cursors.Clear()
+                If scoped Then
+                    _noCount = saved.Item1 : _fmtOnly = saved.Item2 : _browseMode = saved.Item3 : DateFormat = saved.Item4 : _identityInsert = saved.Item5
+                End If
             End Try
             If _pendingError IsNot Nothing Then
                 _pendingError.PartialResults = _results
@@ -208,8 +216,9 @@ Public Class SqlSession
     Private Function ExecGuarded(s As TSqlStatement) As Flow
         Try
             _funcError = Nothing
+            _raised = 0
             Dim f = ExecOne(s)
-            If Not TypeOf s Is IfStatement AndAlso Not TypeOf s Is WhileStatement AndAlso Not TypeOf s Is BeginEndBlockStatement Then _error = 0
+            If Not TypeOf s Is IfStatement AndAlso Not TypeOf s Is WhileStatement AndAlso Not TypeOf s Is BeginEndBlockStatement Then _error = _raised
             Return f
         Catch ex As Exception When Not TypeOf ex Is SqlEngineException OrElse StatementLevelErrors.Contains(DirectCast(ex, SqlEngineException).Number)
             Dim e = MapError(ex)
@@ -642,7 +651,7 @@ Public Class SqlSession
         If sev <= 10 Then Return
         Dim ex As New SqlEngineException(number, msg, CByte(Math.Min(25, sev)))
         If sev >= 20 Then Throw ex
-        _error = number
+        _raised = number
         If _pendingError Is Nothing Then _pendingError = ex
     End Sub
 

@@ -212,7 +212,11 @@ Friend NotInheritable Class TSqlTranslator
                 If compound AndAlso cr IsNot Nothing AndAlso cr.MultiPartIdentifier IsNot Nothing Then
                     sb.Append(Q(cr.MultiPartIdentifier.Identifiers.Last().Value))
                 Else
-                    sb.Append(Expr(o.Expression, If(sc, New Scope(Nothing))))
+                    Dim osc = If(sc, New Scope(Nothing))
+                    sb.Append(Expr(o.Expression, osc))
+                    ' text sorts case-insensitively; columns carry that collation themselves
+                    Dim ot = TypeOfExpr(o.Expression, osc)
+                    If cr Is Nothing AndAlso ot IsNot Nothing AndAlso ot.IsString Then sb.Append(" COLLATE TSQL")
                 End If
                 If o.SortOrder = SortOrder.Descending Then sb.Append(" DESC")
             Next
@@ -997,7 +1001,7 @@ Friend NotInheritable Class TSqlTranslator
         Return True
     End Function
 
-    ''' <summary>The table reference of the FROM clause that an UPDATE/DELETE target names (aliasName or table).</summary>
+    ''' <summary>The table reference of the FROM clause that an UPDATE/DELETE target names (alias or table).</summary>
     Private Shared Function FindTarget(refs As IEnumerable(Of TableReference), target As SchemaObjectName) As NamedTableReference
         Dim name = target.BaseIdentifier.Value
         For Each r In refs
