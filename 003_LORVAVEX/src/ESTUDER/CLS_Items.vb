@@ -136,8 +136,8 @@ Public Class CLS_ITEMS
     End Function
 
     ''' <summary>
-    ''' Rewrites every column of the row whose ID equals m_ID, including the parent. Returns 0 on
-    ''' failure.
+    ''' Rewrites every column of the row whose ID equals m_ID, including the parent. Returns 0 when
+    ''' done and -1 on failure.
     ''' </summary>
     Public Function Update() As Integer
         Try

@@ -504,7 +504,7 @@ salir_getTaskList:
                             & CStr(Me.MenuItems_(i - 1).ItemConfiguration.MenuId) + ",'" + SqlText(Me.MenuItems_(i - 1).ItemConfiguration.LongDescription) + "'," + i.ToString + ",'" + SqlText(Me.ItemPreProc_(i - 1)) + "');"
                 Next
 
-                ' Returns the affected row count from ExecuteNonQuery, not the new list id, or -1
+                ' Returns ExecuteNonQuery's 0 when done, not the new list id, or -1
                 ' on error.
                 insertTaskList = SqlHelper.ExecuteNonQuery(cmd, CONFIG.CONN_STRING_SIST)
             Catch ex As Exception
