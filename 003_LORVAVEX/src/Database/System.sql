@@ -132,11 +132,24 @@ CREATE TABLE dbFILEATTACH (
 )
 GO
 
--- read by CLS_Reportes.getAllReports (ID, NOMBRE) and by CLS_Report.PerformReport (NOMBRE = report name, CONSULTA = its query)
+-- read by CLS_Reportes.getAllReports (ID, NOMBRE) and by EjecutaReportes CLS_Report.PerformReport (NOMBRE = report name,
+-- CONSULTA = its query on this database, FILTRO01..FILTRO10 = the prompts of its filters). The query takes the answer
+-- to filter n as parameter @FILTROnn (NULL when not given) and the document number as @NUM_DOC (NULL when not given),
+-- e.g. WHERE (@FILTRO01 IS NULL OR CLIENTE = @FILTRO01) AND (@NUM_DOC IS NULL OR NUM_DOC = @NUM_DOC)
 CREATE TABLE dbREPORTES (
     ID int IDENTITY(1,1) PRIMARY KEY,
     NOMBRE varchar(100) NULL,
-    CONSULTA text NULL
+    CONSULTA text NULL,
+    FILTRO01 varchar(100) NULL,
+    FILTRO02 varchar(100) NULL,
+    FILTRO03 varchar(100) NULL,
+    FILTRO04 varchar(100) NULL,
+    FILTRO05 varchar(100) NULL,
+    FILTRO06 varchar(100) NULL,
+    FILTRO07 varchar(100) NULL,
+    FILTRO08 varchar(100) NULL,
+    FILTRO09 varchar(100) NULL,
+    FILTRO10 varchar(100) NULL
 )
 GO
 

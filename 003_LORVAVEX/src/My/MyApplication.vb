@@ -203,7 +203,7 @@ Partial Friend Class MyApplication
 			needToChange = CStr(False)
 		Else
 			Dim parameterAux As String = String.Join(" ", e.CommandLine)
-			Dim parameter As String = parameterAux.Replace("""", "").Replace("[ACTIVE_DIRECTORY_LOGIN]", "")
+			Dim parameter As String = parameterAux.Replace("""", "").Replace("[ACTIVE_DIRECTORY_LOGIN]", "").Trim()
 
 			If String.IsNullOrEmpty(parameter) Then
 				needToChange = CStr(False)

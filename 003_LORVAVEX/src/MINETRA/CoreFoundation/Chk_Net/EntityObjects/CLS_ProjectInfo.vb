@@ -1,0 +1,6 @@
+Namespace MINETRA.CoreFoundation.Chk_Net.EntityObjects
+    ''' <summary>A project known to the licence service: its code is the CONFIG.ProjectCode of that project.</summary>
+    Public Class CLS_ProjectInfo
+        Public Property Id As Integer
+    End Class
+End Namespace

@@ -1,0 +1,34 @@
+Imports LORVAVEX.MINETRA.CoreFoundation.Estuder.EntityObjects
+Imports LORVAVEX.PROCNASA.DataAccess
+
+Namespace MINETRA.CoreFoundation.Estuder.BusinessLayer
+    ''' <summary>The client configuration: the general row of dbCONFIG99 (Estuder database).</summary>
+    Public Class CLS_ClientConfiguration
+
+        ''' <summary>The general configuration, or Nothing when there is none.</summary>
+        Public Function GetConfig() As CLS_EstuderConfigurationInfo
+            Return (New DataLayer.CLS_CONFIG99).GetConfig()
+        End Function
+
+        ''' <summary>The menu item to run at start-up; 0 or less for none.</summary>
+        Public Function GetOptionType() As Integer
+            Dim config As CLS_EstuderConfigurationInfo = GetConfig()
+            Return If(config Is Nothing, 0, config.OptionType)
+        End Function
+
+        ''' <summary>
+        ''' Marks the current project as a training project and remembers the production project to
+        ''' return to (read back through GetConfig: IsTraining, LastProductionProjectId).
+        ''' </summary>
+        Public Sub UpdateTrainingProject(ByVal productionProjectCode As Integer)
+            Dim conn As String = PROCNASA.GLOBAL.CONFIG.EstuderConnectionString
+            Dim changed As Integer = CLS_QUERY.Execute_("UPDATE dbCONFIG99 SET ISTRAINING=1, LASTPRODUCTIONPROJECTID=@Proyecto " &
+                                                        "WHERE USERNAME IS NULL OR LTRIM(RTRIM(USERNAME)) = ''", conn,
+                                                        CLS_QUERY.Param_("@Proyecto", productionProjectCode))
+            If changed = 0 Then
+                CLS_QUERY.Execute_("INSERT INTO dbCONFIG99 (USERNAME, ISTRAINING, LASTPRODUCTIONPROJECTID, OPTIONTYPE) VALUES (NULL, 1, @Proyecto, 0)",
+                                   conn, CLS_QUERY.Param_("@Proyecto", productionProjectCode))
+            End If
+        End Sub
+    End Class
+End Namespace
