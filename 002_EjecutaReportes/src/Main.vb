@@ -6,8 +6,8 @@ Imports LORVAVEX.PROCNASA.BusinessLayer.CLS_Config99
 Imports LORVAVEX.PROCNASA.DataAccess
 Imports LORVAVEX.PROCNASA.Classes
 Imports LORVAVEX.LORVAVEX_WIN
-Imports LORVAVEX.CONSOFT
-Imports LORVAVEX.CONSOFT.WinForms.eBook
+Imports LORVAVEX.MINETRA
+Imports LORVAVEX.MINETRA.WinForms.eBook
 #End Region
 
 #Region "Main"
@@ -47,7 +47,7 @@ Module Main
 
     Public Sub Main(ByVal Args() As String)
 
-        Dim params(0) As String
+        Dim params(-1) As String
 
         Thread.CurrentThread.CurrentCulture = _
          New System.Globalization.CultureInfo("en-US")

@@ -107,15 +107,8 @@ Namespace DevExpress.XtraGrid
                 col.Visible = gc.Visible
                 col.ReadOnly = Not gc.OptionsColumn.AllowEdit OrElse gc.OptionsColumn.ReadOnly
                 If gc.Width > 0 Then col.Width = gc.Width
-                If gc.ColumnEdit IsNot Nothing AndAlso gc.ColumnEdit.NullText <> "" Then col.DefaultCellStyle.NullValue = gc.ColumnEdit.NullText
                 col.Tag = gc
                 Columns.Add(col)
-                ' Link column settings need the column to be in the grid (Mono).
-                If isLink AndAlso String.IsNullOrEmpty(gc.FieldName) Then
-                    Dim linkCol As DataGridViewLinkColumn = CType(col, DataGridViewLinkColumn)
-                    linkCol.UseColumnTextForLinkValue = True
-                    linkCol.Text = gc.ColumnEdit.NullText
-                End If
             Next
         End Sub
 
@@ -142,6 +135,17 @@ Namespace DevExpress.XtraGrid
             Next
             Return Nothing
         End Function
+
+        ''' <summary>Empty values show the column editor's NullText.</summary>
+        Protected Overrides Sub OnCellFormatting(e As DataGridViewCellFormattingEventArgs)
+            MyBase.OnCellFormatting(e)
+            If e.ColumnIndex < 0 OrElse (e.Value IsNot Nothing AndAlso Not TypeOf e.Value Is DBNull AndAlso e.Value.ToString() <> "") Then Return
+            Dim gc As GridColumn = TryCast(Columns(e.ColumnIndex).Tag, GridColumn)
+            If gc IsNot Nothing AndAlso gc.ColumnEdit IsNot Nothing AndAlso gc.ColumnEdit.NullText <> "" Then
+                e.Value = gc.ColumnEdit.NullText
+                e.FormattingApplied = True
+            End If
+        End Sub
 
         Protected Overrides Sub OnCellContentClick(e As DataGridViewCellEventArgs)
             MyBase.OnCellContentClick(e)
@@ -182,7 +186,8 @@ Namespace DevExpress.XtraGrid
             End Using
             y += lineHeight
             e.Graphics.DrawLine(Pens.Black, area.Left, y - 2, area.Right, y - 2)
-            While _printRow < Rows.Count AndAlso y + lineHeight <= area.Bottom
+            Dim firstRow As Integer = _printRow
+            While _printRow < Rows.Count AndAlso (y + lineHeight <= area.Bottom OrElse _printRow = firstRow)
                 Dim x As Integer = area.Left
                 For Each c As DataGridViewColumn In cols
                     Dim w As Integer = CInt(area.Width * c.Width / totalWidth)
