@@ -100,7 +100,7 @@ Namespace DevExpress.XtraBars.Alerter
         Private ReadOnly _info As AlertInfo
         Private ReadOnly _buttons As New AlertButtonCollection
         Private ReadOnly _timer As New Timer
-        Private ReadOnly _pin As Button
+        Private ReadOnly _pin As Label
 
         Friend Sub New(control As AlertControl, info As AlertInfo)
             _control = control
@@ -118,8 +118,10 @@ Namespace DevExpress.XtraBars.Alerter
                                            .Font = New Font(Font, FontStyle.Bold)}
             Dim body As New Label With {.Text = If(info.Text, ""), .Dock = DockStyle.Fill, .AutoSize = False}
             Dim buttonsPanel As New FlowLayoutPanel With {.Dock = DockStyle.Right, .Width = 52, .FlowDirection = FlowDirection.RightToLeft}
-            Dim closeButton As New Button With {.Text = "x", .Width = 22, .Height = 20, .FlatStyle = FlatStyle.Flat, .Margin = New Padding(1)}
-            _pin = New Button With {.Text = "o", .Width = 22, .Height = 20, .FlatStyle = FlatStyle.Flat, .Margin = New Padding(1)}
+            Dim closeButton As New Label With {.Text = "x", .Size = New Size(18, 18), .BorderStyle = BorderStyle.FixedSingle,
+                                               .TextAlign = ContentAlignment.MiddleCenter, .Margin = New Padding(2), .Cursor = Cursors.Hand}
+            _pin = New Label With {.Text = "o", .Size = New Size(18, 18), .BorderStyle = BorderStyle.FixedSingle,
+                                   .TextAlign = ContentAlignment.MiddleCenter, .Margin = New Padding(2), .Cursor = Cursors.Hand}
             buttonsPanel.Controls.Add(closeButton)
             buttonsPanel.Controls.Add(_pin)
             Controls.Add(body)
@@ -130,7 +132,10 @@ Namespace DevExpress.XtraBars.Alerter
             Height = Math.Max(70, Math.Min(300, textHeight + caption.Height + Padding.Vertical + 8))
 
             AddHandler closeButton.Click, Sub(s, e) Close()
-            AddHandler _pin.Click, Sub(s, e) _buttons.PinButton.SetDown(Not _buttons.PinButton.Down)
+            AddHandler _pin.Click, Sub(s, e)
+                                       _buttons.PinButton.SetDown(Not _buttons.PinButton.Down)
+                                       Invalidate()
+                                   End Sub
             For Each c As Control In New Control() {Me, caption, body}
                 AddHandler c.Click, Sub(s, e) _control.OnAlertClick(Me)
                 c.Cursor = Cursors.Hand
@@ -172,7 +177,8 @@ Namespace DevExpress.XtraBars.Alerter
 
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             MyBase.OnPaint(e)
-            _pin.FlatAppearance.BorderColor = If(_buttons.PinButton.Down, SystemColors.Highlight, SystemColors.ControlDark)
+            _pin.BackColor = If(_buttons.PinButton.Down, SystemColors.Highlight, BackColor)
+            _pin.ForeColor = If(_buttons.PinButton.Down, SystemColors.HighlightText, ForeColor)
             ControlPaint.DrawBorder(e.Graphics, ClientRectangle, SystemColors.ControlDark, ButtonBorderStyle.Solid)
         End Sub
 

@@ -158,16 +158,41 @@ Namespace DevExpress.XtraGrid
             MyBase.OnDataError(False, e)
         End Sub
 
-        ''' <summary>Print preview of the visible columns and all rows.</summary>
+        ''' <summary>
+        ''' Preview of the visible columns and all rows as printed pages (letter size at 100 dpi) in a
+        ''' modal window; it needs no installed printer.
+        ''' </summary>
         Public Sub ShowPrintPreview()
-            Using doc As New PrintDocument()
-                doc.DocumentName = If(FindForm() IsNot Nothing, FindForm().Text, Name)
-                AddHandler doc.BeginPrint, Sub(s, e) _printRow = 0
-                AddHandler doc.PrintPage, AddressOf PrintPage
-                Using dlg As New PrintPreviewDialog With {.Document = doc, .Width = 800, .Height = 600}
+            Dim pages As New List(Of Bitmap)
+            Dim pageRect As New Rectangle(0, 0, 850, 1100)
+            Dim marginRect As New Rectangle(50, 50, 750, 1000)
+            _printRow = 0
+            Try
+                Do
+                    Dim bmp As New Bitmap(pageRect.Width, pageRect.Height)
+                    pages.Add(bmp)
+                    Using g As Graphics = Graphics.FromImage(bmp)
+                        g.Clear(Color.White)
+                        Dim e As New PrintPageEventArgs(g, marginRect, pageRect, Nothing)
+                        PrintPage(Me, e)
+                        If Not e.HasMorePages Then Exit Do
+                    End Using
+                Loop While pages.Count < 500
+                Using dlg As New Form With {.Text = "Vista preliminar", .Size = New Size(920, 720), .ShowInTaskbar = False,
+                                            .StartPosition = FormStartPosition.CenterParent, .MinimizeBox = False}
+                    Dim view As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .AutoScroll = True, .FlowDirection = FlowDirection.TopDown,
+                                                          .WrapContents = False, .BackColor = SystemColors.AppWorkspace}
+                    For Each bmp As Bitmap In pages
+                        view.Controls.Add(New PictureBox With {.Image = bmp, .SizeMode = PictureBoxSizeMode.AutoSize, .Margin = New Padding(12)})
+                    Next
+                    dlg.Controls.Add(view)
                     dlg.ShowDialog(FindForm())
                 End Using
-            End Using
+            Finally
+                For Each bmp As Bitmap In pages
+                    bmp.Dispose()
+                Next
+            End Try
         End Sub
 
         Private Sub PrintPage(sender As Object, e As PrintPageEventArgs)

@@ -397,6 +397,20 @@ Namespace DevExpress.XtraBars.Ribbon
             Next
         End Sub
 
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing Then
+                For Each it As BarItem In _watched
+                    RemoveHandler it.Changed, AddressOf Item_Changed
+                Next
+                _watched.Clear()
+                For Each o As ToolStripItem In _retired
+                    o.Dispose()
+                Next
+                _retired.Clear()
+            End If
+            MyBase.Dispose(disposing)
+        End Sub
+
         Private Sub Item_Changed(sender As Object, e As EventArgs)
             For Each t As ToolStripItem In Items
                 Dim link As BarItemLink = TryCast(t.Tag, BarItemLink)
@@ -663,6 +677,16 @@ Namespace DevExpress.XtraBars.Ribbon
                 BarMenuBuilder.FillOnOpen(pageEntry, Function() BuildPageItems(p))
                 _menu.Items.Add(pageEntry)
             Next
+        End Sub
+
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing Then
+                For Each o As ToolStripItem In _retired
+                    o.Dispose()
+                Next
+                _retired.Clear()
+            End If
+            MyBase.Dispose(disposing)
         End Sub
 
         Private Function BuildPageItems(page As RibbonPage) As ToolStripItem()

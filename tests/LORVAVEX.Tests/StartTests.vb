@@ -205,9 +205,6 @@ Public Class StartTests
         End Try
     End Sub
 
-#If LORVAVEX_PROGRAM Then
-    ' These two need My.MyApplication and LORVAVEX.exe, which exist only once the whole program compiles:
-    ' define LORVAVEX_PROGRAM in the test project (or drop this #If) then.
 
     Private Shared Function NeedChangeInstance(ParamArray args As String()) As Boolean
         Dim method As Reflection.MethodInfo = GetType(LORVAVEX.My.MyApplication).GetMethod("NeedChangeInstance",
@@ -296,5 +293,4 @@ Public Class StartTests
             StopProcess(lorvavex)
         End Try
     End Sub
-#End If
 End Class

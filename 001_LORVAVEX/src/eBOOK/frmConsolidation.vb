@@ -466,7 +466,7 @@ Public Class frmConsolidation
                 sCta8 = "'" + sCuenta + arrDeptos(j - 1) + " " + Replace(sDescta, "'", "") + "'"
 
                 queryIns = "insert into " + masterTableName + " (cve_bloq, fha_alta, usuario,actualizado,numdocpadre,blqpadre,cont_enc" + groupFields + ") values (" + _
-                       masterBookId.ToString() + ",getDate(),'" + Replace(gUSUARIO.Iniciales, "'", "''") + "',0,0,0,1,'" + sCuenta + "'," + _
+                       masterBookId.ToString() + ",getDate(),'" + Replace(PROCNASA.GLOBAL.gUsuario.Iniciales, "'", "''") + "',0,0,0,1,'" + sCuenta + "'," + _
                        sCod + "," + _
                        sDesdepto + "," + _
                        sCuentaDepto + ",'" + _

@@ -281,7 +281,7 @@ Public Class frmUpdateBookFromBook
         ' rows with keys 1..9 plus one repeated key give 10 against 9, and the source book is
         ' rejected.
         sSqlCount2 = "select count(distinct " & txtKeyFieldName.Tag & ") as total2 from " & headerTableName & ";"
-        Dim conn As New SqlConnection(SystemConnectionString)
+        Dim conn As New SqlConnection(PROCNASA.[GLOBAL].CONFIG.SystemConnectionString)
         Dim command1 As New SqlCommand(sSqlCount1, conn)
         Dim command2 As New SqlCommand(sSqlCount2, conn)
         Dim Total1 As Integer
@@ -427,7 +427,7 @@ Public Class frmUpdateBookFromBook
             ' value. Target rows with no matching key are left unchanged. Source keys were checked
             ' unique in step 1, so each target row matches at most one source row. Column names
             ' come from the Tags and table names from the books, all spliced into the SQL text.
-            If SqlHelper.ExecuteNonQuery("begin tran; " & "update a set a." & txtTargetFieldName.Tag & "=b." & txtFieldName.Tag & " from " & TargetTemplateHeader & " a JOIN " & headerTableName & " b ON " & "(a." & txtTargetKeyFieldName.Tag & "=b." & txtKeyFieldName.Tag & "); commit tran;", SystemConnectionString) Then
+            If SqlHelper.ExecuteNonQuery("begin tran; " & "update a set a." & txtTargetFieldName.Tag & "=b." & txtFieldName.Tag & " from " & TargetTemplateHeader & " a JOIN " & headerTableName & " b ON " & "(a." & txtTargetKeyFieldName.Tag & "=b." & txtKeyFieldName.Tag & "); commit tran;", PROCNASA.[GLOBAL].CONFIG.SystemConnectionString) Then
                 Return False
             Else
                 Return True
