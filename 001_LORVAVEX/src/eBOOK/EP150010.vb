@@ -197,8 +197,7 @@ FindNextVarPos_:
         Dim found As Boolean = False
         'initialize sql
         If dt Is Nothing Then Exit Sub
-        sql = "BEGIN TRAN;declare @key01 int, @value01 money" & vbNewLine &
-            "declare c cursor forward_only for "
+        sql = "BEGIN TRAN;declare @key01 int, @value01 money" & vbNewLine
         Try
             For x = 1 To dt.Rows.Count
                 Dim Vars(0) As String 'siempre tendrà 1 solo field
@@ -207,7 +206,7 @@ FindNextVarPos_:
                 If fieldSection <> "E" Then
                     'Vars tendrá el campo a totalizar
                     found = True
-                    sql &= "select num_doc, sum(" & fname & ") as sum01 "
+                    sql &= "declare c cursor forward_only for select num_doc, sum(" & fname & ") as sum01 "
                     sql &= "from " & detailTableName & " where num_doc>0 group by num_doc" & vbNewLine
                     Dim sqlTotalize As String
                     sqlTotalize = "select sum(x." & fname & ") from " & detailTableName & " x, " & masterTableName & " y where x.num_doc>0 and x.num_doc=y.num_doc and x.num_doc=e.num_doc"
@@ -215,7 +214,7 @@ FindNextVarPos_:
                         " fetch c into @key01, @value01" & vbNewLine
                     sql &= "while (@@FETCH_STATUS=0) begin " & vbNewLine
                     sql &= "  update " & masterTableName & " set TOT_" & fname & "=@value01 where num_doc=@key01" & vbNewLine
-                    sql &= "  fetch c into @key01, @value01 end" & vbNewLine
+                    sql &= "  fetch c into @key01, @value01 end" & vbNewLine & "close c" & vbNewLine & "deallocate c" & vbNewLine
                 End If
             Next
             If Not found Then Exit Sub
@@ -251,7 +250,7 @@ FindNextVarPos_:
         Dim sFieldValue As String
         sFieldValue = sender.text
         Dim cve As String = bookHelp(sFieldValue)
-        If sFieldValue.Length > 0 Then
+        If cve.Length > 0 Then
             sender.text = sFieldValue
             sender.tag = cve
         End If

@@ -576,7 +576,7 @@ Public Class frmConsolidation
         bookName = sender.text
         bookId = bookHelp(bookName)
 
-        If bookName.Length > 0 Then
+        If bookId.Length > 0 Then
             sender.text = bookName
             sender.tag = bookId
         End If

@@ -288,6 +288,9 @@ Public Class frmPages
     Private Sub loadObjectTable()
         Try
             If _arrPages IsNot Nothing AndAlso dtObjects IsNot Nothing Then
+                ' The grid is detached while its rows are reloaded: under Mono a DataGrid whose list goes
+                ' from empty to one row keeps a stale current cell and ignores every later selection.
+                dgObjects.DataSource = Nothing
                 dtObjects.Clear()
 
                 For Each objPage As CLS_TemplateHeaderPageInfo In _arrPages
@@ -326,6 +329,8 @@ Public Class frmPages
             dvObjects.Sort = "pageorder"
         Catch ex As Exception
             MessageBox.Show("Error en la función EC460010.loadObjectTable(" & ex.TargetSite.Name & "): " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            dgObjects.DataSource = dvObjects
         End Try
     End Sub
 
@@ -353,9 +358,11 @@ Public Class frmPages
 
                     ' The tab pages are swapped at the same two positions as the Order values,
                     ' keeping tab indices aligned with grid rows.
+                    ' (Moved by Remove and Insert: under Mono, TabPages(i) = page removes the tab at i
+                    ' instead of replacing it.)
                     tabTemp = _tabControl.TabPages(iCurrentIndex - 1)
-                    _tabControl.TabPages(iCurrentIndex - 1) = _tabControl.TabPages(iCurrentIndex)
-                    _tabControl.TabPages(iCurrentIndex) = tabTemp
+                    _tabControl.TabPages.Remove(tabTemp)
+                    _tabControl.TabPages.Insert(iCurrentIndex, tabTemp)
 
                     Call loadObjectTable()
 
@@ -396,10 +403,8 @@ Public Class frmPages
                     Next
 
                     tabTemp = _tabControl.TabPages(iCurrentIndex + 1)
-                    _tabControl.TabPages(iCurrentIndex + 1) = _tabControl.TabPages(iCurrentIndex)
-                    ' CurrentRowIndex still equals iCurrentIndex here, because the grid is
-                    ' reloaded only afterwards.
-                    _tabControl.TabPages(dgObjects.CurrentRowIndex) = tabTemp
+                    _tabControl.TabPages.Remove(tabTemp)
+                    _tabControl.TabPages.Insert(iCurrentIndex, tabTemp)
 
                     Call loadObjectTable()
 

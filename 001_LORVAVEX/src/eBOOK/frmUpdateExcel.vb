@@ -679,7 +679,7 @@ Public Class frmUpdateExcel
         headerTableName = cBloq.TAB_ENC
 
         drSel = LORVAVEX.PROCNASA.Funciones.ayudaF4x_(cBloq.GetAllTemplateFields, _
-                txtFieldName.Text, "Ayuda de Campos", _
+                txtKeyFieldName.Text, "Ayuda de Campos", _
                 "nombre", "Descripcion", _
                 "tipocampo", "Tipo", _
                 "tiposec", "Seccion", "", "")
