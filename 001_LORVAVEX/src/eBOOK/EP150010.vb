@@ -131,13 +131,18 @@ Partial Public Class EP150010
                 Dim tbPos As New DataTable
                 Dim colUsedVar As New DataColumn("usedVar")
                 tbPos.Columns.Add(colUsedVar)
-                Dim colPosition As New DataColumn("position")
+                Dim colPosition As New DataColumn("position", GetType(Integer))
                 tbPos.Columns.Add(colPosition)
                 For y = 1 To UsedVars.Length
                     pos = 1
 FindNextVarPos_:
                     i = InStr(pos, fields, UsedVars(y - 1))
                     If i >= pos Then
+                        ' A letter inside a longer name (D in ROUND, A in AB) is not this variable.
+                        If IsNameChar(fields, i - 1) OrElse IsNameChar(fields, i + UsedVars(y - 1).Length) Then
+                            pos = i + 1
+                            GoTo FindNextVarPos_
+                        End If
                         Dim drUsedPos As DataRow = tbPos.NewRow
                         drUsedPos("usedVar") = UsedVars(y - 1)
                         drUsedPos("position") = i
@@ -191,6 +196,10 @@ FindNextVarPos_:
             MessageBox.Show("Error en funcion EvalFormulas: " & ex.Message & vbNewLine & "sql=" & sql)
         End Try
     End Sub
+    ' True when the (1-based) character p of text is a letter, a digit or "_", i.e. part of a name.
+    Private Function IsNameChar(ByVal text As String, ByVal p As Integer) As Boolean
+        Return p >= 1 AndAlso p <= text.Length AndAlso (Char.IsLetterOrDigit(text(p - 1)) OrElse text(p - 1) = "_"c)
+    End Function
     Private Sub EvalTotals(ByRef dt As DataTable, ByVal silentMode As Boolean)
         Dim x As Integer
         Dim sql As String
