@@ -134,8 +134,8 @@ Public Class EbookProcessTests
 
     ''' <summary>
     ''' Answers, from a WinForms timer on the test thread, the modal windows the forms open: the F4 lookup takes
-    ''' the queued row, the name dialog the queued name, and a message box is noted in Messages and answered
-    ''' with Answer (Yes for a question).
+    ''' the queued row (or is cancelled when none is queued), the name dialog the queued name, and a message box
+    ''' (Mono's MessageBox window) is noted in Messages and answered OK, or Yes for a question.
     ''' </summary>
     Private NotInheritable Class Modals
         Implements IDisposable
@@ -212,6 +212,7 @@ Public Class EbookProcessTests
             ui.Pick("des_bloq", book.Name)
             Press(form.txtBookName, Keys.F4)
             Assert.Equal(3, CType(form.DataGrid3.DataSource, DataTable).Rows.Count)
+            ' The field to update first, then the key (whose lookup starts from its own box).
             ui.Pick("nombre", "PRECIO")
             Press(form.txtFieldName, Keys.F4)
             ui.Pick("nombre", "CLAVE")
@@ -341,6 +342,7 @@ Public Class EbookProcessTests
             form.Show()
             ui.Pick("des_bloq", book.Name)
             Press(form.txtMasterName, Keys.F4)
+            ' F4 again, cancelled: the chosen book stays.
             Press(form.txtMasterName, Keys.F4)
             Assert.Equal(book.Name, form.txtMasterName.Text)
             form.Button1.PerformClick()
@@ -411,6 +413,7 @@ Public Class EbookProcessTests
             Press(form.txtMasterName, Keys.F4)
             ui.Pick("des_bloq", books(1).Name)
             Press(form.txtSlaveName, Keys.F4)
+            ' F4 again, cancelled: the chosen book stays.
             Press(form.txtSlaveName, Keys.F4)
             form.Button1.PerformClick()
             Assert.Equal({"Catalogo actualizado correctamente. A continuacion se muestran las cuentas insertadas"}, ui.Messages)
