@@ -328,7 +328,7 @@ Namespace ESTUDER
             Dim dt As DataTable
             ' The inner join returns one row per step, ordered by item_order, so array index i-1
             ' is step i. A header with no detail rows yields no rows and loads as zero items.
-            Dim cmd As String = "select h.tasklist_name, h.enabled_status, h.create_date, h.create_user, h.current_step, h.silence_mode, d.item_id, d.item_desc, d.pre_proc, d.post_proc, d.next_item_succ, d.run_status, d.last_run " _
+            Dim cmd As String = "select h.tasklist_name, h.enabled_status, h.create_date, h.create_user, h.current_step, h.silence_mode, d.item_id, d.item_desc, d.pre_proc, d.post_proc, d.next_item_succ, d.next_item_fail, d.run_status, d.last_run " _
                                 & " from dbTASKLIST_HDR h, dbTASKLIST_DET d" _
                                 & " where h.TASKLIST_ID=d.TASKLIST_ID " _
                                 & " and h.TASKLIST_ID=" + taskId.ToString _
@@ -370,9 +370,8 @@ Namespace ESTUDER
                     ItemPostProc_(i - 1) = dt.Rows(i - 1)("POST_PROC").ToString.Trim
                     ' A NULL next step becomes 0.
                     NextItemSucc_(i - 1) = IIf(IsDBNull(dt.Rows(i - 1)("NEXT_ITEM_SUCC")), 0, dt.Rows(i - 1)("NEXT_ITEM_SUCC"))
-                    ' Guard clause: none of the shown methods read NextItemFail_, so this value
-                    ' has no effect within this class.
-                    NextItemFail_(i - 1) = ItemDesc_(i - 1) = dt.Rows(i - 1)("ITEM_DESC").ToString.Trim
+                    ' The step the list stops at when this one fails; a NULL becomes 0 (this step).
+                    NextItemFail_(i - 1) = IIf(IsDBNull(dt.Rows(i - 1)("NEXT_ITEM_FAIL")), 0, dt.Rows(i - 1)("NEXT_ITEM_FAIL"))
                     Dim irs As Integer = IIf(IsDBNull(dt.Rows(i - 1)("RUN_STATUS")), 0, dt.Rows(i - 1)("RUN_STATUS"))
                     ItemRunStatus_(i - 1) = irs
                     ' A NULL LAST_RUN becomes Nothing, which is DateTime.MinValue for a DateTime

@@ -24,6 +24,24 @@ Namespace MINETRA.CoreFoundation.eBook
             If m_Vars.Count > 0 Then m_SessionId = sessionId
         End Sub
 
+        ''' <summary>
+        ''' Writes a new session (a dbSESSIONS row for the signed-in user) with these variables, each by its full
+        ''' name, and returns its id for the module that reads them (e.g. EjecutaReportes SESSIONID=id).
+        ''' </summary>
+        Public Shared Function newSession(ByVal vars As IDictionary(Of String, String)) As Integer
+            Dim user As PROCNASA.Classes.CLS_USUARIO = PROCNASA.[GLOBAL].gUsuario
+            Dim sql As New System.Text.StringBuilder("DECLARE @SESSION_ID int; INSERT INTO dbSESSIONS (CREATE_USER) VALUES (@CREATE_USER); SET @SESSION_ID = @@IDENTITY;")
+            Dim parameters As New List(Of SqlParameter) From {PROCNASA.DataAccess.CLS_QUERY.Param_("@CREATE_USER", If(user Is Nothing, "", user.Iniciales))}
+            For Each pair As KeyValuePair(Of String, String) In vars
+                Dim i As Integer = parameters.Count
+                sql.AppendFormat(" INSERT INTO dbSESS_VARS (SESSION_ID, VAR_NAME, VAR_VALUE) VALUES (@SESSION_ID, @N{0}, @V{0});", i)
+                parameters.Add(PROCNASA.DataAccess.CLS_QUERY.Param_("@N" & i, pair.Key.Trim))
+                parameters.Add(PROCNASA.DataAccess.CLS_QUERY.Param_("@V" & i, If(pair.Value, "")))
+            Next
+            sql.Append(" SELECT @SESSION_ID")
+            Return CInt(PROCNASA.DataAccess.CLS_QUERY.Scalar_(sql.ToString, PROCNASA.[GLOBAL].CONFIG.EstuderConnectionString, parameters.ToArray))
+        End Function
+
         ''' <summary>The session id as text; anything that is not a whole number is no session.</summary>
         Public Sub New(ByVal sessionId As String)
             Me.New(ToSessionId(sessionId))
