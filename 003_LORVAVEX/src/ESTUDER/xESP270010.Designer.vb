@@ -45,7 +45,7 @@ Partial Class xESP270010
         Me.StepsDataGridView.AllowUserToDeleteRows = False
         Me.StepsDataGridView.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.StepsDataGridView.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
+        Me.StepsDataGridView.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
         Me.StepsDataGridView.Location = New System.Drawing.Point(12, 32)
         Me.StepsDataGridView.MultiSelect = False
         Me.StepsDataGridView.Name = "StepsDataGridView"
@@ -111,7 +111,7 @@ Partial Class xESP270010
         Me.LogDataGridView.AllowUserToDeleteRows = False
         Me.LogDataGridView.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.LogDataGridView.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
+        Me.LogDataGridView.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
         Me.LogDataGridView.Location = New System.Drawing.Point(12, 291)
         Me.LogDataGridView.Name = "LogDataGridView"
         Me.LogDataGridView.ReadOnly = True

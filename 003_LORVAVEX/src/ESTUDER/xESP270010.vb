@@ -44,7 +44,16 @@ Namespace ESTUDER
                 lblLista.Text = m_List.TaskListDesc
                 StepsDataGridView.ClearSelection()
                 If m_List.currentStep < m_List.NbrItems Then StepsDataGridView.Rows(m_List.currentStep).Selected = True
-                LogDataGridView.DataSource = m_List.getLogMain()
+                Dim log As New DataTable("Bitacora")
+                log.Columns.Add("Fecha", GetType(String))
+                log.Columns.Add("Paso", GetType(Integer))
+                log.Columns.Add("Evento", GetType(String))
+                log.Columns.Add("Resultado", GetType(Integer))
+                log.Columns.Add("Usuario", GetType(String))
+                For Each r As DataRow In m_List.getLogMain().Rows
+                    log.Rows.Add(CDate(r("EVENT_DATE")).ToString(CLS_TASK_LIST.DateFormat), r("ITEM_ORDER"), r("EVENT_DESC"), r("EVENT_RESULT"), r("EVENT_USER"))
+                Next
+                LogDataGridView.DataSource = log
             Catch ex As Exception
                 MessageBox.Show($"xESP270010.LoadList: {ex.Message}")
             End Try
