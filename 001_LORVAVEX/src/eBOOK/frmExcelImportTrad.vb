@@ -741,6 +741,11 @@ Public Class frmExcelImportTrad
 
                 Next colIndex
 
+                ' Columns the sheet gained after the configuration was saved are not part of the book.
+                For colIndex = totItems + 1 To selectedSheetTable.Columns.Count
+                    mappingsTable.Rows(colIndex - 1)("Incluir") = "No Incluir"
+                Next colIndex
+
             End If
 
             ' Asignando grid de captura de informacion
@@ -1268,6 +1273,11 @@ Public Class frmExcelImportTrad
                                     Else
                                         fieldDay = dateCompound.Substring(fieldSlashIndex, fieldSecondSlashIndex - fieldSlashIndex - 1)
                                         fieldYear = dateCompound.Substring(fieldSecondSlashIndex)
+                                        ' The sheet shows dates in the user's culture: day first in es-MX.
+                                        If Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern.StartsWith("d") Then
+                                            fieldDay = fieldMonth
+                                            fieldMonth = dateCompound.Substring(fieldSlashIndex, fieldSecondSlashIndex - fieldSlashIndex - 1)
+                                        End If
                                         If Not IsNumeric(fieldYear) Then
                                             dateOK = True
                                         End If
@@ -1325,6 +1335,7 @@ Public Class frmExcelImportTrad
                         msg = "Grabando renglones " & CStr(startRow) & " al " & CStr(endLoc)
                         Me.SetProgramMessage(msg)
                         method = SqlHelper.ExecuteNonQuery(query, CONFIG.SystemConnectionString)
+                        If method < 0 Then Throw New Exception("No fue posible grabar los renglones del archivo en el book")
 
                         ' Reseteando query
                         query = ""
@@ -1343,6 +1354,7 @@ Public Class frmExcelImportTrad
                 ' Sends whatever remains after the last flushed batch.
                 endRow = DataGrid1.DataSource.count
                 method = SqlHelper.ExecuteNonQuery(query, CONFIG.SystemConnectionString)
+                If method < 0 Then Throw New Exception("No fue posible grabar los renglones del archivo en el book")
             End If
 
             msg = "Actualizando datos de book"
@@ -1391,7 +1403,7 @@ Public Class frmExcelImportTrad
                 fFiles.AttachDate = Now()
 
                 ' Copiando buffer
-                ReDim bytes(fInfo.Length)
+                ReDim bytes(fInfo.Length - 1)
                 workFile.Read(bytes, 0, workFile.Length)
                 workFile.Close()
 
@@ -1582,6 +1594,9 @@ Public Class frmExcelImportTrad
             End If
 
             ' Validando si el archivo existe
+            If Not File.Exists(txtFileName.Text.Trim) Then
+                Throw New Exception("El archivo '" & txtFileName.Text.Trim & "' no existe. Favor de verificar.")
+            End If
             If Not CLS_EXCEL_SUPPORT.ValidaArchivoExista(txtFileName, vnTamArchivo) Then
                 ' El mensaje de error ya se desplegó
                 Exit Sub

@@ -377,7 +377,7 @@ Public Class frmFileVirtualBook
         Dim ret As Integer
         Try
             Me.Cursor = Cursors.WaitCursor
-            ' Starts at 0 so the caller sees 0 unless the template insert succeeds.
+            ' Starts at 0 so the caller sees 0 unless the book insert succeeds.
             templateIdX = 0
             template.DESC_DOC = txtTemplate.Text.Trim
             template.CommonTemplate = 1
@@ -386,7 +386,6 @@ Public Class frmFileVirtualBook
                 MessageBox.Show("Ocurrio un error al tratar de crear el Book Virtual (Insercion de Plantilla)", "Aviso")
                 Exit Function
             End If
-            templateIdX = templateId
             With book
                 .DES_BLOQ = txtTemplate.Text.Trim
                 .CVE_DOC = templateId
@@ -397,6 +396,8 @@ Public Class frmFileVirtualBook
                     Exit Function
                 End If
                 book.CVE_BLOQ = bookId
+                ' The caller opens the book configuration (xEBC100013) for this book.
+                templateIdX = bookId
                 ret = 0
                 ' CreateBookStructure needs book.CVE_BLOQ, assigned just above, to name the tables
                 ' it creates.
@@ -597,13 +598,16 @@ Public Class frmFileVirtualBook
             End If
             Dim oBlock As New MINETRA.CoreFoundation.eBook.CLS_BLOQUE
             Dim objbook As New CLS_Book
-            ' A name is rejected only when both checks find it: the book exists and a template
-            ' with that name exists.
-            If objbook.ChkifBookExists(Me.txtTemplate.Text.Trim) AndAlso oBlock.GetPlantillabyNombre(Me.txtTemplate.Text.Trim) > 0 Then
+            ' A name is rejected when either check finds it: a book or a template with that name
+            ' exists (the wizard makes both).
+            If objbook.ChkifBookExists(Me.txtTemplate.Text.Trim) OrElse oBlock.GetPlantillabyNombre(Me.txtTemplate.Text.Trim) > 0 Then
                 Throw New Exception("El nombre del Book ya esta siendo usado, favor de elegir otro nombre.")
             End If
             If Me.txtFileName.Text.Trim.Length = 0 Then
                 Throw New Exception("Por favor especifique el nombre del archivo a utilizar")
+            End If
+            If Not File.Exists(Me.txtFileName.Text.Trim) Then
+                Throw New Exception("El archivo '" & Me.txtFileName.Text.Trim & "' no existe. Favor de verificar.")
             End If
             ' When this check fails the Sub exits without throwing, so the page validation sees no
             ' exception.
@@ -1052,6 +1056,9 @@ Public Class frmFileVirtualBook
                         frm.Dispose()
                         Me.Dispose()
                     End If
+                Else
+                    ' validateGrid has told the user why (a repeated column name).
+                    e.Valid = False
                 End If
             End If
         Catch ex As Exception

@@ -1,12 +1,69 @@
+Imports LORVAVEX.MINETRA.CoreFoundation.Estuder.BusinessLayer
+Imports LORVAVEX.MINETRA.CoreFoundation.Estuder.EntityObjects
+
 Namespace MINETRA.WinForms
     Partial Public Class MinetraMainMenuRibbonMDIForm
 
         ''' <summary>
         ''' Runs the menu entry optionCode of the eBOOK administration menu (xEBM100012); optionName
-        ''' is the handler that asks, for the log.
+        ''' is the handler that asks. The entry is logged in the bitácora, then the form of this
+        ''' program the code stands for opens: the eBOOK forms as windows of this one, the forms of
+        ''' the main window's keys as they do there. A code whose form is not part of this program is
+        ''' told to the user.
         ''' </summary>
         Public Sub PerformOption(ByVal optionName As String, ByVal optionCode As String)
-            Throw New NotImplementedException("issue 9: PerformOption(" & optionName & ", " & optionCode & ") del menú de administración de eBOOK")
+            If Not bEnableEvents Then Return
+            bEnableEvents = False
+            Cursor = Cursors.WaitCursor
+            Try
+                Dim Bitacora As New CLS_Bitacora
+                Bitacora.PushBitacora(PROCNASA.GLOBAL.gUsuario.ID, CLS_BitacoraInfo.eType.Opcion, $"Entra a Opcion eBOOK: {optionCode} ({optionName})")
+
+                Select Case optionCode
+                    Case "DC"
+                        ShowOptionForm(New Global.LORVAVEX.eBOOK.frmExcelImportTrad)
+                    Case "ABAB"
+                        ShowOptionForm(New Global.LORVAVEX.eBOOK.frmFileVirtualBook)
+                    Case "DD"
+                        ShowOptionForm(New Global.LORVAVEX.eBOOK.frmUpdateExcel)
+                    Case "DF"
+                        ShowOptionForm(New Global.LORVAVEX.eBOOK.frmUpdateBookFromBook)
+                    Case "DG"
+                        ShowOptionForm(New Global.LORVAVEX.eBOOK.EP150010)
+                    Case "EA"
+                        ShowOptionForm(New Global.LORVAVEX.eBOOK.frmConsolidation)
+                    Case "FC", "FD"
+                        ' Permisos Menú (Grupos) / (Puesto): the F2 menu permissions.
+                        PerformMenuPermitionForm()
+                    Case "ABN"
+                        ' Configuración Menús Visuales: the Ctrl+R ribbon configuration.
+                        PerformRibbonConfigurationForm()
+                    Case "ABI"
+                        ' Configuración de Agendas: the Alt+A schedule.
+                        PerformScheduleForm()
+                    Case "GAL"
+                        ' Actualizar Menús de Proyecto: the F12 menu configuration.
+                        Using MenuConfigForm As New Global.LORVAVEX.ESTUDER.xESC100013
+                            MenuConfigForm.ShowDialog()
+                        End Using
+                    Case Else
+                        ' ABG (Listas de Tareas) joins its configuration form, ESTUDER.xESC270010, here.
+                        MessageBox.Show($"La opción {optionCode} no se encuentra en esta versión del programa.", "Aviso",
+                                        MessageBoxButtons.OK, MessageBoxIcon.Information)
+                End Select
+            Catch ex As Exception
+                MessageBox.Show($"PerformOption {optionCode}: {ex.Message}")
+            Finally
+                bEnableEvents = True
+                Cursor = Cursors.Default
+            End Try
+        End Sub
+
+        ''' <summary>Shows the form as a window of this one.</summary>
+        Private Sub ShowOptionForm(ByVal optionForm As Form)
+            optionForm.MdiParent = Me
+            optionForm.Show()
+            If Not optionForm.IsDisposed Then optionForm.Activate()
         End Sub
     End Class
 End Namespace

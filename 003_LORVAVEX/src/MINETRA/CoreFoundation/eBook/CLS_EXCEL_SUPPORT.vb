@@ -105,8 +105,9 @@ Namespace MINETRA.CoreFoundation.eBook
 
         ''' <summary>
         ''' Reads the DBF table tableAlias.dbf of folder catalogFolder (dBASE III and later, FoxPro):
-        ''' one column per field (C as text, N/F as number, D as date, L as Boolean, others as text),
-        ''' without the records marked deleted.
+        ''' one column per field (C as text, N/F as number, D as the date's text in the user's short date
+        ''' format, as a sheet shows it to the imports; L as Boolean, others as text), without the records
+        ''' marked deleted.
         ''' </summary>
         Public Shared Function QueryDBF(ByVal tableAlias As String, ByVal catalogFolder As String) As DataTable
             Dim fileName As String = FindDbf(tableAlias, catalogFolder)
@@ -127,7 +128,6 @@ Namespace MINETRA.CoreFoundation.eBook
                 Dim columnType As Type
                 Select Case Char.ToUpperInvariant(type)
                     Case "N"c, "F"c, "B"c : columnType = GetType(Double)
-                    Case "D"c : columnType = GetType(Date)
                     Case "L"c : columnType = GetType(Boolean)
                     Case Else : columnType = GetType(String)
                 End Select
@@ -159,7 +159,7 @@ Namespace MINETRA.CoreFoundation.eBook
                             If Double.TryParse(text, NumberStyles.Float, CultureInfo.InvariantCulture, number) Then row(f) = number
                         Case "D"c
                             Dim day As Date
-                            If Date.TryParseExact(text, "yyyyMMdd", CultureInfo.InvariantCulture, DateTimeStyles.None, day) Then row(f) = day
+                            If Date.TryParseExact(text, "yyyyMMdd", CultureInfo.InvariantCulture, DateTimeStyles.None, day) Then row(f) = day.ToString("d", CultureInfo.CurrentCulture)
                         Case "L"c
                             If "TtYy".IndexOf(text(0)) >= 0 Then row(f) = True
                             If "FfNn".IndexOf(text(0)) >= 0 Then row(f) = False
