@@ -76,52 +76,23 @@ Public Class EbookProcessTests
         Return Table(sql, book).Rows.Cast(Of DataRow).Select(Function(r) If(IsDBNull(r(0)), "", Convert.ToString(r(0), Globalization.CultureInfo.InvariantCulture))).ToArray()
     End Function
 
-    ''' <summary>An Excel 97-2003 workbook (BIFF8 in a compound file) with one sheet; Nothing leaves a cell blank.</summary>
+    ''' <summary>An Excel 97-2003 workbook with one sheet; Nothing leaves a cell blank.</summary>
     Private Shared Function WriteXls(ParamArray rows As Object()()) As String
-        Dim cells As New MemoryStream(), w As New BinaryWriter(cells)
-        Dim record = Sub(id As Integer, data As Byte())
-                         w.Write(CUShort(id)) : w.Write(CUShort(data.Length)) : w.Write(data)
-                     End Sub
-        Dim bof = Function(kind As Integer) BitConverter.GetBytes(&H600US).Concat(BitConverter.GetBytes(CUShort(kind))).Concat(New Byte(11) {}).ToArray()
-        Dim name As Byte() = Encoding.Unicode.GetBytes("Hoja1")
-        record(&H809, bof(5))
-        record(&H85, BitConverter.GetBytes(28 + 8 + name.Length).Concat({0, 0, CByte(5), 1}).Concat(name).ToArray())
-        record(&HA, {})
-        record(&H809, bof(&H10))
+        Dim book As New NPOI.HSSF.UserModel.HSSFWorkbook()
+        Dim sheet = book.CreateSheet("Hoja1")
         For r As Integer = 0 To rows.Length - 1
+            Dim row = sheet.CreateRow(r)
             For c As Integer = 0 To rows(r).Length - 1
-                Dim head As Byte() = BitConverter.GetBytes(CUShort(r)).Concat(BitConverter.GetBytes(CUShort(c))).Concat({0, 0}).ToArray()
                 If TypeOf rows(r)(c) Is String Then
-                    record(&H204, head.Concat(BitConverter.GetBytes(CUShort(rows(r)(c).Length))).Concat({1}).Concat(Encoding.Unicode.GetBytes(rows(r)(c))).ToArray())
+                    row.CreateCell(c).SetCellValue(CStr(rows(r)(c)))
                 ElseIf rows(r)(c) IsNot Nothing Then
-                    record(&H203, head.Concat(BitConverter.GetBytes(CDbl(rows(r)(c)))).ToArray())
+                    row.CreateCell(c).SetCellValue(CDbl(rows(r)(c)))
                 End If
             Next
         Next
-        record(&HA, {})
-        Dim stream As Byte() = cells.ToArray()
-        Dim sectors As Integer = Math.Max(8, (stream.Length + 511) \ 512)
-        Array.Resize(stream, sectors * 512)
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "lorvavex-" & Guid.NewGuid().ToString("N") & ".xls")
-        Using f As New BinaryWriter(File.Create(path))
-            f.Write(New Byte() {&HD0, &HCF, &H11, &HE0, &HA1, &HB1, &H1A, &HE1}) : f.Write(New Byte(15) {})
-            f.Write(&H3EUS) : f.Write(3US) : f.Write(&HFFFEUS) : f.Write(9US) : f.Write(6US) : f.Write(New Byte(5) {})
-            For Each value As Integer In {0, 1, 1, 0, 4096, -2, 0, -2, 0, 0} : f.Write(value) : Next
-            For i As Integer = 1 To 108 : f.Write(-1) : Next
-            ' Sector 0 is the allocation table, 1 the directory, 2 on the Workbook stream.
-            f.Write(-3) : f.Write(-2)
-            For i As Integer = 2 To 127 : f.Write(If(i <= sectors, i + 1, If(i = sectors + 1, -2, -1))) : Next
-            Dim entry = Sub(entryName As String, kind As Byte, child As Integer, start As Integer, size As Integer)
-                            Dim bytes As Byte() = Encoding.Unicode.GetBytes(entryName)
-                            f.Write(bytes) : f.Write(New Byte(63 - bytes.Length) {})
-                            f.Write(CUShort(If(bytes.Length = 0, 0, bytes.Length + 2))) : f.Write(kind) : f.Write(CByte(1))
-                            f.Write(-1) : f.Write(-1) : f.Write(child) : f.Write(New Byte(35) {}) : f.Write(start) : f.Write(size) : f.Write(0)
-                        End Sub
-            entry("Root Entry", 5, 1, -2, 0)
-            entry("Workbook", 2, -1, 2, stream.Length)
-            entry("", 0, -1, 0, 0)
-            entry("", 0, -1, 0, 0)
-            f.Write(stream)
+        Using f As FileStream = File.Create(path)
+            book.Write(f)
         End Using
         Return path
     End Function
