@@ -453,6 +453,8 @@ Public Class SqlSession
             Throw New SqlEngineException(CInt(ToStorage(EvalScalar(st.ErrorNumber), TypeInfo.FromName("int"), Nothing, 0, DateFormat)), CStr(ToStorage(EvalScalar(st.Message), TypeInfo.FromName("nvarchar", 2048), Nothing, 0, DateFormat)))
         ElseIf TypeOf s Is PrintStatement Then
             EvalScalar(DirectCast(s, PrintStatement).Expression)
+        ElseIf TypeOf s Is BackupDatabaseStatement Then
+            DoBackup(DirectCast(s, BackupDatabaseStatement))
         ElseIf TypeOf s Is UseStatement Then
             Dim name = DirectCast(s, UseStatement).DatabaseName.Value
             If Not String.Equals(name, _database, StringComparison.OrdinalIgnoreCase) Then

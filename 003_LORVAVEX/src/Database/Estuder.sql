@@ -221,3 +221,12 @@ GO
 
 INSERT INTO dbPRODUCTINFO (ESTUDERVERSION) VALUES ('5.2.7.5')
 GO
+
+-- written and read by the schedule (Alt+A, MINETRA.WinForms.Estuder.Forms.xSchedule): the entries of each user (USUARIO = login)
+CREATE TABLE dbAGENDA (
+    ID int IDENTITY(1,1) PRIMARY KEY,
+    USUARIO varchar(50) NOT NULL,
+    FECHA datetime NOT NULL,
+    ASUNTO varchar(250) NOT NULL
+)
+GO

@@ -27,3 +27,7 @@ GO
 
 INSERT INTO dbUSUARIOS (LOGINPW, NOMBREPW, NIVELPW, INICPW) VALUES ('LORVAVEX', 'LORVAVEX', 1, 'LORVAVEX')
 GO
+
+-- BAJAPW: 1 = user disabled by the users administration (F8, ABCP CLS_User.UpdateUser); CLS_USUARIO.ExistUsuario_ refuses its login
+ALTER TABLE dbUSUARIOS ADD BAJAPW bit NULL
+GO

@@ -138,21 +138,6 @@ Namespace MINETRA.WinForms
             End Try
         End Function
 
-        ''' <summary>F1: the documentation of the program.</summary>
-        Public Sub PerfomEstuderDocumentationForm()
-            Throw New NotImplementedException("issue 7: documentación (F1)")
-        End Sub
-
-        ''' <summary>F11: backup of the project's databases.</summary>
-        Public Sub PerformBackupProject()
-            Throw New NotImplementedException("issue 7: respaldo del proyecto (F11)")
-        End Sub
-
-        ''' <summary>F5: the general (client) configuration.</summary>
-        Public Sub PerfomEstuderGeneralConfiguration()
-            Throw New NotImplementedException("issue 7: configuración general (F5)")
-        End Sub
-
         ''' <summary>F9: project or licence selection.</summary>
         Public Sub PerformProjectOrLicenseSelection()
             Throw New NotImplementedException("issue 5: selección de proyecto o licencia (F9)")
@@ -163,19 +148,9 @@ Namespace MINETRA.WinForms
             Throw New NotImplementedException("issue 6: permisos del menú (F2)")
         End Sub
 
-        ''' <summary>F8: users administration.</summary>
-        Public Sub PerformABCPForm()
-            Throw New NotImplementedException("issue 7: administración de usuarios (F8)")
-        End Sub
-
         ''' <summary>F6: the eBOOK administration menu.</summary>
         Public Sub PerformeBookForm()
             Throw New NotImplementedException("issue 6: administración de eBOOK (F6)")
-        End Sub
-
-        ''' <summary>Alt+A: the schedule.</summary>
-        Public Sub PerformScheduleForm()
-            Throw New NotImplementedException("issue 7: agenda (Alt+A)")
         End Sub
 
         ''' <summary>Ctrl+R: the ribbon configuration.</summary>

@@ -20,6 +20,7 @@ Partial Class XtraMinetraToolBar
     Private Sub InitializeComponent()
         Me.ToolBarToolStrip = New System.Windows.Forms.ToolStrip()
         Me.ProductsToolStripButton = New System.Windows.Forms.ToolStripButton()
+        Me.TrainingToolStripButton = New System.Windows.Forms.ToolStripButton()
         Me.ToolBarToolStrip.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -27,7 +28,7 @@ Partial Class XtraMinetraToolBar
         '
         Me.ToolBarToolStrip.Dock = System.Windows.Forms.DockStyle.Fill
         Me.ToolBarToolStrip.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
-        Me.ToolBarToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ProductsToolStripButton})
+        Me.ToolBarToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ProductsToolStripButton, Me.TrainingToolStripButton})
         Me.ToolBarToolStrip.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.VerticalStackWithOverflow
         Me.ToolBarToolStrip.Location = New System.Drawing.Point(0, 0)
         Me.ToolBarToolStrip.Name = "ToolBarToolStrip"
@@ -41,6 +42,14 @@ Partial Class XtraMinetraToolBar
         Me.ProductsToolStripButton.Text = "Productos"
         Me.ProductsToolStripButton.TextDirection = System.Windows.Forms.ToolStripTextDirection.Vertical270
         Me.ProductsToolStripButton.ToolTipText = "Administración de productos instalados"
+        '
+        'TrainingToolStripButton
+        '
+        Me.TrainingToolStripButton.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text
+        Me.TrainingToolStripButton.Name = "TrainingToolStripButton"
+        Me.TrainingToolStripButton.Text = "Entrenamiento"
+        Me.TrainingToolStripButton.TextDirection = System.Windows.Forms.ToolStripTextDirection.Vertical270
+        Me.TrainingToolStripButton.ToolTipText = "Área de entrenamiento de los productos instalados"
         '
         'XtraMinetraToolBar
         '
@@ -58,5 +67,6 @@ Partial Class XtraMinetraToolBar
 
     Friend WithEvents ToolBarToolStrip As System.Windows.Forms.ToolStrip
     Friend WithEvents ProductsToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TrainingToolStripButton As System.Windows.Forms.ToolStripButton
 End Class
 End Namespace

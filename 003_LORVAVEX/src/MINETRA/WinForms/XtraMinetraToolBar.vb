@@ -2,11 +2,17 @@ Namespace MINETRA.WinForms
     ''' <summary>
     ''' The main window's side toolbar. "Productos" opens the product (satellite) management of
     ''' CHK_NET; ProductsFormClosed is raised when that program ends, so the window can rebuild its
-    ''' menus and check the versions again.
+    ''' menus and check the versions again. "Entrenamiento" raises TrainingAreaClick, for the window
+    ''' to open the training area of the installed products.
     ''' </summary>
     Public Class XtraMinetraToolBar
 
         Public Event ProductsFormClosed(sender As Object, e As EventArgs)
+        Public Event TrainingAreaClick(sender As Object, e As EventArgs)
+
+        Private Sub TrainingToolStripButton_Click(sender As Object, e As EventArgs) Handles TrainingToolStripButton.Click
+            RaiseEvent TrainingAreaClick(Me, EventArgs.Empty)
+        End Sub
 
         Private Sub ProductsToolStripButton_Click(sender As Object, e As EventArgs) Handles ProductsToolStripButton.Click
             Try

@@ -20,9 +20,9 @@ Namespace PROCNASA.Classes
             Return ExistUsuario_(login, password, [GLOBAL].CONFIG.PassConnectionString)
         End Function
 
-        ''' <summary>True when the login exists with that password.</summary>
+        ''' <summary>True when the login exists with that password and is not disabled.</summary>
         Public Shared Function ExistUsuario_(ByVal login As String, ByVal password As String, ByVal passConnectionString As String) As Boolean
-            Return Query("SELECT * FROM dbUSUARIOS WHERE LOGINPW=@Login AND ISNULL(PASSPW,'')=@Password", passConnectionString,
+            Return Query("SELECT * FROM dbUSUARIOS WHERE LOGINPW=@Login AND ISNULL(PASSPW,'')=@Password AND ISNULL(BAJAPW,0)=0", passConnectionString,
                          New SqlParameter("@Login", If(login, "").Trim), New SqlParameter("@Password", If(password, ""))).Rows.Count > 0
         End Function
 

@@ -1,5 +1,4 @@
 Imports System.Collections.Specialized
-Imports System.Configuration
 Imports System.IO
 Imports System.Net
 Imports System.Text
@@ -9,12 +8,10 @@ Namespace MINETRA.CoreFoundation.Chk_Net.BusinessLayer
     ''' <summary>
     ''' Client of the licence service (projects, training projects and licences). Each call posts its
     ''' arguments as a form to &lt;address&gt;/&lt;method&gt; and reads the answer: a number or a DataSet
-    ''' in XML. The address is the application setting "LicenseServerUrl"; a refused call raises an
+    ''' in XML. The address is the licence master server's (LicenseServiceActive); a refused call raises an
     ''' exception with the service's answer.
     ''' </summary>
     Public Class CLS_LicenseServiceProxy
-        Public Const UrlSetting As String = "LicenseServerUrl"
-
         Private m_Url As String
 
         ''' <summary>The service address in use (set by LicenseServiceActive).</summary>
@@ -24,13 +21,12 @@ Namespace MINETRA.CoreFoundation.Chk_Net.BusinessLayer
             End Get
         End Property
 
-        ''' <summary>Takes the service address from the settings; fails when none is configured.</summary>
+        ''' <summary>
+        ''' Takes the service address: the licence master server's, CLS_LIC_LOCAL.LicenseServerUrl (the
+        ''' setting LicenseServerUrl unless another address was set there).
+        ''' </summary>
         Public Sub LicenseServiceActive()
-            Dim url As String = ConfigurationManager.AppSettings(UrlSetting)
-            If String.IsNullOrWhiteSpace(url) Then
-                Throw New InvalidOperationException($"No está configurada la dirección del servicio de licencias ({UrlSetting}).")
-            End If
-            m_Url = url.Trim.TrimEnd("/"c)
+            m_Url = PROCNASA.Classes.CLS_LIC_LOCAL.LicenseServerUrl.Trim.TrimEnd("/"c)
         End Sub
 
         Public Function GetTrainingSatellites() As List(Of CLS_TrainingSatelliteInfo)

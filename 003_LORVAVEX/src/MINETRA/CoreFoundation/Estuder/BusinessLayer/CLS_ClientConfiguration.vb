@@ -30,5 +30,23 @@ Namespace MINETRA.CoreFoundation.Estuder.BusinessLayer
                                    conn, CLS_QUERY.Param_("@Proyecto", productionProjectCode))
             End If
         End Sub
+
+        ''' <summary>
+        ''' Stores the configuration: the general row when UserName is blank, else that user's row
+        ''' (created when missing). The training marks are left as they are.
+        ''' </summary>
+        Public Sub Save(ByVal config As CLS_EstuderConfigurationInfo)
+            Dim conn As String = PROCNASA.GLOBAL.CONFIG.EstuderConnectionString
+            Dim user As String = If(config.UserName, "").Trim
+            Dim values As Func(Of SqlClient.SqlParameter()) = Function() {
+                CLS_QUERY.Param_("@Usuario", If(user = "", Nothing, user)), CLS_QUERY.Param_("@Cultura", config.CultureFormat),
+                CLS_QUERY.Param_("@Tema", config.Theme), CLS_QUERY.Param_("@Cliente", config.ClientName), CLS_QUERY.Param_("@Opcion", config.OptionType)}
+            Dim changed As Integer = CLS_QUERY.Execute_("UPDATE dbCONFIG99 SET CULTUREFORMAT=@Cultura, THEME=@Tema, CLIENTNAME=@Cliente, OPTIONTYPE=@Opcion WHERE " &
+                                                        If(user = "", "USERNAME IS NULL OR LTRIM(RTRIM(USERNAME)) = ''", "USERNAME=@Usuario"), conn, values())
+            If changed = 0 Then
+                CLS_QUERY.Execute_("INSERT INTO dbCONFIG99 (USERNAME, CULTUREFORMAT, THEME, CLIENTNAME, ISTRAINING, LASTPRODUCTIONPROJECTID, OPTIONTYPE) " &
+                                   "VALUES (@Usuario, @Cultura, @Tema, @Cliente, 0, 0, @Opcion)", conn, values())
+            End If
+        End Sub
     End Class
 End Namespace
