@@ -233,3 +233,12 @@ GO
 -- issue 8: the step a task list stops at when this step fails (ITEM_ORDER; NULL = this step), read by CLS_TASK_LIST
 ALTER TABLE dbTASKLIST_DET ADD NEXT_ITEM_FAIL int NULL
 GO
+
+-- written and read by the schedule (Alt+A, MINETRA.WinForms.Estuder.Forms.xSchedule): the entries of each user (USUARIO = login)
+CREATE TABLE dbAGENDA (
+    ID int IDENTITY(1,1) PRIMARY KEY,
+    USUARIO varchar(50) NOT NULL,
+    FECHA datetime NOT NULL,
+    ASUNTO varchar(250) NOT NULL
+)
+GO
