@@ -135,6 +135,8 @@ Public Class xESM100010
                         ' The True argument locks outdated products directly instead of showing
                         ' the products dialog.
                         PerformMenuPermitionForm()
+                        SetMenuConfiguration()
+                        LoadRibbonConfiguration()
                         CheckSatelliteMenus()
                         VerifyProductsVersion(True)
                     ElseIf e.KeyCode = Keys.F8 And (gUsuario.Nivel = 1) Then

@@ -158,29 +158,14 @@ Namespace MINETRA.WinForms
             Throw New NotImplementedException("issue 5: selección de proyecto o licencia (F9)")
         End Sub
 
-        ''' <summary>F2: menu permissions.</summary>
-        Public Sub PerformMenuPermitionForm()
-            Throw New NotImplementedException("issue 6: permisos del menú (F2)")
-        End Sub
-
         ''' <summary>F8: users administration.</summary>
         Public Sub PerformABCPForm()
             Throw New NotImplementedException("issue 7: administración de usuarios (F8)")
         End Sub
 
-        ''' <summary>F6: the eBOOK administration menu.</summary>
-        Public Sub PerformeBookForm()
-            Throw New NotImplementedException("issue 6: administración de eBOOK (F6)")
-        End Sub
-
         ''' <summary>Alt+A: the schedule.</summary>
         Public Sub PerformScheduleForm()
             Throw New NotImplementedException("issue 7: agenda (Alt+A)")
-        End Sub
-
-        ''' <summary>Ctrl+R: the ribbon configuration.</summary>
-        Public Sub PerformRibbonConfigurationForm()
-            Throw New NotImplementedException("issue 6: configuración del ribbon (Ctrl+R)")
         End Sub
 
         ''' <summary>About: program, version, user and project.</summary>
