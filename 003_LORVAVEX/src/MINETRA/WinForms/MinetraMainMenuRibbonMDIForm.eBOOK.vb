@@ -32,9 +32,12 @@ Namespace MINETRA.WinForms
                         ShowOptionForm(New Global.LORVAVEX.eBOOK.EP150010)
                     Case "EA"
                         ShowOptionForm(New Global.LORVAVEX.eBOOK.frmConsolidation)
-                    Case "FC", "FD"
-                        ' Permisos Menú (Grupos) / (Puesto): the F2 menu permissions.
-                        PerformMenuPermitionForm()
+                    Case "FC"
+                        ' Permisos Menú (Grupos): the F2 menu permissions of a group.
+                        PerformMenuPermitionForm(Global.LORVAVEX.ESTUDER.xESC100015.PermitionMode.Grupo)
+                    Case "FD"
+                        ' Permisos Menú (Puesto): the F2 menu permissions of a position.
+                        PerformMenuPermitionForm(Global.LORVAVEX.ESTUDER.xESC100015.PermitionMode.Puesto)
                     Case "ABN"
                         ' Configuración Menús Visuales: the Ctrl+R ribbon configuration.
                         PerformRibbonConfigurationForm()

@@ -143,21 +143,6 @@ Namespace MINETRA.WinForms
             Throw New NotImplementedException("issue 5: selección de proyecto o licencia (F9)")
         End Sub
 
-        ''' <summary>F2: menu permissions.</summary>
-        Public Sub PerformMenuPermitionForm()
-            Throw New NotImplementedException("issue 6: permisos del menú (F2)")
-        End Sub
-
-        ''' <summary>F6: the eBOOK administration menu.</summary>
-        Public Sub PerformeBookForm()
-            Throw New NotImplementedException("issue 6: administración de eBOOK (F6)")
-        End Sub
-
-        ''' <summary>Ctrl+R: the ribbon configuration.</summary>
-        Public Sub PerformRibbonConfigurationForm()
-            Throw New NotImplementedException("issue 6: configuración del ribbon (Ctrl+R)")
-        End Sub
-
         ''' <summary>About: program, version, user and project.</summary>
         Public Sub PerformAboutUs()
             Throw New NotImplementedException("issue 5: acerca de este programa")
