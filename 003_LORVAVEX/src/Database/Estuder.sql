@@ -72,6 +72,7 @@ CREATE TABLE dbTASKLIST_DET (
     PRE_PROC varchar(8000) NOT NULL,
     POST_PROC varchar(8000) NULL,
     NEXT_ITEM_SUCC int NULL,
+    NEXT_ITEM_FAIL int NULL,
     RUN_STATUS int NULL,
     LAST_RUN datetime NULL
 )
@@ -222,16 +223,12 @@ GO
 INSERT INTO dbPRODUCTINFO (ESTUDERVERSION) VALUES ('5.2.7.5')
 GO
 
--- issue 8: one row per session of variables written by CLS_SESS_VARS.newSession (its id is dbSESS_VARS.SESSION_ID)
+-- one row per session of variables written by CLS_SESS_VARS.newSession (its id is dbSESS_VARS.SESSION_ID)
 CREATE TABLE dbSESSIONS (
     SESSION_ID int IDENTITY(1,1) PRIMARY KEY,
     CREATE_USER varchar(20) NULL,
     CREATE_DATE datetime NULL DEFAULT getdate()
 )
-GO
-
--- issue 8: the step a task list stops at when this step fails (ITEM_ORDER; NULL = this step), read by CLS_TASK_LIST
-ALTER TABLE dbTASKLIST_DET ADD NEXT_ITEM_FAIL int NULL
 GO
 
 -- written and read by the schedule (Alt+A, MINETRA.WinForms.Estuder.Forms.xSchedule): the entries of each user (USUARIO = login)

@@ -1,7 +1,7 @@
 -- Pass database: users and their sessions, project permissions.
 -- Reached through CONFIG.PassConnectionString (CONN_STRING_PASS).
 
--- read by CLS_USUARIO (ExistUsuario_, GetUsuaurioByLogin_, GetUsuarioByActiveDirectoryGUID_, GetAllUsuario_), UserEnters/UserExits (SESIONESPW, INISESPW) and ABCP CLS_User.CreateAdminUser
+-- read by CLS_USUARIO (ExistUsuario_, GetUsuaurioByLogin_, GetUsuarioByActiveDirectoryGUID_, GetAllUsuario_), UserEnters/UserExits (SESIONESPW, INISESPW) and ABCP CLS_User.CreateAdminUser; BAJAPW = 1: disabled by the users administration (F8), ExistUsuario_ refuses its login
 CREATE TABLE dbUSUARIOS (
     ID int IDENTITY(1,1) PRIMARY KEY,
     LOGINPW varchar(50) NOT NULL,
@@ -14,7 +14,8 @@ CREATE TABLE dbUSUARIOS (
     GRUPOPW int NULL,
     GUIDPW varchar(50) NULL,
     SESIONESPW int NULL DEFAULT 0,
-    INISESPW datetime NULL
+    INISESPW datetime NULL,
+    BAJAPW bit NULL
 )
 GO
 
@@ -26,8 +27,4 @@ CREATE TABLE dbPERMITPROY (
 GO
 
 INSERT INTO dbUSUARIOS (LOGINPW, NOMBREPW, NIVELPW, INICPW) VALUES ('LORVAVEX', 'LORVAVEX', 1, 'LORVAVEX')
-GO
-
--- BAJAPW: 1 = user disabled by the users administration (F8, ABCP CLS_User.UpdateUser); CLS_USUARIO.ExistUsuario_ refuses its login
-ALTER TABLE dbUSUARIOS ADD BAJAPW bit NULL
 GO
