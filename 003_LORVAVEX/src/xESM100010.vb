@@ -1288,14 +1288,14 @@ Public Class xESM100010
                 Else
                     ' Trial warning window, from 10 days before expiry up to the day before it.
                     If DaysDiff >= -10 AndAlso DaysDiff < 0 Then
-                        Dim alert As New DevExpress.XtraBars.Alerter.AlertInfo("Información de Licenciamiento!!", $"A {Satellite.ProgramCode.ToUpper} le quedan {DaysDiff} días para que la versión de prueba expire, Para mas información haga click aqui.")
+                        Dim alert As New DevExpress.XtraBars.Alerter.AlertInfo("Información de Licenciamiento!!", $"A {Satellite.ProgramCode.ToUpper} le quedan {-DaysDiff} {IIf(DaysDiff = -1, "día", "días")} para que la versión de prueba expire, Para mas información haga click aqui.")
                         alert.Tag = CoreFoundation.Estuder.EntityObjects.CLS_BitacoraInfo.eType.Licencia
                         MainAlertControl.Show(Me, alert)
                     End If
                     ' Grace window, from the expiry day through 10 days after it. The product
                     ' still works, but an alert announces that it will be disabled.
                     If DaysDiff >= 0 AndAlso DaysDiff <= 10 Then
-                        Dim alert As New DevExpress.XtraBars.Alerter.AlertInfo("Información de Licenciamiento!!", $"{Satellite.ProgramCode.ToUpper} ha terminado su versión de evaluación, en {Math.Abs(DaysDiff)} {IIf(DaysDiff > -10, "día", "días")} se desactivará el sistema, favor de obtener una licencia valida.")
+                        Dim alert As New DevExpress.XtraBars.Alerter.AlertInfo("Información de Licenciamiento!!", $"{Satellite.ProgramCode.ToUpper} ha terminado su versión de evaluación, en {11 - DaysDiff} {IIf(DaysDiff = 10, "día", "días")} se desactivará el sistema, favor de obtener una licencia valida.")
                         alert.Tag = CoreFoundation.Estuder.EntityObjects.CLS_BitacoraInfo.eType.Licencia
                         MainAlertControl.Show(Me, alert)
                     End If

@@ -4,9 +4,13 @@ Namespace MINETRA.CoreFoundation.Chk_Net.BusinessLayer
     ''' <summary>The projects known on this machine and the configuration of each.</summary>
     Public Class CLS_Project
 
-        ''' <summary>The list of known projects, read from where the project selection stores it.</summary>
+        ''' <summary>The list of known projects (the projects file), in its order; empty when there is no file.</summary>
         Public Function DeserializeProjects() As List(Of CLS_ProjectInfo)
-            Throw New NotImplementedException("issue 5: lista de proyectos conocidos (DeserializeProjects)")
+            Dim list As New List(Of CLS_ProjectInfo)
+            For Each row As DataRow In ProjectsTable().Rows
+                list.Add(New CLS_ProjectInfo With {.Id = CInt(Val(Field(row, "Id"))), .Name = Field(row, "Name")})
+            Next
+            Return list
         End Function
 
         ''' <summary>A configuration (server, databases, project) for the project.</summary>
