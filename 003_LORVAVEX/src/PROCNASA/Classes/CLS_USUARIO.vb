@@ -22,33 +22,24 @@ Namespace PROCNASA.Classes
 
         ''' <summary>True when the login exists with that password and is not disabled.</summary>
         Public Shared Function ExistUsuario_(ByVal login As String, ByVal password As String, ByVal passConnectionString As String) As Boolean
-            Return Query("SELECT * FROM dbUSUARIOS WHERE LOGINPW=@Login AND ISNULL(PASSPW,'')=@Password AND ISNULL(BAJAPW,0)=0", passConnectionString,
+            Return DataAccess.CLS_QUERY.Table_("SELECT * FROM dbUSUARIOS WHERE LOGINPW=@Login AND ISNULL(PASSPW,'')=@Password AND ISNULL(BAJAPW,0)=0", passConnectionString,
                          New SqlParameter("@Login", If(login, "").Trim), New SqlParameter("@Password", If(password, ""))).Rows.Count > 0
         End Function
 
         ''' <summary>The user of that login, or Nothing.</summary>
         Public Shared Function GetUsuaurioByLogin_(ByVal login As String) As CLS_USUARIO
-            Return FirstUser(Query("SELECT * FROM dbUSUARIOS WHERE LOGINPW=@Login", [GLOBAL].CONFIG.PassConnectionString,
+            Return FirstUser(DataAccess.CLS_QUERY.Table_("SELECT * FROM dbUSUARIOS WHERE LOGINPW=@Login", [GLOBAL].CONFIG.PassConnectionString,
                                    New SqlParameter("@Login", If(login, "").Trim)))
         End Function
 
         ''' <summary>The user linked to that directory account, or Nothing.</summary>
         Public Shared Function GetUsuarioByActiveDirectoryGUID_(ByVal guid As Object) As CLS_USUARIO
-            Return FirstUser(Query("SELECT * FROM dbUSUARIOS WHERE GUIDPW=@Guid", [GLOBAL].CONFIG.PassConnectionString,
+            Return FirstUser(DataAccess.CLS_QUERY.Table_("SELECT * FROM dbUSUARIOS WHERE GUIDPW=@Guid", [GLOBAL].CONFIG.PassConnectionString,
                                    New SqlParameter("@Guid", guid.ToString)))
         End Function
 
         Public Shared Function GetAllUsuario_() As DataTable
-            Return Query("SELECT * FROM dbUSUARIOS ORDER BY LOGINPW", [GLOBAL].CONFIG.PassConnectionString)
-        End Function
-
-        Private Shared Function Query(ByVal sql As String, ByVal connectionString As String, ParamArray parameters As SqlParameter()) As DataTable
-            Dim dt As New DataTable()
-            Using adapter As New SqlDataAdapter(sql, connectionString)
-                adapter.SelectCommand.Parameters.AddRange(parameters)
-                adapter.Fill(dt)
-            End Using
-            Return dt
+            Return DataAccess.CLS_QUERY.Table_("SELECT * FROM dbUSUARIOS ORDER BY LOGINPW", [GLOBAL].CONFIG.PassConnectionString)
         End Function
 
         Private Shared Function FirstUser(ByVal dt As DataTable) As CLS_USUARIO
