@@ -158,7 +158,7 @@ Public Class xESM100010
                         PerformRibbonConfigurationForm()
                         LoadRibbonConfiguration()
                     ElseIf e.Alt And e.KeyCode = Keys.Z Then
-                        Close()
+                        BeginInvoke(New MethodInvoker(AddressOf Close))
                     ElseIf e.KeyCode = Keys.Space Then
                         Dim Data As String = "%{I}"
                         Dim lParam As Short = 0

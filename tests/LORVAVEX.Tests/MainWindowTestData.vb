@@ -33,11 +33,16 @@ Public NotInheritable Class ModalAnswerer
             If f.IsDisposed OrElse Not f.Modal OrElse Not f.Visible OrElse m_Busy.Contains(f) Then Continue For
             If m_Known.Add(f) Then Seen.Add(f.Text & ": " & Message(f))
             m_Busy.Add(f)
-            Try
-                If m_Answer Is Nothing OrElse Not m_Answer(f) Then f.Close()
-            Finally
-                m_Busy.Remove(f)
-            End Try
+            ' Answered from the dialog's own message loop, not inside this tick: an answer may open
+            ' another modal window (a message after Aceptar), which the next ticks answer in turn.
+            Dim dialog As Form = f
+            f.BeginInvoke(New MethodInvoker(Sub()
+                                                Try
+                                                    If Not dialog.IsDisposed AndAlso (m_Answer Is Nothing OrElse Not m_Answer(dialog)) Then dialog.Close()
+                                                Finally
+                                                    m_Busy.Remove(dialog)
+                                                End Try
+                                            End Sub))
         Next
     End Sub
 

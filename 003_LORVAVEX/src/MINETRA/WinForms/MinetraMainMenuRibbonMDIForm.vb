@@ -153,11 +153,6 @@ Namespace MINETRA.WinForms
             Throw New NotImplementedException("issue 7: configuración general (F5)")
         End Sub
 
-        ''' <summary>F9: project or licence selection.</summary>
-        Public Sub PerformProjectOrLicenseSelection()
-            Throw New NotImplementedException("issue 5: selección de proyecto o licencia (F9)")
-        End Sub
-
         ''' <summary>F2: menu permissions.</summary>
         Public Sub PerformMenuPermitionForm()
             Throw New NotImplementedException("issue 6: permisos del menú (F2)")
@@ -181,11 +176,6 @@ Namespace MINETRA.WinForms
         ''' <summary>Ctrl+R: the ribbon configuration.</summary>
         Public Sub PerformRibbonConfigurationForm()
             Throw New NotImplementedException("issue 6: configuración del ribbon (Ctrl+R)")
-        End Sub
-
-        ''' <summary>About: program, version, user and project.</summary>
-        Public Sub PerformAboutUs()
-            Throw New NotImplementedException("issue 5: acerca de este programa")
         End Sub
     End Class
 End Namespace

@@ -1,3 +1,4 @@
+Imports System.Data.SqlClient
 Imports LORVAVEX.PROCNASA.DataAccess
 
 Namespace PROCNASA.Classes
@@ -47,6 +48,32 @@ Namespace PROCNASA.Classes
                 End Using
             End Get
         End Property
+
+        ''' <summary>The image to store with the shortcut (a file's icon) by save_; Nothing for none.</summary>
+        Public Property Imagen As Image
+
+        ''' <summary>Stores the shortcut with Imagen as its icon: a new one (ID 0) is added and gets its ID.</summary>
+        Public Sub save_()
+            Dim icon As Object = DBNull.Value
+            If Imagen IsNot Nothing Then
+                Using ms As New IO.MemoryStream
+                    Imagen.Save(ms, Imaging.ImageFormat.Png)
+                    icon = ms.ToArray
+                End Using
+            End If
+            Dim values As SqlParameter() = {CLS_QUERY.Param_("@Nombre", NOMBRE), CLS_QUERY.Param_("@Descripcion", DESCRIPCION),
+                CLS_QUERY.Param_("@Archivo", ARCHIVO), CLS_QUERY.Param_("@FileName", FILENAME), CLS_QUERY.Param_("@Parametros", PARAMETROS),
+                CLS_QUERY.Param_("@IdFile", IDFILE), CLS_QUERY.Param_("@CoordX", COORDX), CLS_QUERY.Param_("@CoordY", COORDY),
+                CLS_QUERY.Param_("@Usuario", USUARIO), New SqlParameter("@Icono", SqlDbType.VarBinary) With {.Value = icon}, CLS_QUERY.Param_("@Id", ID)}
+            If ID = 0 Then
+                ID = CInt(CLS_QUERY.Scalar_("INSERT INTO dbACCESODIRECTO (NOMBRE, DESCRIPCION, ARCHIVO, FILENAME, PARAMETROS, IDFILE, COORDX, COORDY, USUARIO, ICONO) " &
+                                            "VALUES (@Nombre, @Descripcion, @Archivo, @FileName, @Parametros, @IdFile, @CoordX, @CoordY, @Usuario, @Icono); SELECT @@IDENTITY",
+                                            [GLOBAL].CONFIG.EstuderConnectionString, values))
+            Else
+                CLS_QUERY.Execute_("UPDATE dbACCESODIRECTO SET NOMBRE=@Nombre, DESCRIPCION=@Descripcion, ARCHIVO=@Archivo, FILENAME=@FileName, PARAMETROS=@Parametros, " &
+                                   "IDFILE=@IdFile, COORDX=@CoordX, COORDY=@CoordY, USUARIO=@Usuario, ICONO=@Icono WHERE ID=@Id", [GLOBAL].CONFIG.EstuderConnectionString, values)
+            End If
+        End Sub
 
         ''' <summary>Deletes the shortcut.</summary>
         Public Sub delete_()

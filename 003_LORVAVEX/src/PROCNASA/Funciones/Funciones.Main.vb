@@ -3,9 +3,15 @@ Imports System.Text.RegularExpressions
 Namespace PROCNASA
     Partial Public Module Funciones
 
-        ''' <summary>The legacy password-change dialog for the user (used when ForceUseOldEncrypt is set).</summary>
+        ''' <summary>
+        ''' The legacy password change for the user (used when ForceUseOldEncrypt is set). There is no
+        ''' separate old cipher here: the password is kept as CLS_USUARIO.ExistUsuario_ compares it, so
+        ''' this asks through the same dialog and leaves the user's Password up to date.
+        ''' </summary>
         Public Sub ChPass_(ByVal user As Classes.CLS_USUARIO)
-            Throw New NotImplementedException("issue 5: cambio de contraseña con el cifrado anterior (ChPass_)")
+            Using dialog As New MINETRA.WinForms.ABCP.Forms.xChangePassword With {.UserLogin = user.Login}
+                If dialog.ShowDialog() = DialogResult.OK Then user.Password = dialog.NuevaTextBox.Text
+            End Using
         End Sub
 
         ''' <summary>Writes the error with the user's login to the trace log.</summary>

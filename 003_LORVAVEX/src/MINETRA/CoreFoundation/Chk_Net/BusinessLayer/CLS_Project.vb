@@ -13,14 +13,37 @@ Namespace MINETRA.CoreFoundation.Chk_Net.BusinessLayer
             Return list
         End Function
 
-        ''' <summary>A configuration (server, databases, project) for the project.</summary>
+        ''' <summary>
+        ''' A configuration (server, databases, project) for the project, found by its Id in the
+        ''' projects file. It is written to the same file as the current one; the licence identifiers
+        ''' and the system key stay those in use.
+        ''' </summary>
         Public Function GetConnectionStringsObject(ByVal project As CLS_ProjectInfo) As PROCNASA.BusinessLayer.CLS_Config99
-            Throw New NotImplementedException("issue 5: configuración de un proyecto (GetConnectionStringsObject)")
+            Dim row As DataRow = ProjectsTable().Rows.Cast(Of DataRow).FirstOrDefault(Function(r) CInt(Val(Field(r, "Id"))) = project.Id)
+            If row Is Nothing Then Throw New Exception($"El proyecto {project.Id} no está registrado en {ProjectsFile}.")
+            Dim current As PROCNASA.BusinessLayer.CLS_Config99 = PROCNASA.GLOBAL.CONFIG
+            Dim config As New PROCNASA.BusinessLayer.CLS_Config99(IO.Path.GetFileNameWithoutExtension(current.FileName), IO.Path.GetDirectoryName(current.FileName)) With {
+                .Server = Field(row, "Server"), .DbEstuder = Field(row, "DbEstuder"), .DbPass = Field(row, "DbPass"), .DbSystem = Field(row, "DbSystem"),
+                .UserId = Field(row, "UserId"), .Password = Field(row, "Password"), .ProjectName = Field(row, "Name"), .ProjectCode = project.Id,
+                .ProjectStatus = current.ProjectStatus, .LicenseSerial = current.LicenseSerial, .LicenseCode = current.LicenseCode,
+                .LicenseObjectId = current.LicenseObjectId, .CLAVE_SISTEMA = current.CLAVE_SISTEMA}
+            config.CONN_STRING_SIST = config.EstuderConnectionString
+            config.CONN_STRING_PASS = config.PassConnectionString
+            config.CONN_STRING_BOOK = config.SystemConnectionString
+            Return config
         End Function
 
         ''' <summary>True when the Estuder, Pass and System databases of the project can be reached.</summary>
         Public Function VerifyConnectionToProjectDatabases(ByVal project As CLS_ProjectInfo) As Boolean
-            Throw New NotImplementedException("issue 5: conexión a las bases de datos de un proyecto (VerifyConnectionToProjectDatabases)")
+            Try
+                Dim config As PROCNASA.BusinessLayer.CLS_Config99 = GetConnectionStringsObject(project)
+                Return PROCNASA.DataAccess.SqlHelper.VerifyDatabaseConnection(config.EstuderConnectionString) AndAlso
+                       PROCNASA.DataAccess.SqlHelper.VerifyDatabaseConnection(config.PassConnectionString) AndAlso
+                       PROCNASA.DataAccess.SqlHelper.VerifyDatabaseConnection(config.SystemConnectionString)
+            Catch ex As Exception
+                Trace.WriteLine("VerifyConnectionToProjectDatabases: " & ex.Message)
+                Return False
+            End Try
         End Function
 
         ''' <summary>Stores the licence in the project's System database.</summary>
