@@ -137,15 +137,5 @@ Namespace MINETRA.WinForms
                 Return If(FileVersionInfo.GetVersionInfo(found).FileVersion, "")
             End Try
         End Function
-
-        ''' <summary>F9: project or licence selection.</summary>
-        Public Sub PerformProjectOrLicenseSelection()
-            Throw New NotImplementedException("issue 5: selección de proyecto o licencia (F9)")
-        End Sub
-
-        ''' <summary>About: program, version, user and project.</summary>
-        Public Sub PerformAboutUs()
-            Throw New NotImplementedException("issue 5: acerca de este programa")
-        End Sub
     End Class
 End Namespace
