@@ -43,7 +43,7 @@ Namespace DevExpress.XtraBars.Alerter
 
     ''' <summary>Custom buttons plus the predefined pin button.</summary>
     Public Class AlertButtonCollection
-        Inherits Collection(Of AlertButton)
+        Inherits DevExpress.Utils.RangeCollection(Of AlertButton)
 
         Private ReadOnly _pin As New AlertButton With {.Name = "Pin", .Hint = "Pin"}
 
@@ -52,12 +52,6 @@ Namespace DevExpress.XtraBars.Alerter
                 Return _pin
             End Get
         End Property
-
-        Public Sub AddRange(buttons As AlertButton())
-            For Each b As AlertButton In buttons
-                Add(b)
-            Next
-        End Sub
     End Class
 
     Public Class AlertClickEventArgs

@@ -437,9 +437,7 @@ Namespace DevExpress.XtraBars
         End Function
 
         Public Sub AddItems(items As BarItem())
-            For Each it As BarItem In items
-                _itemLinks.Add(it)
-            Next
+            _itemLinks.AddRange(items)
         End Sub
 
         Public Sub ClearLinks()
@@ -550,19 +548,17 @@ Namespace DevExpress.XtraBars
     End Class
 
     Public Class BarItemLinkCollection
-        Inherits Collection(Of BarItemLink)
-
-        Private ReadOnly _owner As Object
+        Inherits OwnedCollection(Of BarItemLink, Object)
 
         Friend Event CollectionChanged As EventHandler
 
         Friend Sub New(owner As Object)
-            _owner = owner
+            MyBase.New(owner)
         End Sub
 
         Public ReadOnly Property Owner As Object
             Get
-                Return _owner
+                Return Parent
             End Get
         End Property
 
@@ -578,66 +574,46 @@ Namespace DevExpress.XtraBars
             Return link
         End Function
 
-        Public Sub AddRange(items As BarItem())
+        Public Shadows Sub AddRange(items As BarItem())
             For Each it As BarItem In items
                 Add(it)
             Next
         End Sub
 
-        Protected Overrides Sub InsertItem(index As Integer, link As BarItemLink)
+        Protected Overrides Sub Attach(link As BarItemLink)
             If link Is Nothing Then Throw New ArgumentNullException(NameOf(link))
             link.Collection = Me
             link.Item.AttachLink(link)
-            MyBase.InsertItem(index, link)
-            RaiseEvent CollectionChanged(Me, EventArgs.Empty)
         End Sub
 
-        Protected Overrides Sub SetItem(index As Integer, link As BarItemLink)
-            Dim old As BarItemLink = Me(index)
-            old.Item.DetachLink(old)
-            old.Collection = Nothing
-            link.Collection = Me
-            link.Item.AttachLink(link)
-            MyBase.SetItem(index, link)
-            RaiseEvent CollectionChanged(Me, EventArgs.Empty)
+        Protected Overrides Sub Detach(link As BarItemLink)
+            link.Item.DetachLink(link)
+            link.Collection = Nothing
         End Sub
 
-        Protected Overrides Sub RemoveItem(index As Integer)
-            Dim old As BarItemLink = Me(index)
-            old.Item.DetachLink(old)
-            old.Collection = Nothing
-            MyBase.RemoveItem(index)
-            RaiseEvent CollectionChanged(Me, EventArgs.Empty)
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each old As BarItemLink In Me
-                old.Item.DetachLink(old)
-                old.Collection = Nothing
-            Next
-            MyBase.ClearItems()
+        Protected Overrides Sub OnChanged()
             RaiseEvent CollectionChanged(Me, EventArgs.Empty)
         End Sub
 
         ''' <summary>The manager of whatever shows these links (ribbon, popup menu, status bar, submenu).</summary>
         Friend Function FindManager(depth As Integer) As BarManager
             If depth > 20 Then Return Nothing
-            Dim grp As RibbonPageGroup = TryCast(_owner, RibbonPageGroup)
+            Dim grp As RibbonPageGroup = TryCast(Parent, RibbonPageGroup)
             If grp IsNot Nothing Then
                 If grp.Page IsNot Nothing AndAlso grp.Page.Ribbon IsNot Nothing Then Return grp.Page.Ribbon.Manager
                 Return Nothing
             End If
-            Dim pm As PopupMenu = TryCast(_owner, PopupMenu)
+            Dim pm As PopupMenu = TryCast(Parent, PopupMenu)
             If pm IsNot Nothing Then
                 If pm.Manager IsNot Nothing Then Return pm.Manager
                 If pm.Ribbon IsNot Nothing Then Return pm.Ribbon.Manager
                 Return Nothing
             End If
-            Dim sb As RibbonStatusBar = TryCast(_owner, RibbonStatusBar)
+            Dim sb As RibbonStatusBar = TryCast(Parent, RibbonStatusBar)
             If sb IsNot Nothing Then Return If(sb.Ribbon IsNot Nothing, sb.Ribbon.Manager, Nothing)
-            Dim tb As RibbonQuickAccessToolbar = TryCast(_owner, RibbonQuickAccessToolbar)
+            Dim tb As RibbonQuickAccessToolbar = TryCast(Parent, RibbonQuickAccessToolbar)
             If tb IsNot Nothing Then Return tb.Ribbon.Manager
-            Dim container As BarLinkContainerItem = TryCast(_owner, BarLinkContainerItem)
+            Dim container As BarLinkContainerItem = TryCast(Parent, BarLinkContainerItem)
             If container IsNot Nothing Then
                 If container.Manager IsNot Nothing Then Return container.Manager
                 For Each parentLink As BarItemLink In container.Links
@@ -692,18 +668,12 @@ Namespace DevExpress.XtraBars
     End Class
 
     Public Class LinksInfo
-        Inherits Collection(Of LinkPersistInfo)
+        Inherits RangeCollection(Of LinkPersistInfo)
 
         Private ReadOnly _owner As BarLinkContainerItem
 
         Friend Sub New(owner As BarLinkContainerItem)
             _owner = owner
-        End Sub
-
-        Public Sub AddRange(infos As LinkPersistInfo())
-            For Each info As LinkPersistInfo In infos
-                Add(info)
-            Next
         End Sub
 
         Protected Overrides Sub InsertItem(index As Integer, info As LinkPersistInfo)
@@ -751,9 +721,7 @@ Namespace DevExpress.XtraBars
         End Function
 
         Public Sub AddItems(items As BarItem())
-            For Each it As BarItem In items
-                _itemLinks.Add(it)
-            Next
+            _itemLinks.AddRange(items)
         End Sub
 
         Public Sub ClearLinks()

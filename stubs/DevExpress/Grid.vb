@@ -13,13 +13,7 @@ Imports DevExpress.XtraGrid.Views.Grid
 Namespace DevExpress.XtraGrid
 
     Public Class ViewRepositoryCollection
-        Inherits Collection(Of BaseView)
-
-        Public Sub AddRange(views As BaseView())
-            For Each v As BaseView In views
-                Add(v)
-            Next
-        End Sub
+        Inherits DevExpress.Utils.RangeCollection(Of BaseView)
     End Class
 
     Public Class GridControl
@@ -361,12 +355,10 @@ Namespace DevExpress.XtraGrid.Columns
     End Class
 
     Public Class GridColumnCollection
-        Inherits Collection(Of GridColumn)
-
-        Private ReadOnly _view As ColumnView
+        Inherits DevExpress.Utils.OwnedCollection(Of GridColumn, ColumnView)
 
         Friend Sub New(view As ColumnView)
-            _view = view
+            MyBase.New(view, Sub(c, v) c.OwnerView = v, Sub(v) v.OnColumnsChanged())
         End Sub
 
         Default Public Overloads ReadOnly Property Item(fieldName As String) As GridColumn
@@ -375,35 +367,9 @@ Namespace DevExpress.XtraGrid.Columns
             End Get
         End Property
 
-        Public Sub AddRange(columns As GridColumn())
-            For Each c As GridColumn In columns
-                Add(c)
-            Next
-        End Sub
-
         Public Function ColumnByFieldName(fieldName As String) As GridColumn
             Return Item(fieldName)
         End Function
-
-        Protected Overrides Sub InsertItem(index As Integer, column As GridColumn)
-            column.OwnerView = _view
-            MyBase.InsertItem(index, column)
-            _view.OnColumnsChanged()
-        End Sub
-
-        Protected Overrides Sub RemoveItem(index As Integer)
-            Me(index).OwnerView = Nothing
-            MyBase.RemoveItem(index)
-            _view.OnColumnsChanged()
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each c As GridColumn In Me
-                c.OwnerView = Nothing
-            Next
-            MyBase.ClearItems()
-            _view.OnColumnsChanged()
-        End Sub
     End Class
 
 End Namespace

@@ -33,13 +33,7 @@ Namespace DevExpress.XtraLayout
     End Class
 
     Public Class LayoutGroupItemCollection
-        Inherits Collection(Of BaseLayoutItem)
-
-        Public Sub AddRange(items As BaseLayoutItem())
-            For Each it As BaseLayoutItem In items
-                Add(it)
-            Next
-        End Sub
+        Inherits RangeCollection(Of BaseLayoutItem)
     End Class
 
     Public Class LayoutControlGroup

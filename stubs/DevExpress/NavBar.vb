@@ -273,18 +273,10 @@ Namespace DevExpress.XtraNavBar
     End Class
 
     Public Class NavBarItemLinkCollection
-        Inherits Collection(Of NavBarItemLink)
-
-        Private ReadOnly _group As NavBarGroup
+        Inherits OwnedCollection(Of NavBarItemLink, NavBarGroup)
 
         Friend Sub New(group As NavBarGroup)
-            _group = group
-        End Sub
-
-        Public Sub AddRange(links As NavBarItemLink())
-            For Each l As NavBarItemLink In links
-                Add(l)
-            Next
+            MyBase.New(group)
         End Sub
 
         Public Overloads Function Add(item As NavBarItem) As NavBarItemLink
@@ -293,38 +285,18 @@ Namespace DevExpress.XtraNavBar
             Return link
         End Function
 
-        Protected Overrides Sub InsertItem(index As Integer, link As NavBarItemLink)
-            link.OwnerGroup = _group
+        Protected Overrides Sub Attach(link As NavBarItemLink)
+            link.OwnerGroup = Parent
             link.Item.AttachLink(link)
-            MyBase.InsertItem(index, link)
-            _group.NotifyChanged()
         End Sub
 
-        Protected Overrides Sub SetItem(index As Integer, link As NavBarItemLink)
-            Detach(Me(index))
-            link.OwnerGroup = _group
-            link.Item.AttachLink(link)
-            MyBase.SetItem(index, link)
-            _group.NotifyChanged()
-        End Sub
-
-        Protected Overrides Sub RemoveItem(index As Integer)
-            Detach(Me(index))
-            MyBase.RemoveItem(index)
-            _group.NotifyChanged()
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each l As NavBarItemLink In Me
-                Detach(l)
-            Next
-            MyBase.ClearItems()
-            _group.NotifyChanged()
-        End Sub
-
-        Private Shared Sub Detach(link As NavBarItemLink)
+        Protected Overrides Sub Detach(link As NavBarItemLink)
             link.Item.DetachLink(link)
             link.OwnerGroup = Nothing
+        End Sub
+
+        Protected Overrides Sub OnChanged()
+            Parent.NotifyChanged()
         End Sub
     End Class
 
@@ -388,78 +360,18 @@ Namespace DevExpress.XtraNavBar
     End Class
 
     Public Class NavBarGroupCollection
-        Inherits Collection(Of NavBarGroup)
-
-        Private ReadOnly _owner As NavBarControl
+        Inherits OwnedCollection(Of NavBarGroup, NavBarControl)
 
         Friend Sub New(owner As NavBarControl)
-            _owner = owner
-        End Sub
-
-        Public Sub AddRange(groups As NavBarGroup())
-            For Each g As NavBarGroup In groups
-                Add(g)
-            Next
-        End Sub
-
-        Protected Overrides Sub InsertItem(index As Integer, group As NavBarGroup)
-            group.OwnerControl = _owner
-            MyBase.InsertItem(index, group)
-            _owner.RefreshView()
-        End Sub
-
-        Protected Overrides Sub SetItem(index As Integer, group As NavBarGroup)
-            Me(index).OwnerControl = Nothing
-            group.OwnerControl = _owner
-            MyBase.SetItem(index, group)
-            _owner.RefreshView()
-        End Sub
-
-        Protected Overrides Sub RemoveItem(index As Integer)
-            Me(index).OwnerControl = Nothing
-            MyBase.RemoveItem(index)
-            _owner.RefreshView()
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each g As NavBarGroup In Me
-                g.OwnerControl = Nothing
-            Next
-            MyBase.ClearItems()
-            _owner.RefreshView()
+            MyBase.New(owner, Sub(g, o) g.OwnerControl = o, Sub(o) o.RefreshView())
         End Sub
     End Class
 
     Public Class NavItemCollection
-        Inherits Collection(Of NavBarItem)
-
-        Private ReadOnly _owner As NavBarControl
+        Inherits OwnedCollection(Of NavBarItem, NavBarControl)
 
         Friend Sub New(owner As NavBarControl)
-            _owner = owner
-        End Sub
-
-        Public Sub AddRange(items As NavBarItem())
-            For Each it As NavBarItem In items
-                Add(it)
-            Next
-        End Sub
-
-        Protected Overrides Sub InsertItem(index As Integer, item As NavBarItem)
-            item.OwnerControl = _owner
-            MyBase.InsertItem(index, item)
-        End Sub
-
-        Protected Overrides Sub RemoveItem(index As Integer)
-            Me(index).OwnerControl = Nothing
-            MyBase.RemoveItem(index)
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each it As NavBarItem In Me
-                it.OwnerControl = Nothing
-            Next
-            MyBase.ClearItems()
+            MyBase.New(owner, Sub(it, o) it.OwnerControl = o)
         End Sub
     End Class
 

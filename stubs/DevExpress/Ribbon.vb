@@ -159,41 +159,10 @@ Namespace DevExpress.XtraBars.Ribbon
     End Class
 
     Public Class RibbonPageGroupCollection
-        Inherits Collection(Of RibbonPageGroup)
-
-        Private ReadOnly _page As RibbonPage
+        Inherits OwnedCollection(Of RibbonPageGroup, RibbonPage)
 
         Friend Sub New(page As RibbonPage)
-            _page = page
-        End Sub
-
-        Public Sub AddRange(groups As RibbonPageGroup())
-            For Each g As RibbonPageGroup In groups
-                Add(g)
-            Next
-        End Sub
-
-        Protected Overrides Sub InsertItem(index As Integer, group As RibbonPageGroup)
-            group.OwnerPage = _page
-            MyBase.InsertItem(index, group)
-        End Sub
-
-        Protected Overrides Sub SetItem(index As Integer, group As RibbonPageGroup)
-            Me(index).OwnerPage = Nothing
-            group.OwnerPage = _page
-            MyBase.SetItem(index, group)
-        End Sub
-
-        Protected Overrides Sub RemoveItem(index As Integer)
-            Me(index).OwnerPage = Nothing
-            MyBase.RemoveItem(index)
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each g As RibbonPageGroup In Me
-                g.OwnerPage = Nothing
-            Next
-            MyBase.ClearItems()
+            MyBase.New(page, Sub(g, p) g.OwnerPage = p)
         End Sub
     End Class
 
@@ -254,62 +223,21 @@ Namespace DevExpress.XtraBars.Ribbon
     End Class
 
     Public Class RibbonPageCollection
-        Inherits Collection(Of RibbonPage)
-
-        Private ReadOnly _ribbon As RibbonControl
+        Inherits OwnedCollection(Of RibbonPage, RibbonControl)
 
         Friend Sub New(ribbon As RibbonControl)
-            _ribbon = ribbon
-        End Sub
-
-        Public Sub AddRange(pages As RibbonPage())
-            For Each p As RibbonPage In pages
-                Add(p)
-            Next
-        End Sub
-
-        Protected Overrides Sub InsertItem(index As Integer, page As RibbonPage)
-            page.OwnerRibbon = _ribbon
-            MyBase.InsertItem(index, page)
-            _ribbon.RebuildMenu()
-        End Sub
-
-        Protected Overrides Sub SetItem(index As Integer, page As RibbonPage)
-            Me(index).OwnerRibbon = Nothing
-            page.OwnerRibbon = _ribbon
-            MyBase.SetItem(index, page)
-            _ribbon.RebuildMenu()
-        End Sub
-
-        Protected Overrides Sub RemoveItem(index As Integer)
-            Me(index).OwnerRibbon = Nothing
-            MyBase.RemoveItem(index)
-            _ribbon.RebuildMenu()
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            For Each p As RibbonPage In Me
-                p.OwnerRibbon = Nothing
-            Next
-            MyBase.ClearItems()
-            _ribbon.RebuildMenu()
+            MyBase.New(ribbon, Sub(p, r) p.OwnerRibbon = r, Sub(r) r.RebuildMenu())
         End Sub
     End Class
 
     ''' <summary>The ribbon's items; adding one makes the ribbon's manager its Manager.</summary>
     Public Class RibbonBarItems
-        Inherits Collection(Of BarItem)
+        Inherits RangeCollection(Of BarItem)
 
         Private ReadOnly _ribbon As RibbonControl
 
         Friend Sub New(ribbon As RibbonControl)
             _ribbon = ribbon
-        End Sub
-
-        Public Sub AddRange(items As BarItem())
-            For Each it As BarItem In items
-                Add(it)
-            Next
         End Sub
 
         Protected Overrides Sub InsertItem(index As Integer, item As BarItem)

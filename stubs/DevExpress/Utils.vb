@@ -418,6 +418,78 @@ Namespace DevExpress.Utils
         End Function
     End Class
 
+    ''' <summary>Collection(Of T) with the AddRange the designers call.</summary>
+    Public Class RangeCollection(Of T)
+        Inherits Collection(Of T)
+
+        Public Sub AddRange(items As T())
+            For Each it As T In items
+                Add(it)
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>Collection whose items belong to an owner: Attach on insert or set, Detach on remove, set or clear, then OnChanged tells the owner.
+    ''' By default Attach and Detach call setOwner with the owner or Nothing, and OnChanged calls changed.</summary>
+    Public MustInherit Class OwnedCollection(Of TItem, TOwner)
+        Inherits RangeCollection(Of TItem)
+
+        Private ReadOnly _parent As TOwner
+        Private ReadOnly _setOwner As Action(Of TItem, TOwner)
+        Private ReadOnly _changed As Action(Of TOwner)
+
+        Protected Sub New(parent As TOwner, Optional setOwner As Action(Of TItem, TOwner) = Nothing, Optional changed As Action(Of TOwner) = Nothing)
+            _parent = parent
+            _setOwner = setOwner
+            _changed = changed
+        End Sub
+
+        Friend ReadOnly Property Parent As TOwner
+            Get
+                Return _parent
+            End Get
+        End Property
+
+        Protected Overridable Sub Attach(item As TItem)
+            _setOwner(item, _parent)
+        End Sub
+
+        Protected Overridable Sub Detach(item As TItem)
+            _setOwner(item, Nothing)
+        End Sub
+
+        Protected Overridable Sub OnChanged()
+            If _changed IsNot Nothing Then _changed(_parent)
+        End Sub
+
+        Protected Overrides Sub InsertItem(index As Integer, item As TItem)
+            Attach(item)
+            MyBase.InsertItem(index, item)
+            OnChanged()
+        End Sub
+
+        Protected Overrides Sub SetItem(index As Integer, item As TItem)
+            Detach(Me(index))
+            Attach(item)
+            MyBase.SetItem(index, item)
+            OnChanged()
+        End Sub
+
+        Protected Overrides Sub RemoveItem(index As Integer)
+            Detach(Me(index))
+            MyBase.RemoveItem(index)
+            OnChanged()
+        End Sub
+
+        Protected Overrides Sub ClearItems()
+            For Each it As TItem In Me
+                Detach(it)
+            Next
+            MyBase.ClearItems()
+            OnChanged()
+        End Sub
+    End Class
+
 End Namespace
 
 Namespace DevExpress.Utils.Controls

@@ -215,18 +215,12 @@ Namespace DevExpress.XtraWizard
     End Class
 
     Public Class WizardPageCollection
-        Inherits Collection(Of BaseWizardPage)
+        Inherits DevExpress.Utils.RangeCollection(Of BaseWizardPage)
 
         Private ReadOnly _owner As WizardControl
 
         Friend Sub New(owner As WizardControl)
             _owner = owner
-        End Sub
-
-        Public Sub AddRange(pages As BaseWizardPage())
-            For Each p As BaseWizardPage In pages
-                Add(p)
-            Next
         End Sub
 
         Protected Overrides Sub InsertItem(index As Integer, page As BaseWizardPage)

@@ -316,13 +316,7 @@ Namespace DevExpress.XtraEditors.Controls
     End Class
 
     Public Class EditorButtonCollection
-        Inherits Collection(Of EditorButton)
-
-        Public Sub AddRange(buttons As EditorButton())
-            For Each b As EditorButton In buttons
-                Add(b)
-            Next
-        End Sub
+        Inherits RangeCollection(Of EditorButton)
     End Class
 
 End Namespace
@@ -433,13 +427,7 @@ Namespace DevExpress.XtraEditors.Repository
     End Class
 
     Public Class RepositoryItemCollection
-        Inherits Collection(Of RepositoryItem)
-
-        Public Sub AddRange(items As RepositoryItem())
-            For Each it As RepositoryItem In items
-                Add(it)
-            Next
-        End Sub
+        Inherits RangeCollection(Of RepositoryItem)
     End Class
 
 End Namespace
