@@ -104,20 +104,25 @@ Public Class EbookProcessTests
     End Sub
 
     ''' <summary>
-    ''' Answers, from a WinForms timer on the test thread, the modal windows the forms open: the F4 lookup takes
-    ''' the queued row (or is cancelled when none is queued), the name dialog the queued name, and a message box
-    ''' (Mono's MessageBox window) is noted in Messages and answered OK, or Yes for a question.
+    ''' Answers, through a <see cref="ModalAnswerer"/>, the windows the forms open, modal or not: the F4 lookup
+    ''' takes the queued row (or is cancelled when none is queued), the name dialog the queued name, and a message
+    ''' box (its text noted in Messages) is answered OK, or Yes for a question. Any other window is left alone.
     ''' </summary>
     Private NotInheritable Class Modals
         Implements IDisposable
-        Private WithEvents m_Timer As New Timer With {.Interval = 20}
+        Private ReadOnly m_Answerer As ModalAnswerer
         Private ReadOnly m_Picks As New Queue(Of String())
         Private ReadOnly m_Names As New Queue(Of String)
-        Public ReadOnly Messages As New List(Of String)
 
         Public Sub New()
-            m_Timer.Start()
+            m_Answerer = New ModalAnswerer(AddressOf Answer, includeNonModal:=True)
         End Sub
+
+        Public ReadOnly Property Messages As List(Of String)
+            Get
+                Return m_Answerer.Messages
+            End Get
+        End Property
 
         ''' <summary>The next F4 lookup takes the row whose column holds value.</summary>
         Public Sub Pick(columnName As String, value As String)
@@ -129,35 +134,23 @@ Public Class EbookProcessTests
             m_Names.Enqueue(value)
         End Sub
 
-        Private Sub Tick(sender As Object, e As EventArgs) Handles m_Timer.Tick
-            For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                If Not f.Visible Then Continue For
-                Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-                If TypeOf f Is Forms.Generic.FRM_AyudaF4 Then
-                    Dim lookup = DirectCast(f, Forms.Generic.FRM_AyudaF4)
-                    Dim wanted As String() = If(m_Picks.Count > 0, m_Picks.Dequeue(), Nothing)
-                    Dim row As DataGridViewRow = If(wanted Is Nothing, Nothing, lookup.grdLista.Rows.Cast(Of DataGridViewRow).FirstOrDefault(
-                        Function(r) DirectCast(r.DataBoundItem, DataRowView)(wanted(0)).ToString.Trim = wanted(1)))
-                    If row Is Nothing Then
-                        lookup.btnCancelar.PerformClick()
-                    Else
-                        lookup.grdLista.CurrentCell = row.Cells(0)
-                        lookup.btnAceptar.PerformClick()
-                    End If
-                ElseIf TypeOf f Is MINETRA.WinForms.Common.Forms.xSaveAs Then
-                    Dim dialog = DirectCast(f, MINETRA.WinForms.Common.Forms.xSaveAs)
-                    dialog.txtNombre.Text = If(m_Names.Count > 0, m_Names.Dequeue(), "")
-                    If dialog.txtNombre.Text.Length > 0 Then dialog.btnAceptar.PerformClick() Else dialog.btnCancelar.PerformClick()
-                ElseIf text IsNot Nothing Then
-                    Dim message As String = CStr(text.GetValue(f))
-                    Messages.Add(message)
-                    f.DialogResult = If(message.StartsWith("¿"), DialogResult.Yes, DialogResult.OK)
-                End If
-            Next
-        End Sub
+        Private Function Answer(f As Form) As Boolean
+            If TypeOf f Is Forms.Generic.FRM_AyudaF4 Then
+                Dim wanted As String() = If(m_Picks.Count > 0, m_Picks.Dequeue(), {Nothing, Nothing})
+                ModalAnswerer.Pick(DirectCast(f, Forms.Generic.FRM_AyudaF4), wanted(0), wanted(1))
+            ElseIf TypeOf f Is MINETRA.WinForms.Common.Forms.xSaveAs Then
+                Dim dialog = DirectCast(f, MINETRA.WinForms.Common.Forms.xSaveAs)
+                dialog.txtNombre.Text = If(m_Names.Count > 0, m_Names.Dequeue(), "")
+                If dialog.txtNombre.Text.Length > 0 Then dialog.btnAceptar.PerformClick() Else dialog.btnCancelar.PerformClick()
+            Else
+                ' A message box; any other window (the form under test among them) is left open.
+                ModalAnswerer.AnswerOkOrYes(f)
+            End If
+            Return True
+        End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            m_Timer.Dispose()
+            m_Answerer.Dispose()
         End Sub
     End Class
 #End Region

@@ -224,7 +224,7 @@ Public Class Issue4Tests
                 Record.Exception(Sub() w.Show())
                 MainWindowData.TakeQuitMessage()
                 Assert.Equal(2, switches)
-                Assert.Contains("Favor de revisar los permisivos de su usuario a los proyectos con su administrador del sistema.", answers.Seen.Select(Function(s) s.Substring(s.IndexOf(": ") + 2)))
+                Assert.Contains("Favor de revisar los permisivos de su usuario a los proyectos con su administrador del sistema.", answers.Messages)
                 Assert.Equal(0, data.BitacoraOf("ENTRA AL SISTEMA"))
                 Assert.True(w.IsDisposed OrElse Not w.Visible)
             Finally

@@ -16,26 +16,25 @@ Public Class Issue6Tests
     End Sub
 
     ''' <summary>
-    ''' Acts on the dialogs the code under test shows modally: a timer finds each new form once it is
-    ''' shown, runs the action given for its type and closes it. A form with no action (a message
-    ''' box) is only recorded and closed, so no test is left waiting on it.
+    ''' Acts on the dialogs the code under test shows, through a <see cref="ModalAnswerer"/> that also takes
+    ''' new forms shown without ShowDialog (a stray window is recorded too): each is recorded in Seen as
+    ''' "type: caption" (" - text" added for a message box), the action given for its type runs and it is
+    ''' closed. A form with no action (a message box) is only recorded and closed, so no test is left
+    ''' waiting on it.
     ''' </summary>
     Private NotInheritable Class DialogDriver
         Implements IDisposable
         Public ReadOnly Seen As New List(Of String)
-        Public Failure As Exception
         Private ReadOnly m_Actions As New Dictionary(Of Type, Action(Of Form))
-        Private ReadOnly m_Handled As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form))
-        Private ReadOnly m_Timer As New Timer With {.Interval = 50}
+        Private ReadOnly m_Answerer As ModalAnswerer
 
         Public Sub New()
-            AddHandler m_Timer.Tick, AddressOf Tick
-            m_Timer.Start()
+            m_Answerer = New ModalAnswerer(AddressOf Answer, includeNonModal:=True)
         End Sub
 
         ''' <summary>A form the test opens itself, left alone.</summary>
         Public Sub Known(f As Form)
-            m_Handled.Add(f)
+            m_Answerer.LeaveAlone(f)
         End Sub
 
         Public Function [On](Of T As Form)(action As Action(Of T)) As DialogDriver
@@ -43,32 +42,15 @@ Public Class Issue6Tests
             Return Me
         End Function
 
-        ' The action runs from the dialog's message loop, not from the tick (Mono's timer does not
-        ' tick again while its handler runs), so a dialog the action opens is met by a later tick.
-        Private Sub Tick(sender As Object, e As EventArgs)
-            Dim f As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso Not m_Handled.Contains(x))
-            If f Is Nothing Then Return
-            m_Handled.Add(f)
+        Private Function Answer(f As Form) As Boolean
+            Seen.Add(f.GetType.Name & ": " & f.Text & If(ModalAnswerer.IsMessageBox(f), " - " & ModalAnswerer.Message(f), ""))
             Dim act As Action(Of Form) = Nothing
-            m_Actions.TryGetValue(f.GetType, act)
-            ' Mono's message box keeps its text in a field of its own.
-            Dim message As FieldInfo = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-            Seen.Add(f.GetType.Name & ": " & f.Text & If(message Is Nothing, "", " - " & CStr(message.GetValue(f))))
-            f.BeginInvoke(New MethodInvoker(
-                Sub()
-                    Try
-                        If act IsNot Nothing Then act(f)
-                    Catch ex As Exception
-                        If Failure Is Nothing Then Failure = ex
-                    Finally
-                        If Not f.IsDisposed Then f.Close()
-                    End Try
-                End Sub))
-        End Sub
+            If m_Actions.TryGetValue(f.GetType, act) Then act(f)
+            Return False
+        End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            m_Timer.Dispose()
-            If Failure IsNot Nothing Then Throw New Exception("Error en un diálogo", Failure)
+            m_Answerer.Dispose()
         End Sub
     End Class
 

@@ -23,44 +23,24 @@ Public Class Issue7Tests
     End Sub
 
     ''' <summary>
-    ''' Runs action; meanwhile each modal window is handed to answer (on the window's thread) until it
-    ''' returns True, and each message box is closed, its text kept in the list returned. Windows answer
-    ''' does not know (or all, without answer) are closed.
+    ''' Runs action under a <see cref="ModalAnswerer"/>: each message box is closed, its text kept in the list
+    ''' returned; every other modal window is handed to answer (from the window's own message loop) on every
+    ''' tick while it is open, and closed when answer returns False (all of them, without answer).
     ''' </summary>
     Private Shared Function WithModals(action As Action, Optional answer As Func(Of Form, Boolean) = Nothing) As List(Of String)
-        Dim messages As New List(Of String)
-        Dim done As New HashSet(Of Form)
-        Using timer As New Timer With {.Interval = 50}
-            AddHandler timer.Tick, Sub()
-                                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                           If Not f.Modal OrElse done.Contains(f) Then Continue For
-                                           If f.GetType.Name = "MessageBoxForm" Then
-                                               messages.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                                               f.Close()
-                                               done.Add(f)
-                                           ElseIf answer Is Nothing Then
-                                               f.Close()
-                                               done.Add(f)
-                                           ElseIf answer(f) Then
-                                               done.Add(f)
-                                           End If
-                                       Next
-                                   End Sub
-            timer.Start()
+        Using answers As New ModalAnswerer(Function(f) answer IsNot Nothing AndAlso Not ModalAnswerer.IsMessageBox(f) AndAlso answer(f))
             action()
+            Return answers.Messages
         End Using
-        Return messages
     End Function
 
     ''' <summary>
-    ''' Runs work on the window's thread after the timer's turn (work may open message boxes), then
-    ''' closes the window if work left it open.
+    ''' Runs work on the window (work may open message boxes, answered meanwhile), then closes the window
+    ''' if work left it open.
     ''' </summary>
-    Private Shared Function Later(f As Form, work As Action) As Boolean
-        f.BeginInvoke(Sub()
-                          work()
-                          If Not f.IsDisposed AndAlso f.Visible Then f.Close()
-                      End Sub)
+    Private Shared Function Finish(f As Form, work As Action) As Boolean
+        work()
+        If Not f.IsDisposed AndAlso f.Visible Then f.Close()
         Return True
     End Function
 
@@ -97,7 +77,7 @@ Public Class Issue7Tests
                     If form Is Nothing Then f.Close() : Return True
                     form.ClientNameTextBox.Text = "Cliente de F5"
                     form.CultureComboBox.Text = "es-MX"
-                    Return Later(form, AddressOf form.SaveButton.PerformClick)
+                    Return Finish(form, AddressOf form.SaveButton.PerformClick)
                 End Function)
             Assert.Equal({"La configuración se guardó. Se aplicará la próxima vez que inicie el sistema."}, saved)
 
@@ -122,7 +102,7 @@ Public Class Issue7Tests
                     If form Is Nothing Then f.Close() : Return True
                     form.UserCheckBox.Checked = True
                     form.CultureComboBox.Text = "en-US"
-                    Return Later(form, AddressOf form.SaveButton.PerformClick)
+                    Return Finish(form, AddressOf form.SaveButton.PerformClick)
                 End Function)
             Assert.Equal("en-US", New MINETRA.CoreFoundation.Estuder.DataLayer.CLS_CONFIG99().GetConfig("LORVAVEX").CultureFormat)
             Assert.Equal("es-MX", New MINETRA.CoreFoundation.Estuder.DataLayer.CLS_CONFIG99().GetConfig().CultureFormat)
@@ -151,14 +131,14 @@ Public Class Issue7Tests
                     form.LevelNumericUpDown.Value = 2
                     form.PositionNumericUpDown.Value = 3
                     form.GroupNumericUpDown.Value = 4
-                    Return Later(form, Sub()
-                                           form.SaveButton.PerformClick()
-                                           canLogIn = CLS_USUARIO.ExistUsuario_("PRUEBAF8", "clave8")
-                                           ' The user added is the one shown: disabled from there.
-                                           form.DisabledCheckBox.Checked = True
-                                           form.SaveButton.PerformClick()
-                                           form.Close()
-                                       End Sub)
+                    Return Finish(form, Sub()
+                                            form.SaveButton.PerformClick()
+                                            canLogIn = CLS_USUARIO.ExistUsuario_("PRUEBAF8", "clave8")
+                                            ' The user added is the one shown: disabled from there.
+                                            form.DisabledCheckBox.Checked = True
+                                            form.SaveButton.PerformClick()
+                                            form.Close()
+                                        End Sub)
                 End Function)
             Assert.Empty(messages)
             Assert.True(canLogIn)
@@ -183,10 +163,10 @@ Public Class Issue7Tests
                     form.NewButton.PerformClick()
                     form.LoginTextBox.Text = "lorvavex"
                     form.InitialsTextBox.Text = "OTRO"
-                    Return Later(form, Sub()
-                                           form.SaveButton.PerformClick()
-                                           form.Close()
-                                       End Sub)
+                    Return Finish(form, Sub()
+                                            form.SaveButton.PerformClick()
+                                            form.Close()
+                                        End Sub)
                 End Function)
             Assert.Equal({"Ya existe un usuario con el login lorvavex."}, messages)
             Assert.Equal(0, db.Query("SELECT * FROM dbUSUARIOS WHERE INICPW = 'OTRO'", PROCNASA.[GLOBAL].CONFIG.PassConnectionString).Rows.Count)
@@ -267,7 +247,7 @@ Public Class Issue7Tests
                     Dim form As xBackupProject = TryCast(f, xBackupProject)
                     If form Is Nothing Then f.Close() : Return True
                     form.FileTextBox.Text = file
-                    Return Later(form, AddressOf form.BackupButton.PerformClick)
+                    Return Finish(form, AddressOf form.BackupButton.PerformClick)
                 End Function)
             Assert.Equal({$"El respaldo del proyecto quedó en {file}."}, messages)
         Finally
@@ -314,11 +294,11 @@ Public Class Issue7Tests
                     If form Is Nothing Then f.Close() : Return True
                     form.EntryDateTimePicker.Value = New Date(2030, 1, 2, 9, 30, 0)
                     form.SubjectTextBox.Text = "Junta de cierre"
-                    Return Later(form, Sub()
-                                           form.AddButton.PerformClick()
-                                           rows = form.EntriesDataGridView.Rows.Count
-                                           form.Close()
-                                       End Sub)
+                    Return Finish(form, Sub()
+                                            form.AddButton.PerformClick()
+                                            rows = form.EntriesDataGridView.Rows.Count
+                                            form.Close()
+                                        End Sub)
                 End Function)
             Dim entries As DataTable = db.Query("SELECT USUARIO, FECHA, ASUNTO FROM dbAGENDA")
             Assert.Equal(1, entries.Rows.Count)
@@ -351,7 +331,8 @@ Public Class Issue7Tests
             Dim messages As List(Of String) = WithModals(AddressOf window.XtraMinetraToolBar1.TrainingToolStripButton.PerformClick,
                 Function(f)
                     Dim training As ESTUDER.xESC240010 = TryCast(f, ESTUDER.xESC240010)
-                    If training IsNot Nothing AndAlso Not training.bStart Then Return False
+                    ' Not started yet: left open, handed over again on the next tick.
+                    If training IsNot Nothing AndAlso Not training.bStart Then Return True
                     opened.Add(f.Name)
                     f.Close()
                     Return True

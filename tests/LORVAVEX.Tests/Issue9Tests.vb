@@ -151,54 +151,48 @@ Public Class Issue9Tests
     End Sub
 
     ''' <summary>
-    ''' Answers, from a WinForms timer on the test thread, the modal windows the forms open: a message box is
-    ''' noted and answered OK (Yes for a question), the F4 lookup takes the queued row, the book
-    ''' configuration (xEBC100013) is noted and closed.
+    ''' Answers, through a <see cref="ModalAnswerer"/>, the windows the forms open, modal or not: a message box
+    ''' is noted and answered OK (Yes for a question), the F4 lookup takes the queued row, the book
+    ''' configuration (xEBC100013) is noted and closed; another modal dialog is noted and closed, another
+    ''' window that is not modal (the menu and its forms) left alone.
     ''' </summary>
     Private NotInheritable Class Modals
         Implements IDisposable
-        Private WithEvents m_Timer As New System.Windows.Forms.Timer With {.Interval = 20}
-        Public ReadOnly Messages As New List(Of String)
+        Private ReadOnly m_Answerer As ModalAnswerer
         Public ReadOnly Picks As New Queue(Of (Column As String, Value As String))
         Public BookConfigurations As New List(Of String)
 
         Public Sub New()
-            m_Timer.Start()
+            m_Answerer = New ModalAnswerer(AddressOf Answer, includeNonModal:=True)
         End Sub
 
-        Private Sub Tick(sender As Object, e As EventArgs) Handles m_Timer.Tick
-            For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                If Not f.Visible Then Continue For
-                Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-                If TypeOf f Is Forms.Generic.FRM_AyudaF4 Then
-                    Dim lookup = DirectCast(f, Forms.Generic.FRM_AyudaF4)
-                    Dim wanted = If(Picks.Count > 0, Picks.Dequeue(), (Column:="", Value:=""))
-                    Dim row As DataGridViewRow = lookup.grdLista.Rows.Cast(Of DataGridViewRow).FirstOrDefault(
-                        Function(r) wanted.Column <> "" AndAlso DirectCast(r.DataBoundItem, DataRowView)(wanted.Column).ToString.Trim = wanted.Value)
-                    If row Is Nothing Then
-                        lookup.btnCancelar.PerformClick()
-                    Else
-                        lookup.grdLista.CurrentCell = row.Cells(0)
-                        lookup.btnAceptar.PerformClick()
-                    End If
-                ElseIf TypeOf f Is MINETRA.WinForms.eBOOK.Forms.xEBC100013 Then
-                    Dim configuration = DirectCast(f, MINETRA.WinForms.eBOOK.Forms.xEBC100013)
-                    BookConfigurations.Add(configuration.txtBook.Text & ": " & String.Join(",", configuration.lstKeys.CheckedItems.Cast(Of String)))
-                    configuration.btnAceptar.PerformClick()
-                ElseIf text IsNot Nothing Then
-                    Dim message As String = CStr(text.GetValue(f))
-                    Messages.Add(message)
-                    f.DialogResult = If(message.StartsWith("¿"), DialogResult.Yes, DialogResult.OK)
-                ElseIf f.Modal Then
-                    ' Another dialog (the forms of the main window's keys): noted and closed.
-                    Messages.Add(f.GetType().Name)
-                    f.Close()
-                End If
-            Next
-        End Sub
+        ''' <summary>The texts of the message boxes and the type names of the other dialogs, in order.</summary>
+        Public ReadOnly Property Messages As List(Of String)
+            Get
+                Return m_Answerer.Messages
+            End Get
+        End Property
+
+        Private Function Answer(f As Form) As Boolean
+            If TypeOf f Is Forms.Generic.FRM_AyudaF4 Then
+                Dim wanted = If(Picks.Count > 0, Picks.Dequeue(), (Column:="", Value:=""))
+                ModalAnswerer.Pick(DirectCast(f, Forms.Generic.FRM_AyudaF4), wanted.Column, wanted.Value)
+            ElseIf TypeOf f Is MINETRA.WinForms.eBOOK.Forms.xEBC100013 Then
+                Dim configuration = DirectCast(f, MINETRA.WinForms.eBOOK.Forms.xEBC100013)
+                BookConfigurations.Add(configuration.txtBook.Text & ": " & String.Join(",", configuration.lstKeys.CheckedItems.Cast(Of String)))
+                configuration.btnAceptar.PerformClick()
+            ElseIf ModalAnswerer.AnswerOkOrYes(f) Then
+                ' A message box: its text is in Messages already.
+            ElseIf f.Modal Then
+                ' Another dialog (the forms of the main window's keys): noted and closed.
+                Messages.Add(f.GetType().Name)
+                Return False
+            End If
+            Return True
+        End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            m_Timer.Dispose()
+            m_Answerer.Dispose()
         End Sub
     End Class
 #End Region

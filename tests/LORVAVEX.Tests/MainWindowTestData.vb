@@ -4,8 +4,12 @@ Imports LORVAVEX.PROCNASA
 
 ''' <summary>
 ''' Answers the modal windows (MessageBox, dialogs) the code under test opens, so none stays open under
-''' Xvfb. Every modal window seen is recorded once as "caption: message". The answer function gets each
-''' open modal window on every tick and returns True when it dealt with it; the others are closed.
+''' Xvfb. Every modal window seen is recorded once as "caption: message", and the text of every MessageBox
+''' in Messages. The answer function gets each open modal window on every tick and returns True when it
+''' dealt with it; the others are closed. An answer that throws (an assertion on the dialog) has its
+''' window closed, and Dispose throws the first such error again. With includeNonModal it also takes every
+''' new visible form that is not modal (recorded and handed to answer once, when first seen), except the
+''' forms open when it starts and those given to LeaveAlone.
 ''' </summary>
 Public NotInheritable Class ModalAnswerer
     Implements IDisposable
@@ -14,24 +18,68 @@ Public NotInheritable Class ModalAnswerer
     Private ReadOnly m_Answer As Func(Of Form, Boolean)
     Private ReadOnly m_Known As New HashSet(Of Form)
     Private ReadOnly m_Busy As New HashSet(Of Form)
+    Private ReadOnly m_IncludeNonModal As Boolean
+    Private ReadOnly m_LeftAlone As New HashSet(Of Form)
+    Private m_Failure As Exception
     Public ReadOnly Seen As New List(Of String)
+    Public ReadOnly Messages As New List(Of String)
 
-    Public Sub New(Optional answer As Func(Of Form, Boolean) = Nothing)
+    Public Sub New(Optional answer As Func(Of Form, Boolean) = Nothing, Optional includeNonModal As Boolean = False)
         m_Answer = answer
+        m_IncludeNonModal = includeNonModal
+        If includeNonModal Then m_LeftAlone.UnionWith(Application.OpenForms.Cast(Of Form))
         AddHandler m_Timer.Tick, AddressOf Tick
         m_Timer.Start()
     End Sub
 
-    ''' <summary>The text of a MessageBox (Mono's message box form keeps it in msgbox_text); "" for other forms.</summary>
+    ''' <summary>A form the test opens itself: neither recorded nor answered.</summary>
+    Public Sub LeaveAlone(f As Form)
+        m_LeftAlone.Add(f)
+    End Sub
+
+    Private Shared Function TextField(f As Form) As FieldInfo
+        Return f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+    End Function
+
+    ''' <summary>Whether f is a MessageBox (Mono's message box form, which keeps its text in msgbox_text).</summary>
+    Public Shared Function IsMessageBox(f As Form) As Boolean
+        Return TextField(f) IsNot Nothing
+    End Function
+
+    ''' <summary>The text of a MessageBox; "" for other forms.</summary>
     Public Shared Function Message(f As Form) As String
-        Dim field As FieldInfo = f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim field As FieldInfo = TextField(f)
         Return If(field Is Nothing, "", CStr(field.GetValue(f)))
     End Function
 
+    ''' <summary>Answers a MessageBox OK, or Yes for a question (its text starts with "¿"); False for other forms.</summary>
+    Public Shared Function AnswerOkOrYes(f As Form) As Boolean
+        If Not IsMessageBox(f) Then Return False
+        f.DialogResult = If(Message(f).StartsWith("¿"), DialogResult.Yes, DialogResult.OK)
+        Return True
+    End Function
+
+    ''' <summary>Accepts the row of an F4 lookup whose column holds value; cancels the lookup when there is none (or no column).</summary>
+    Public Shared Sub Pick(lookup As Forms.Generic.FRM_AyudaF4, column As String, value As String)
+        Dim row As DataGridViewRow = If(String.IsNullOrEmpty(column), Nothing, lookup.grdLista.Rows.Cast(Of DataGridViewRow).FirstOrDefault(
+            Function(r) DirectCast(r.DataBoundItem, DataRowView)(column).ToString.Trim = value))
+        If row Is Nothing Then
+            lookup.btnCancelar.PerformClick()
+        Else
+            lookup.grdLista.CurrentCell = row.Cells(0)
+            lookup.btnAceptar.PerformClick()
+        End If
+    End Sub
+
     Private Sub Tick(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-            If f.IsDisposed OrElse Not f.Modal OrElse Not f.Visible OrElse m_Busy.Contains(f) Then Continue For
-            If m_Known.Add(f) Then Seen.Add(f.Text & ": " & Message(f))
+            If f.IsDisposed OrElse Not f.Visible OrElse m_Busy.Contains(f) OrElse m_LeftAlone.Contains(f) Then Continue For
+            ' A form that is not modal has no loop waiting on an answer: it is taken once, when first seen.
+            If Not f.Modal AndAlso (Not m_IncludeNonModal OrElse m_Known.Contains(f)) Then Continue For
+            If m_Known.Add(f) Then
+                Seen.Add(f.Text & ": " & Message(f))
+                If IsMessageBox(f) Then Messages.Add(Message(f))
+            End If
             m_Busy.Add(f)
             ' Answered from the dialog's own message loop, not inside this tick: an answer may open
             ' another modal window (a message after Aceptar), which the next ticks answer in turn.
@@ -39,6 +87,9 @@ Public NotInheritable Class ModalAnswerer
             f.BeginInvoke(New MethodInvoker(Sub()
                                                 Try
                                                     If Not dialog.IsDisposed AndAlso (m_Answer Is Nothing OrElse Not m_Answer(dialog)) Then dialog.Close()
+                                                Catch ex As Exception
+                                                    If m_Failure Is Nothing Then m_Failure = ex
+                                                    If Not dialog.IsDisposed Then dialog.Close()
                                                 Finally
                                                     m_Busy.Remove(dialog)
                                                 End Try
@@ -49,6 +100,7 @@ Public NotInheritable Class ModalAnswerer
     Public Sub Dispose() Implements IDisposable.Dispose
         m_Timer.Stop()
         m_Timer.Dispose()
+        If m_Failure IsNot Nothing Then Throw New Exception("Error en un diálogo", m_Failure)
     End Sub
 End Class
 
