@@ -97,12 +97,6 @@ Public Class EbookProcessTests
         Return path
     End Function
 
-    ''' <summary>Raises a control's KeyDown as the key would (F4 opens the windows' lookups).</summary>
-    Private Shared Sub Press(control As Control, key As Keys)
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, {New KeyEventArgs(key)})
-        Application.DoEvents()
-    End Sub
-
     ''' <summary>
     ''' Answers, through a <see cref="ModalAnswerer"/>, the windows the forms open, modal or not: the F4 lookup
     ''' takes the queued row (or is cancelled when none is queued), the name dialog the queued name, and a message
@@ -174,13 +168,13 @@ Public Class EbookProcessTests
             Assert.True(form.pnlAreaTrabajo4.Enabled)
 
             ui.Pick("des_bloq", book.Name)
-            Press(form.txtBookName, Keys.F4)
+            MainWindowData.PressKey(form.txtBookName, Keys.F4)
             Assert.Equal(3, CType(form.DataGrid3.DataSource, DataTable).Rows.Count)
             ' The field to update first, then the key (whose lookup starts from its own box).
             ui.Pick("nombre", "PRECIO")
-            Press(form.txtFieldName, Keys.F4)
+            MainWindowData.PressKey(form.txtFieldName, Keys.F4)
             ui.Pick("nombre", "CLAVE")
-            Press(form.txtKeyFieldName, Keys.F4)
+            MainWindowData.PressKey(form.txtKeyFieldName, Keys.F4)
             form.btnContinuar4.PerformClick()
             Assert.Equal({"Proceso terminado correctamente"}, ui.Messages)
         End Using
@@ -225,21 +219,21 @@ Public Class EbookProcessTests
     ''' <summary>Step 1 of the window: source book, key CLAVE and field PRECIO by F4, then Continuar.</summary>
     Private Shared Sub PickSource(form As frmUpdateBookFromBook, ui As Modals, source As CLS_BookInfo)
         ui.Pick("des_bloq", source.Name)
-        Press(form.txtBookName, Keys.F4)
+        MainWindowData.PressKey(form.txtBookName, Keys.F4)
         ui.Pick("nombre", "CLAVE")
-        Press(form.txtKeyFieldName, Keys.F4)
+        MainWindowData.PressKey(form.txtKeyFieldName, Keys.F4)
         ui.Pick("nombre", "PRECIO")
-        Press(form.txtFieldName, Keys.F4)
+        MainWindowData.PressKey(form.txtFieldName, Keys.F4)
         form.btnContinuar1.PerformClick()
     End Sub
 
     Private Shared Sub PickTarget(form As frmUpdateBookFromBook, ui As Modals, target As CLS_BookInfo)
         ui.Pick("des_bloq", target.Name)
-        Press(form.txtTargetBookName, Keys.F4)
+        MainWindowData.PressKey(form.txtTargetBookName, Keys.F4)
         ui.Pick("nombre", "CODIGO")
-        Press(form.txtTargetKeyFieldName, Keys.F4)
+        MainWindowData.PressKey(form.txtTargetKeyFieldName, Keys.F4)
         ui.Pick("nombre", "COSTO")
-        Press(form.txtTargetFieldName, Keys.F4)
+        MainWindowData.PressKey(form.txtTargetFieldName, Keys.F4)
         form.btnContinuar2.PerformClick()
     End Sub
 
@@ -305,9 +299,9 @@ Public Class EbookProcessTests
         Using form As New EP150010, ui As New Modals
             form.Show()
             ui.Pick("des_bloq", book.Name)
-            Press(form.txtMasterName, Keys.F4)
+            MainWindowData.PressKey(form.txtMasterName, Keys.F4)
             ' F4 again, cancelled: the chosen book stays.
-            Press(form.txtMasterName, Keys.F4)
+            MainWindowData.PressKey(form.txtMasterName, Keys.F4)
             Assert.Equal(book.Name, form.txtMasterName.Text)
             form.Button1.PerformClick()
             Assert.Equal({"Formulas calculadas correctamente."}, ui.Messages)
@@ -374,11 +368,11 @@ Public Class EbookProcessTests
         Using form As New frmConsolidation, ui As New Modals
             form.Show()
             ui.Pick("des_bloq", master.Name)
-            Press(form.txtMasterName, Keys.F4)
+            MainWindowData.PressKey(form.txtMasterName, Keys.F4)
             ui.Pick("des_bloq", books(1).Name)
-            Press(form.txtSlaveName, Keys.F4)
+            MainWindowData.PressKey(form.txtSlaveName, Keys.F4)
             ' F4 again, cancelled: the chosen book stays.
-            Press(form.txtSlaveName, Keys.F4)
+            MainWindowData.PressKey(form.txtSlaveName, Keys.F4)
             form.Button1.PerformClick()
             Assert.Equal({"Catalogo actualizado correctamente. A continuacion se muestran las cuentas insertadas"}, ui.Messages)
             Assert.Equal("Cuentas insertadas", form.DataGrid1.CaptionText)

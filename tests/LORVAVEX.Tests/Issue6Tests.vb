@@ -78,11 +78,6 @@ Public Class Issue6Tests
         End Using
     End Sub
 
-    Private Shared Sub PressKey(window As Form, key As Keys)
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(window, {New KeyEventArgs(key)})
-        Application.DoEvents()
-    End Sub
-
     Private Shared Function InMenu(window As xESM100010, itemId As Integer) As Boolean
         Return window.MainApplicationMenu.ItemLinks.Any(Function(l) l.Item.Tag IsNot Nothing AndAlso l.Item.Tag.Equals(itemId))
     End Function
@@ -108,7 +103,7 @@ Public Class Issue6Tests
                         f.txtOpcion.Text = "Opción de F12"
                         f.cboTipo.SelectedIndex = f.cboTipo.FindStringExact(MOD_ACTION_TYPESx.BOOK)
                         ' F4 in the file box opens the book help of the type.
-                        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.txtArchivo, {New KeyEventArgs(Keys.F4)})
+                        MainWindowData.PressKey(f.txtArchivo, Keys.F4)
                         Assert.Equal(book.ToString, f.txtArchivo.Text)
                         f.btnGuardar.PerformClick()
                         f.btnPermisoTodos.PerformClick()
@@ -117,7 +112,7 @@ Public Class Issue6Tests
                         help.SearchText = "Libro de F12"
                         help.btnAceptar.PerformClick()
                     End Sub)
-                PressKey(window, Keys.F12)
+                MainWindowData.PressKey(window, Keys.F12)
                 Assert.Equal({"xESC100013: Configuración del menú", "FRM_AyudaF4: Ayuda de Books"}, driver.Seen.ToArray)
 
                 Dim item As DataRow = CLS_ITEMS.GetItemByClave_("I6-F12")
@@ -174,7 +169,7 @@ Public Class Issue6Tests
                         node.Checked = False
                         f.btnGuardar.PerformClick()
                     End Sub)
-                PressKey(window, Keys.F2)
+                MainWindowData.PressKey(window, Keys.F2)
                 Assert.Equal({"xESC100015: Permisos del menú (Usuario)"}, driver.Seen.ToArray)
                 Assert.False(InMenu(window, id))
                 Assert.False(CBool(CLS_ESTUDER.GetPermisosMenuByUsuario("LORVAVEX").Select("ID_ITEM=" & id)(0)("PERMISO")))
@@ -200,7 +195,7 @@ Public Class Issue6Tests
                         Assert.Equal("Opción I6-CR", f.RibbonTreeView.SelectedNode.Text)
                         Assert.Equal(3, f.RibbonTreeView.SelectedNode.Level)
                     End Sub)
-                PressKey(window, Keys.Control Or Keys.R)
+                MainWindowData.PressKey(window, Keys.Control Or Keys.R)
                 Assert.Equal({"xESC100016: Configuración del ribbon"}, driver.Seen.ToArray)
                 Dim page As DevExpress.XtraBars.Ribbon.RibbonPage = window.RibbonControl.Pages.Cast(Of DevExpress.XtraBars.Ribbon.RibbonPage).Single(Function(p) p.Text = "Página I6")
                 Assert.Equal("Grupo I6", page.Groups(0).Text)
@@ -215,7 +210,7 @@ Public Class Issue6Tests
                 Dim id As Integer = NewOption("I6-F6")
                 Assert.False(InMenu(window, id))
                 driver.On(Of xEBM100012)(Sub(f) Assert.True(f.Visible))
-                PressKey(window, Keys.F6)
+                MainWindowData.PressKey(window, Keys.F6)
                 Assert.Equal(1, driver.Seen.Count)
                 Assert.StartsWith("xEBM100012", driver.Seen(0))
                 Assert.True(InMenu(window, id))
@@ -227,7 +222,7 @@ Public Class Issue6Tests
         WithMainWindow(2,
             Sub(window, driver)
                 For Each key As Keys In {Keys.F12, Keys.F2, Keys.Control Or Keys.R, Keys.F6}
-                    PressKey(window, key)
+                    MainWindowData.PressKey(window, key)
                 Next
                 Assert.Empty(driver.Seen.ToArray)
             End Sub)

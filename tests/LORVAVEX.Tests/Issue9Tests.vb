@@ -341,7 +341,7 @@ Public Class Issue9Tests
             NextPage(import.WizardControl1)
             import.rdoUpdateBook.Checked = True
             modals.Picks.Enqueue(("DES_BLOQ", name))
-            SendKeyDown(import.txtBook, Keys.F4)
+            MainWindowData.PressKey(import.txtBook, Keys.F4)
             Assert.True(name = import.txtBook.Text, String.Join(" | ", modals.Messages))
             import.chkApplyZap.Checked = zap
             import.txtFileName.Text = file
@@ -356,10 +356,6 @@ Public Class Issue9Tests
         End Using
     End Function
 
-    Private Shared Sub SendKeyDown(control As Control, key As Keys)
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, {New KeyEventArgs(key)})
-        Application.DoEvents()
-    End Sub
     ''' <summary>Opens the Excel import from the menu and pages it to the column grid of the file's first sheet.</summary>
     Private Shared Function ImportToColumns(menu As xEBM100012, file As String) As eBOOK.frmExcelImportTrad
         menu.mnuDC_ExcelImportBarButtonItem.PerformClick()

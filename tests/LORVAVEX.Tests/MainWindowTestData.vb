@@ -219,6 +219,12 @@ Public NotInheritable Class MainWindowData
         End Using
     End Sub
 
+    ''' <summary>Raises a control's KeyDown as the key would (the window's keys, F4 in the lookups' boxes).</summary>
+    Public Shared Sub PressKey(control As Control, key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(control, {New KeyEventArgs(key)})
+        Application.DoEvents()
+    End Sub
+
     Public Shared Sub Pump(Optional times As Integer = 5)
         For i As Integer = 1 To times
             Application.DoEvents()
