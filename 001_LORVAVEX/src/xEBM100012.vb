@@ -232,6 +232,36 @@ Partial Public Class xEBM100012
     Private Sub ActualizarMenusProyectoBarButtonItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles ActualizarMenusProyectoBarButtonItem.ItemClick
         PerformOption("ActualizarMenusProyectoBarButtonItem_ItemClick", "GAL")
     End Sub
+    Private Sub GeneralConfigBarButtonItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles GeneralConfigBarButtonItem.ItemClick
+        PerformOption("GeneralConfigBarButtonItem_ItemClick", "AG")
+    End Sub
+    Private Sub UserConfigurationBarButtonItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles UserConfigurationBarButtonItem.ItemClick
+        PerformOption("UserConfigurationBarButtonItem_ItemClick", "UA")
+    End Sub
+    Private Sub PositionConfigurationBarButtonItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles PositionConfigurationBarButtonItem.ItemClick
+        PerformOption("PositionConfigurationBarButtonItem_ItemClick", "UB")
+    End Sub
+    Private Sub GroupConfigurationBarButtonItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles GroupConfigurationBarButtonItem.ItemClick
+        PerformOption("GroupConfigurationBarButtonItem_ItemClick", "UC")
+    End Sub
+    Private Sub MenuConfigurationBarButtonItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles MenuConfigurationBarButtonItem.ItemClick
+        PerformOption("MenuConfigurationBarButtonItem_ItemClick", "FA")
+    End Sub
+    Private Sub MenuPermisionsBarButtonItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles MenuPermisionsBarButtonItem.ItemClick
+        PerformOption("MenuPermisionsBarButtonItem_ItemClick", "FB")
+    End Sub
+    Private Sub SemaphoreBarButtonItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles SemaphoreBarButtonItem.ItemClick
+        PerformOption("SemaphoreBarButtonItem_ItemClick", "ABR")
+    End Sub
+    Private Sub DirectoryConfigurationBarButtonItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles DirectoryConfigurationBarButtonItem.ItemClick
+        PerformOption("DirectoryConfigurationBarButtonItem_ItemClick", "ABS")
+    End Sub
+    Private Sub AvisosBarButtonItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles AvisosBarButtonItem.ItemClick
+        PerformOption("AvisosBarButtonItem_ItemClick", "ABJ")
+    End Sub
+    Private Sub CicloDeFirmasBarButtonItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles CicloDeFirmasBarButtonItem.ItemClick
+        PerformOption("CicloDeFirmasBarButtonItem_ItemClick", "ABM")
+    End Sub
 
     Private Sub xEBM100012_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try

@@ -205,8 +205,6 @@ Public Class Issue9Tests
             Dim entries As New Dictionary(Of BarItem, Type) From {
                 {menu.mnuDC_ExcelImportBarButtonItem, GetType(eBOOK.frmExcelImportTrad)},
                 {menu.NewVirtualBookExcelBarButtonItem, GetType(eBOOK.frmFileVirtualBook)},
-                {menu.mnuDD_BookUpdateFromExcelBarButtonItem, GetType(eBOOK.frmUpdateExcel)},
-                {menu.mnuDF_BookUpdateFromBookBarButtonItem, GetType(eBOOK.frmUpdateBookFromBook)},
                 {menu.mnuDG_FormulaRecalculationBarButtonItem, GetType(eBOOK.EP150010)},
                 {menu.AccountConsolidationBarButtonItem, GetType(eBOOK.frmConsolidation)},
                 {menu.mnuABG_TaskListsBarButtonItem, GetType(ESTUDER.xESC270010)}}
@@ -219,7 +217,16 @@ Public Class Issue9Tests
                 opened.Dispose()
             Next
             Assert.Empty(modals.Messages)
-            Assert.Equal({"ABAB", "ABG", "DC", "DD", "DF", "DG", "EA"}, Codes(logged).OrderBy(Function(c) c))
+            Assert.Equal({"ABAB", "ABG", "DC", "DG", "EA"}, Codes(logged).OrderBy(Function(c) c))
+
+            ' The book updates (DD, DF) and the forms of the main window's keys open as its dialogs.
+            menu.mnuDF_BookUpdateFromBookBarButtonItem.PerformClick()
+            menu.GeneralConfigBarButtonItem.PerformClick()
+            menu.UserConfigurationBarButtonItem.PerformClick()
+            menu.MenuConfigurationBarButtonItem.PerformClick()
+            menu.MenuPermisionsBarButtonItem.PerformClick()
+            Assert.Equal({"frmUpdateBookFromBook", "xGeneralConfiguration", "xUsers", "xESC100013", "xESC100015"}, modals.Messages)
+            modals.Messages.Clear()
 
             ' An entry whose form is not part of this program says so.
             menu.TemplateConfigurationBarButtonItem.PerformClick()
@@ -238,11 +245,8 @@ Public Class Issue9Tests
         Dim logged As Integer = Bitacora().Count
         Dim clicked As Integer = 0
         Using modals As New Modals, menu As xEBM100012 = OpenMenu()
-            ' Every button the menus link, but Salir and the entries the issue leaves without a handler.
-            Dim unjoined As String() = {"ExitBarButtonItem", "GeneralConfigBarButtonItem", "MenuConfigurationBarButtonItem", "MenuPermisionsBarButtonItem",
-                                        "UserConfigurationBarButtonItem", "PositionConfigurationBarButtonItem", "GroupConfigurationBarButtonItem",
-                                        "SemaphoreBarButtonItem", "DirectoryConfigurationBarButtonItem", "AvisosBarButtonItem", "CicloDeFirmasBarButtonItem",
-                                        "BarButtonItem1", "BarButtonItem2", "BarButtonItem4", "BarButtonItem5"}
+            ' Every button the menus link, but Salir and the four unnamed buttons that have no handler.
+            Dim unjoined As String() = {"ExitBarButtonItem", "BarButtonItem1", "BarButtonItem2", "BarButtonItem4", "BarButtonItem5"}
             For Each item As BarButtonItem In menu.RibbonControl.Items.OfType(Of BarButtonItem)().Where(Function(i) Not unjoined.Contains(i.Name)).ToList()
                 item.PerformClick()
                 Application.DoEvents()
@@ -252,12 +256,28 @@ Public Class Issue9Tests
                     opened.Dispose()
                 Next
             Next
-            Assert.Equal(58, clicked)
+            Assert.Equal(68, clicked)
         End Using
         Dim logCodes As List(Of String) = Codes(logged)
         Assert.Equal(clicked, logCodes.Distinct().Count())
         Assert.Contains("ABQ", logCodes)
         Assert.Contains("GAL", logCodes)
+    End Sub
+
+    <Fact>
+    Public Sub SalirClosesTheBookUpdateFromExcelOpenedFromTheMenu()
+        Dim shown As Integer = 0
+        ' Salir is pressed the first time the update is seen; seen again, it is closed and the test fails.
+        Using salir As New ModalAnswerer(Function(f)
+                                             If TypeOf f IsNot eBOOK.frmUpdateExcel Then Return False
+                                             shown += 1
+                                             If shown = 1 Then DirectCast(f, eBOOK.frmUpdateExcel).btnSalir1.PerformClick()
+                                             Return shown = 1
+                                         End Function), menu As xEBM100012 = OpenMenu()
+            menu.mnuDD_BookUpdateFromExcelBarButtonItem.PerformClick()
+            Assert.Empty(menu.MdiChildren)
+        End Using
+        Assert.Equal(1, shown)
     End Sub
 
     ''' <summary>The descriptions of the eBOOK menu's bitácora entries.</summary>
@@ -459,6 +479,27 @@ Public Class Issue9Tests
         Dim messages As List(Of String) = UpdateBook("BOOK CON COLUMNA NUEVA", more, zap:=False)
         Assert.Contains(messages, Function(m) m.Contains("No fue posible grabar los renglones"))
         Assert.DoesNotContain(messages, Function(m) m.Contains("actualizado correctamente"))
+    End Sub
+    <Fact>
+    Public Sub ExcelImportOffersNoVirtualBookToUpdate()
+        For Each book In {(Name:="LIBRO CON IMPORTACION", Virtual:=0), (Name:="LIBRO VIRTUAL CON IMPORTACION", Virtual:=1)}
+            Sys($"INSERT INTO dbCONF_BLOQ (DES_BLOQ, BOOKVIRTUAL, CVE_DOC) VALUES ('{book.Name}', {book.Virtual}, 1)")
+            Sys($"INSERT INTO dbCONF_IMPORT (BOOKCODE) SELECT CVE_BLOQ FROM dbCONF_BLOQ WHERE DES_BLOQ = '{book.Name}'")
+        Next
+        Dim offered As New List(Of String)
+        Using lookup As New ModalAnswerer(Function(f)
+                                              If TypeOf f Is Forms.Generic.FRM_AyudaF4 Then offered.AddRange(DirectCast(f, Forms.Generic.FRM_AyudaF4).grdLista.Rows.
+                                                  Cast(Of DataGridViewRow).Select(Function(r) DirectCast(r.DataBoundItem, DataRowView)("DES_BLOQ").ToString))
+                                              Return False
+                                          End Function), menu As xEBM100012 = OpenMenu()
+            menu.mnuDC_ExcelImportBarButtonItem.PerformClick()
+            Dim import = Child(Of eBOOK.frmExcelImportTrad)(menu)
+            NextPage(import.WizardControl1)
+            import.rdoUpdateBook.Checked = True
+            MainWindowData.PressKey(import.txtBook, Keys.F4)
+        End Using
+        Assert.Contains("LIBRO CON IMPORTACION", offered)
+        Assert.DoesNotContain("LIBRO VIRTUAL CON IMPORTACION", offered)
     End Sub
 #End Region
 

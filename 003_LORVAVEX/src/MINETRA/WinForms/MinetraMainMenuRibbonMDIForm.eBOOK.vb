@@ -24,14 +24,24 @@ Namespace MINETRA.WinForms
                         ShowOptionForm(New Global.LORVAVEX.eBOOK.frmExcelImportTrad)
                     Case "ABAB"
                         ShowOptionForm(New Global.LORVAVEX.eBOOK.frmFileVirtualBook)
-                    Case "DD"
-                        ShowOptionForm(New Global.LORVAVEX.eBOOK.frmUpdateExcel)
-                    Case "DF"
-                        ShowOptionForm(New Global.LORVAVEX.eBOOK.frmUpdateBookFromBook)
+                    Case "DD", "DF"
+                        ' Shown as dialogs: their Salir buttons close them by their DialogResult (Cancel).
+                        Using UpdateForm As Form = If(optionCode = "DD", CType(New Global.LORVAVEX.eBOOK.frmUpdateExcel, Form), New Global.LORVAVEX.eBOOK.frmUpdateBookFromBook)
+                            UpdateForm.ShowDialog(Me)
+                        End Using
                     Case "DG"
                         ShowOptionForm(New Global.LORVAVEX.eBOOK.EP150010)
                     Case "EA"
                         ShowOptionForm(New Global.LORVAVEX.eBOOK.frmConsolidation)
+                    Case "AG"
+                        ' Configuración General: the F5 general configuration.
+                        PerfomEstuderGeneralConfiguration()
+                    Case "UA"
+                        ' Configuración de Usuarios: the F8 users.
+                        PerformABCPForm()
+                    Case "FB"
+                        ' Permisos de Menú (Usuario): the F2 menu permissions of a user.
+                        PerformMenuPermitionForm(Global.LORVAVEX.ESTUDER.xESC100015.PermitionMode.Usuario)
                     Case "FC"
                         ' Permisos Menú (Grupos): the F2 menu permissions of a group.
                         PerformMenuPermitionForm(Global.LORVAVEX.ESTUDER.xESC100015.PermitionMode.Grupo)
@@ -44,8 +54,8 @@ Namespace MINETRA.WinForms
                     Case "ABI"
                         ' Configuración de Agendas: the Alt+A schedule.
                         PerformScheduleForm()
-                    Case "GAL"
-                        ' Actualizar Menús de Proyecto: the F12 menu configuration.
+                    Case "GAL", "FA"
+                        ' Actualizar Menús de Proyecto and Menú de Opciones: the F12 menu configuration.
                         Using MenuConfigForm As New Global.LORVAVEX.ESTUDER.xESC100013
                             MenuConfigForm.ShowDialog()
                         End Using
