@@ -9,7 +9,7 @@ Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks
 
 ''' <summary>
-''' The eBOOK processes of issue 10 (jobs J24-J29) through their own windows on books made here: update a book
+''' The eBOOK processes through their own windows on books made here: update a book
 ''' from an Excel sheet or from another book, formula recalculation, chart-of-accounts consolidation, the
 ''' template header pages editor and the common template prompts control. The F4 lookups, the name dialog and
 ''' the message boxes the windows open are answered by <see cref="Modals"/>.
@@ -149,7 +149,7 @@ Public Class EbookProcessTests
     End Class
 #End Region
 
-#Region "J24 frmUpdateExcel"
+#Region "frmUpdateExcel"
     <Fact>
     Public Sub UpdateExcelWritesTheSheetColumnIntoTheBookByKey()
         Dim book As CLS_BookInfo = MakeBook("PRECIOS DESDE EXCEL", {Fld("CLAVE", "CLAVE"), Fld("PRECIO", "NUMERO", letra:="A")})
@@ -202,7 +202,7 @@ Public Class EbookProcessTests
     End Sub
 #End Region
 
-#Region "J25 frmUpdateBookFromBook"
+#Region "frmUpdateBookFromBook"
     ''' <summary>Source book CLAVE/PRECIO (A 10, B 20, C 30 plus repeated) and target book CODIGO/COSTO (B 2, C 3, D 4).</summary>
     Private Function SourceAndTarget(repeatKey As Boolean, targetCostType As String) As CLS_BookInfo()
         Dim source As CLS_BookInfo = MakeBook("ORIGEN " & Guid.NewGuid().ToString("N").Substring(0, 6), {Fld("CLAVE", "CLAVE"), Fld("PRECIO", "NUMERO", letra:="A")})
@@ -273,7 +273,7 @@ Public Class EbookProcessTests
     End Sub
 #End Region
 
-#Region "J26 EP150010"
+#Region "EP150010"
     ''' <summary>
     ''' An invoice book: header TIPOCAMBIO (A), DESCUENTO (B), NETO = ABS(B-A*100)+A/4 (a function whose name holds
     ''' the letters, variables past the 9th character); detail CANTIDAD (C) and PESO (H) totalizable, PRECIO (D),
@@ -333,7 +333,7 @@ Public Class EbookProcessTests
     End Sub
 #End Region
 
-#Region "J27 frmConsolidation"
+#Region "frmConsolidation"
     Private Shared ReadOnly ChartFields As Object()() =
         {"cuenta", "descuenta", "tipoinf", "nivel", "depto", "desdepto", "cuentadepto", "cta1", "cta2", "cta3", "cta4", "cta5", "cta6", "cta7", "cta8"}.
         Select(Function(n) Fld(n, "TEXTO")).ToArray()
@@ -409,7 +409,7 @@ Public Class EbookProcessTests
     End Sub
 #End Region
 
-#Region "J28 frmPages, J29 CTRL_COMMONTEMPLATEPROMPTS"
+#Region "frmPages, CTRL_COMMONTEMPLATEPROMPTS"
     ''' <summary>Pages GENERAL (1), DATOS (2) and NOTAS (3) of a template header with their tabs, in frmPages.</summary>
     Private Shared Function PagesForm(tabs As TabControl) As frmPages
         Dim pages As New List(Of CLS_TemplateHeaderPageInfo)

@@ -9,7 +9,7 @@ Imports LORVAVEX.MINETRA.WinForms
 Imports LORVAVEX.MINETRA.WinForms.Chk_Net
 
 ''' <summary>
-''' The program's start (My/MyApplication.vb, jobs J1 and J2): the splash, CHK_NET when there is no project,
+''' The program's start (My/MyApplication.vb): the splash, CHK_NET when there is no project,
 ''' the licence that is not there and the licence server stand-in that refuses, and the steps behind the
 ''' licence (general configuration, culture and theme from the Estuder configuration, the directory login).
 ''' No test reaches a MessageBox.

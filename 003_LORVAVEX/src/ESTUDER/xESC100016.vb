@@ -106,7 +106,7 @@ Namespace ESTUDER
             nudOrden.Value = Math.Min(parent.Nodes.Count + 1, CInt(nudOrden.Maximum))
             cboOpcion.SelectedIndex = -1
             EnableEdit(True)
-            lblEstado.Text = $"Nuevo {Choose(level, "página", "grupo", "botón")} en: {parent.Text}"
+            lblEstado.Text = $"{Choose(level, "Nueva página", "Nuevo grupo", "Nuevo botón")} en: {parent.Text}"
             txtDescripcion.Focus()
         End Sub
 

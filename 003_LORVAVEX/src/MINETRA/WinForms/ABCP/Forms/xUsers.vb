@@ -102,10 +102,12 @@ Namespace MINETRA.WinForms.ABCP.Forms
                         MessageBox.Show("Capture el login y las iniciales del usuario.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Return
                     End If
+                    ' The number each box shows, within its range: under Mono the first number typed into a box is not yet in its Value.
+                    Dim Shown = Function(box As NumericUpDown) CInt(Math.Max(box.Minimum, Math.Min(box.Maximum, CDec(Val(box.Text)))))
                     Dim user As New CLS_USUARIO With {
                         .ID = EditingId, .Login = LoginTextBox.Text.Trim, .Password = PasswordTextBox.Text, .Nombre = NameTextBox.Text.Trim,
-                        .Iniciales = InitialsTextBox.Text.Trim, .Correo = MailTextBox.Text.Trim, .Nivel = CInt(LevelNumericUpDown.Value),
-                        .PositionCode = CInt(PositionNumericUpDown.Value), .GroupCode = CInt(GroupNumericUpDown.Value)}
+                        .Iniciales = InitialsTextBox.Text.Trim, .Correo = MailTextBox.Text.Trim, .Nivel = Shown(LevelNumericUpDown),
+                        .PositionCode = Shown(PositionNumericUpDown), .GroupCode = Shown(GroupNumericUpDown)}
                     Dim UserBal As New CLS_User
                     If EditingId = 0 Then
                         UserBal.AddUser(user)

@@ -10,11 +10,11 @@ Imports LORVAVEX.PROCNASA.Classes
 
 ''' <summary>
 ''' The main window's keys F5 (general configuration), F8 (users), F11 (backup), F1 (documentation), Alt+A
-''' (schedule) and its training area (jobs J13, J14, J16, J17, J18, J20), each through the window's own
+''' (schedule) and its training area, each through the window's own
 ''' entry. The windows and message boxes they open are answered and closed from a timer.
 ''' </summary>
 <Collection("SqlServer")>
-Public Class Issue7Tests
+Public Class ConfigurationKeysTests
     Private ReadOnly db As SqlServerFixture
 
     Public Sub New(fixture As SqlServerFixture)
@@ -149,6 +149,29 @@ Public Class Issue7Tests
         Finally
             CloseWindow(window)
             db.Query("DELETE FROM dbUSUARIOS WHERE LOGINPW = 'PRUEBAF8'", pass)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub F8SavesThePositionAndGroupTypedForTheFirstUserAfterItOpens()
+        Dim window As xESM100010 = OpenWindow()
+        Try
+            WithModals(Sub() Press(window, Keys.F8),
+                Function(f)
+                    Dim form As xUsers = TryCast(f, xUsers)
+                    If form Is Nothing Then f.Close() : Return True
+                    form.LoginTextBox.Text = "PRUEBAPUESTO"
+                    form.InitialsTextBox.Text = "PP"
+                    ' Typed into the boxes' text, as the keys do.
+                    form.PositionNumericUpDown.Controls.OfType(Of TextBox).Single().Text = "3"
+                    form.GroupNumericUpDown.Controls.OfType(Of TextBox).Single().Text = "5"
+                    Return Finish(form, AddressOf form.SaveButton.PerformClick)
+                End Function)
+            Dim user As CLS_USUARIO = CLS_USUARIO.GetUsuaurioByLogin_("PRUEBAPUESTO")
+            Assert.Equal({3, 5}, {user.PositionCode, user.GroupCode})
+        Finally
+            CloseWindow(window)
+            db.Query("DELETE FROM dbUSUARIOS WHERE LOGINPW = 'PRUEBAPUESTO'", PROCNASA.[GLOBAL].CONFIG.PassConnectionString)
         End Try
     End Sub
 

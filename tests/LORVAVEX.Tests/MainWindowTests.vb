@@ -6,12 +6,12 @@ Imports LORVAVEX.PROCNASA
 Imports LORVAVEX.MINETRA.WinForms.ABCP.Forms
 
 ''' <summary>
-''' The main window xESM100010 opens for a user (job J3) behind the licence, set up as the start does:
-''' the permitted menu tree with its icons, the ribbon, the shortcuts, the alerts (J21), the satellite and
+''' The main window xESM100010 opens for a user behind the licence, set up as the start does:
+''' the permitted menu tree with its icons, the ribbon, the shortcuts, the alerts, the satellite and
 ''' product checks, the duplicate-session warning, the project permission and the login dialog.
 ''' </summary>
 <Collection("SqlServer")>
-Public Class Issue4Tests
+Public Class MainWindowTests
     Private ReadOnly db As SqlServerFixture
 
     Public Sub New(fixture As SqlServerFixture)
@@ -42,7 +42,7 @@ Public Class Issue4Tests
     End Function
 
     <Fact>
-    Public Sub J3_TheWindowOpensWithExactlyThePermittedMenuTreeAndItsIcons()
+    Public Sub TheWindowOpensWithExactlyThePermittedMenuTreeAndItsIcons()
         Using data As New MainWindowData(db, "41"), answers As New ModalAnswerer
             Dim w As xESM100010 = MainWindowData.Open()
             Try
@@ -63,7 +63,7 @@ Public Class Issue4Tests
     End Sub
 
     <Fact>
-    Public Sub J3_TheRibbonShowsThePermittedButtonsAndHidesEmptyGroupsAndPages()
+    Public Sub TheRibbonShowsThePermittedButtonsAndHidesEmptyGroupsAndPages()
         Using data As New MainWindowData(db, "42"), answers As New ModalAnswerer
             Dim w As xESM100010 = MainWindowData.Open()
             Try
@@ -86,7 +86,7 @@ Public Class Issue4Tests
     End Sub
 
     <Fact>
-    Public Sub J3_TheUserSeesItsOwnShortcutsWithTheOptionsIcon()
+    Public Sub TheUserSeesItsOwnShortcutsWithTheOptionsIcon()
         Using data As New MainWindowData(db, "43"), answers As New ModalAnswerer
             Dim w As xESM100010 = MainWindowData.Open()
             Try
@@ -102,7 +102,7 @@ Public Class Issue4Tests
     End Sub
 
     <Fact>
-    Public Sub J21_PendingAlertsShowInTheStatusBarAndTheListAttendsThem()
+    Public Sub PendingAlertsShowInTheStatusBarAndTheListAttendsThem()
         Using data As New MainWindowData(db, "44"), answers As New ModalAnswerer
             Dim w As xESM100010 = MainWindowData.Open()
             Try
@@ -128,7 +128,7 @@ Public Class Issue4Tests
     End Sub
 
     <Fact>
-    Public Sub J3_AnExpiredSatelliteHasItsMenusDisabledAndTheLicenceAlertsAreShown()
+    Public Sub AnExpiredSatelliteHasItsMenusDisabledAndTheLicenceAlertsAreShown()
         Dim started As New List(Of Integer)
         Using data As New MainWindowData(db, "45"), answers As New ModalAnswerer
             Satellite("COMPRAS", "1.0", Now.AddDays(-20))
@@ -163,7 +163,7 @@ Public Class Issue4Tests
     End Sub
 
     <Fact>
-    Public Sub J3_AnOutdatedProductOpensTheProductsDialogAndIsLockedWhenNotUpdated()
+    Public Sub AnOutdatedProductOpensTheProductsDialogAndIsLockedWhenNotUpdated()
         Dim products As Integer = 0
         Dim answer As Func(Of Form, Boolean) = Function(f)
                                                    Dim dialog As XtraFormProducts = TryCast(f, XtraFormProducts)
@@ -189,7 +189,7 @@ Public Class Issue4Tests
     End Sub
 
     <Fact>
-    Public Sub J3_ASecondSessionOfTheSameLoginGetsTheWarning()
+    Public Sub ASecondSessionOfTheSameLoginGetsTheWarning()
         Dim warning As String = Nothing
         Dim answer As Func(Of Form, Boolean) = Function(f)
                                                    If TypeOf f Is ESTUDER.frmMessage Then warning = CType(f, ESTUDER.frmMessage).lblInfo.Text
@@ -210,7 +210,7 @@ Public Class Issue4Tests
     End Sub
 
     <Fact>
-    Public Sub J3_AUserWithoutPermissionToTheProjectIsOfferedTheSwitchAndThenLeaves()
+    Public Sub AUserWithoutPermissionToTheProjectIsOfferedTheSwitchAndThenLeaves()
         Dim switches As Integer = 0
         Dim answer As Func(Of Form, Boolean) = Function(f)
                                                    If TypeOf f Is ESTUDER.xESP110011 Then switches += 1
@@ -234,7 +234,7 @@ Public Class Issue4Tests
     End Sub
 
     <Fact>
-    Public Sub J3_WithNobodySignedInTheLoginDialogAsksForTheUser()
+    Public Sub WithNobodySignedInTheLoginDialogAsksForTheUser()
         Using data As New MainWindowData(db, "49")
             ' A wrong password is refused in the dialog; the right one opens the window for that user.
             [GLOBAL].gUsuario = Nothing

@@ -6,11 +6,11 @@ Imports LORVAVEX.PROCNASA
 Imports LORVAVEX.MINETRA.WinForms.ABCP.Forms
 
 ''' <summary>
-''' The main window's own jobs (issue 5), each from its entry in the open window: shortcuts (J5), password
-''' change (J6), bitácora (J7), about (J8), close = log out and login (J9), project switch with F9 (J15).
+''' The main window's own jobs, each from its entry in the open window: shortcuts, password
+''' change, bitácora, about, close = log out and login, project switch with F9.
 ''' </summary>
 <Collection("SqlServer")>
-Public Class Issue5Tests
+Public Class MainWindowSessionTests
     Private ReadOnly db As SqlServerFixture
 
     Public Sub New(fixture As SqlServerFixture)
@@ -66,7 +66,7 @@ Public Class Issue5Tests
     End Function
 
     <Fact>
-    Public Sub J5_NewShortcutsFromTheNavBarLinkAndTheContextMenu()
+    Public Sub NewShortcutsFromTheNavBarLinkAndTheContextMenu()
         Dim file As String = Path.Combine(db.DataFolder, "informe.txt")
         IO.File.WriteAllText(file, "informe")
         Using data As New MainWindowData(db, "51")
@@ -96,7 +96,7 @@ Public Class Issue5Tests
     End Sub
 
     <Fact>
-    Public Sub J5_OpenPropertiesAndDeleteFromTheShortcutsContextMenu()
+    Public Sub OpenPropertiesAndDeleteFromTheShortcutsContextMenu()
         Dim script As String = Path.Combine(db.DataFolder, "abre.sh")
         Dim output As String = script & ".out"
         IO.File.WriteAllText(script, "#!/bin/sh" & vbLf & "echo abierto > """ & output & """" & vbLf)
@@ -152,7 +152,7 @@ Public Class Issue5Tests
     End Sub
 
     <Fact>
-    Public Sub J6_ChangePasswordFromTheApplicationMenu()
+    Public Sub ChangePasswordFromTheApplicationMenu()
         Using data As New MainWindowData(db, "53")
             Dim w As xESM100010 = MainWindowData.Open()
             Try
@@ -207,7 +207,7 @@ Public Class Issue5Tests
     End Sub
 
     <Fact>
-    Public Sub J7_TheBitacoraListsTheAuditLog()
+    Public Sub TheBitacoraListsTheAuditLog()
         Using data As New MainWindowData(db, "54")
             Dim w As xESM100010 = MainWindowData.Open()
             Try
@@ -231,7 +231,7 @@ Public Class Issue5Tests
     End Sub
 
     <Fact>
-    Public Sub J8_AboutShowsTheProgramVersionUserAndProject()
+    Public Sub AboutShowsTheProgramVersionUserAndProject()
         Using data As New MainWindowData(db, "55")
             Dim w As xESM100010 = MainWindowData.Open()
             Try
@@ -248,7 +248,7 @@ Public Class Issue5Tests
     End Sub
 
     <Fact>
-    Public Sub J9_ClosingLogsOutAndALoginReloadsTheWindowForThatUser()
+    Public Sub ClosingLogsOutAndALoginReloadsTheWindowForThatUser()
         Using data As New MainWindowData(db, "56")
             Dim pass As String = [GLOBAL].CONFIG.PassConnectionString
             ' Another user, who by its position may run only Compras > Pedidos.
@@ -286,7 +286,7 @@ Public Class Issue5Tests
     End Sub
 
     <Fact>
-    Public Sub J9_AltZWithACancelledLoginOrTheDirectoryLoginLetsTheWindowClose()
+    Public Sub AltZWithACancelledLoginOrTheDirectoryLoginLetsTheWindowClose()
         Dim folder As String = Environment.CurrentDirectory
         Using data As New MainWindowData(db, "57")
             ' Alt+Z: the exit is recorded and the login offered; cancelled, the window closes.
@@ -380,7 +380,7 @@ Public Class Issue5Tests
     End Function
 
     <Fact>
-    Public Sub J15_F9SwitchesToAnotherProjectUpgradingItsDatabases()
+    Public Sub F9SwitchesToAnotherProjectUpgradingItsDatabases()
         Dim original As BusinessLayer.CLS_Config99 = [GLOBAL].CONFIG
         Using data As New MainWindowData(db, "58")
             Dim second = SecondProject(data, 958)
@@ -427,7 +427,7 @@ Public Class Issue5Tests
     End Sub
 
     <Fact>
-    Public Sub J15_SwitchingWithoutPermissionOrWithoutALoginThereIsRefused()
+    Public Sub SwitchingWithoutPermissionOrWithoutALoginThereIsRefused()
         Dim original As BusinessLayer.CLS_Config99 = [GLOBAL].CONFIG
         Using data As New MainWindowData(db, "59")
             Dim second = SecondProject(data, 959)

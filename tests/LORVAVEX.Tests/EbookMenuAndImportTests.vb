@@ -7,14 +7,14 @@ Imports NPOI.HSSF.UserModel
 Imports NPOI.SS.UserModel
 
 ''' <summary>
-''' The eBOOK administration menu xEBM100012 (J30) and the two imports it opens: a book from an Excel or
-''' DBF file (frmExcelImportTrad, J22) and a virtual book from a file (frmFileVirtualBook, J23). The menu
+''' The eBOOK administration menu xEBM100012 and the two imports it opens: a book from an Excel or
+''' DBF file (frmExcelImportTrad) and a virtual book from a file (frmFileVirtualBook). The menu
 ''' is opened behind the licence as the main window's F6 does, the entries are clicked, and the wizards
 ''' are paged with their Next button on small files each test writes. Message boxes and the F4 lookup
 ''' are answered from a timer (Modals).
 ''' </summary>
 <Collection("SqlServer")>
-Public Class Issue9Tests
+Public Class EbookMenuAndImportTests
     Implements IDisposable
 
     Private ReadOnly db As SqlServerFixture
@@ -45,7 +45,7 @@ Public Class Issue9Tests
     End Function
 
     Private Function NewPath(extension As String) As String
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "lorvavex-i9-" & Guid.NewGuid().ToString("N"))
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "lorvavex-import-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         m_Folders.Add(folder)
         Return Path.Combine(folder, "datos" & extension)
@@ -197,7 +197,7 @@ Public Class Issue9Tests
     End Class
 #End Region
 
-#Region "J30 xEBM100012"
+#Region "xEBM100012"
     <Fact>
     Public Sub MenuEntriesOpenTheFormsOfTheirCodesAndLogTheEntry()
         Dim logged As Integer = Bitacora().Count
@@ -292,7 +292,7 @@ Public Class Issue9Tests
     End Function
 #End Region
 
-#Region "J22 frmExcelImportTrad"
+#Region "frmExcelImportTrad"
     <Fact>
     Public Sub ExcelImportCreatesABookThenAddsAndReplacesItsRows()
         Dim file As String = WriteXls({"Ventas", "Otra"},
@@ -503,7 +503,7 @@ Public Class Issue9Tests
     End Sub
 #End Region
 
-#Region "J23 frmFileVirtualBook"
+#Region "frmFileVirtualBook"
     <Fact>
     Public Sub VirtualBookFromADbfFileHasItsTablesKeyColumnsAndConfiguration()
         ' A template made on its own (as the template configuration does) keeps template and book keys apart.

@@ -7,7 +7,7 @@ Imports LORVAVEX.PROCNASA
 ''' ribbon configuration and F6 eBOOK administration, each followed by the window's rebuild.
 ''' </summary>
 <Collection("SqlServer")>
-Public Class Issue6Tests
+Public Class AdministrationKeysTests
     Private ReadOnly db As SqlServerFixture
 
     Public Sub New(fixture As SqlServerFixture)
@@ -99,7 +99,7 @@ Public Class Issue6Tests
                     Sub(f)
                         f.MenuTreeView.SelectedNode = f.MenuTreeView.Nodes(0)
                         f.btnNuevo.PerformClick()
-                        f.txtClave.Text = "I6-F12"
+                        f.txtClave.Text = "AK-F12"
                         f.txtOpcion.Text = "Opción de F12"
                         f.cboTipo.SelectedIndex = f.cboTipo.FindStringExact(MOD_ACTION_TYPESx.BOOK)
                         ' F4 in the file box opens the book help of the type.
@@ -115,7 +115,7 @@ Public Class Issue6Tests
                 MainWindowData.PressKey(window, Keys.F12)
                 Assert.Equal({"xESC100013: Configuración del menú", "FRM_AyudaF4: Ayuda de Books"}, driver.Seen.ToArray)
 
-                Dim item As DataRow = CLS_ITEMS.GetItemByClave_("I6-F12")
+                Dim item As DataRow = CLS_ITEMS.GetItemByClave_("AK-F12")
                 Dim options As DataTable = CLS_ITEMS.GetItemOptions_(CInt(item("ID")), False)
                 Assert.Equal(MOD_ACTION_TYPESx.BOOK, options.Rows(0)("TIPO02").ToString)
                 Assert.Equal(book.ToString, options.Rows(0)("ARCHIVO01").ToString)
@@ -141,23 +141,23 @@ Public Class Issue6Tests
                     f.txtArchivo.Text = archivo
                     f.btnGuardar.PerformClick()
                 End Sub
-            save("I6-AR", path)
+            save("AK-AR", path)
             IO.File.Delete(path)
             f.txtDescripcion.Text = "Sin el archivo a la mano"
             f.btnGuardar.PerformClick()
-            save("I6-AR2", path)
+            save("AK-AR2", path)
             Application.DoEvents()
             Assert.Equal($"MessageBoxForm: Configuración del menú - No encuentro el archivo: {path}. Elíjalo con F4.", driver.Seen.Single)
         End Using
-        Dim files As DataTable = CLS_ITEMS_FILE.GetAllFiles_(CInt(CLS_ITEMS.GetItemByClave_("I6-AR")("ID")))
+        Dim files As DataTable = CLS_ITEMS_FILE.GetAllFiles_(CInt(CLS_ITEMS.GetItemByClave_("AK-AR")("ID")))
         Assert.Equal("manual", Text.Encoding.ASCII.GetString(CType(files.Rows(0)("FILE01"), Byte())))
         Assert.Equal("Sin el archivo a la mano", files.Rows(0)("DESCLG01").ToString)
-        Assert.Null(CLS_ITEMS.GetItemByClave_("I6-AR2"))
+        Assert.Null(CLS_ITEMS.GetItemByClave_("AK-AR2"))
     End Sub
 
     <Fact>
     Public Sub F2RemovingAPermissionHidesTheOptionFromTheMenu()
-        Dim id As Integer = NewOption("I6-F2")
+        Dim id As Integer = NewOption("AK-F2")
         WithMainWindow(1,
             Sub(window, driver)
                 Assert.True(InMenu(window, id))
@@ -178,36 +178,41 @@ Public Class Issue6Tests
 
     <Fact>
     Public Sub CtrlRAddsARibbonButtonThatAppearsInTheRibbon()
-        Dim id As Integer = NewOption("I6-CR")
-        WithMainWindow(1,
-            Sub(window, driver)
-                driver.On(Of xESC100016)(
-                    Sub(f)
-                        f.btnNuevaPagina.PerformClick()
-                        f.txtDescripcion.Text = "Página I6"
-                        f.btnGuardar.PerformClick()
-                        f.btnNuevoGrupo.PerformClick()
-                        f.txtDescripcion.Text = "Grupo I6"
-                        f.btnGuardar.PerformClick()
-                        f.btnNuevoBoton.PerformClick()
-                        f.cboOpcion.SelectedValue = id
-                        f.btnGuardar.PerformClick()
-                        Assert.Equal("Opción I6-CR", f.RibbonTreeView.SelectedNode.Text)
-                        Assert.Equal(3, f.RibbonTreeView.SelectedNode.Level)
-                    End Sub)
-                MainWindowData.PressKey(window, Keys.Control Or Keys.R)
-                Assert.Equal({"xESC100016: Configuración del ribbon"}, driver.Seen.ToArray)
-                Dim page As DevExpress.XtraBars.Ribbon.RibbonPage = window.RibbonControl.Pages.Cast(Of DevExpress.XtraBars.Ribbon.RibbonPage).Single(Function(p) p.Text = "Página I6")
-                Assert.Equal("Grupo I6", page.Groups(0).Text)
-                Assert.Equal(id, CInt(page.Groups(0).ItemLinks.Single.Item.Tag))
-            End Sub)
+        Dim id As Integer = NewOption("AK-CR")
+        Try
+            WithMainWindow(1,
+                Sub(window, driver)
+                    driver.On(Of xESC100016)(
+                        Sub(f)
+                            f.btnNuevaPagina.PerformClick()
+                            f.txtDescripcion.Text = "Página AK"
+                            f.btnGuardar.PerformClick()
+                            f.btnNuevoGrupo.PerformClick()
+                            f.txtDescripcion.Text = "Grupo AK"
+                            f.btnGuardar.PerformClick()
+                            f.btnNuevoBoton.PerformClick()
+                            f.cboOpcion.SelectedValue = id
+                            f.btnGuardar.PerformClick()
+                            Assert.Equal("Opción AK-CR", f.RibbonTreeView.SelectedNode.Text)
+                            Assert.Equal(3, f.RibbonTreeView.SelectedNode.Level)
+                        End Sub)
+                    MainWindowData.PressKey(window, Keys.Control Or Keys.R)
+                    Assert.Equal({"xESC100016: Configuración del ribbon"}, driver.Seen.ToArray)
+                    Dim page As DevExpress.XtraBars.Ribbon.RibbonPage = window.RibbonControl.Pages.Cast(Of DevExpress.XtraBars.Ribbon.RibbonPage).Single(Function(p) p.Text = "Página AK")
+                    Assert.Equal("Grupo AK", page.Groups(0).Text)
+                    Assert.Equal(id, CInt(page.Groups(0).ItemLinks.Single.Item.Tag))
+                End Sub)
+        Finally
+            ' The ribbon's other tests see only their own pages.
+            db.Query($"DELETE FROM dbRIBBONCONF WHERE DESCRIPTION IN ('Página AK', 'Grupo AK') OR MENUOPTIONID = {id}")
+        End Try
     End Sub
 
     <Fact>
     Public Sub F6OpensTheEBookMenuAndTheMenusAreRebuiltWhenItCloses()
         WithMainWindow(1,
             Sub(window, driver)
-                Dim id As Integer = NewOption("I6-F6")
+                Dim id As Integer = NewOption("AK-F6")
                 Assert.False(InMenu(window, id))
                 driver.On(Of xEBM100012)(Sub(f) Assert.True(f.Visible))
                 MainWindowData.PressKey(window, Keys.F6)
@@ -230,10 +235,10 @@ Public Class Issue6Tests
 
     <Fact>
     Public Sub PositionAndGroupPermissionsAreEditedLikeTheUsersAndSavedOverTheExistingOnes()
-        db.Query("INSERT INTO dbUSUARIOS (LOGINPW, NOMBREPW, NIVELPW, INICPW, PUESTOPW, GRUPOPW) VALUES ('I6PUESTO', 'Puesto', 2, 'I6P', 61, 62)",
+        db.Query("INSERT INTO dbUSUARIOS (LOGINPW, NOMBREPW, NIVELPW, INICPW, PUESTOPW, GRUPOPW) VALUES ('AKPUESTO', 'Puesto', 2, 'AKP', 61, 62)",
                  PROCNASA.[GLOBAL].CONFIG.PassConnectionString)
-        Dim menu As Integer = (New CLS_ITEMS With {.Clave = "I6-PG", .Opcion = "Menú I6", .Descripcion = "", .Activo = False, .Acceso = True}).Insert()
-        Dim opt As Integer = (New CLS_ITEMS With {.Parent = menu, .Clave = "I6-PG.01", .Opcion = "Opción I6", .Descripcion = "", .Activo = True, .Acceso = True}).Insert()
+        Dim menu As Integer = (New CLS_ITEMS With {.Clave = "AK-PG", .Opcion = "Menú AK", .Descripcion = "", .Activo = False, .Acceso = True}).Insert()
+        Dim opt As Integer = (New CLS_ITEMS With {.Parent = menu, .Clave = "AK-PG.01", .Opcion = "Opción AK", .Descripcion = "", .Activo = True, .Acceso = True}).Insert()
         ' Checking an option by hand also checks the menu that holds it.
         Dim check As Action(Of xESC100015, Integer, Boolean) =
             Sub(f, code, value)
@@ -254,7 +259,7 @@ Public Class Issue6Tests
                 Assert.Equal({"xESC100015: Permisos del menú (Puesto)", "xESC100015: Permisos del menú (Puesto)", "xESC100015: Permisos del menú (Grupo)"}, driver.Seen.ToArray)
             End Sub)
 
-        Dim rows As DataTable = (New MINETRA.CoreFoundation.Estuder.BusinessLayer.CLS_MenuPermitions).GetAllUserPermitionsV2("I6P", 61, 62)
+        Dim rows As DataTable = (New MINETRA.CoreFoundation.Estuder.BusinessLayer.CLS_MenuPermitions).GetAllUserPermitionsV2("AKP", 61, 62)
         Assert.Equal({False, True, True}, {"Permiso", "Permiso2", "Permiso3"}.Select(Function(c) CBool(rows.Rows.Find(menu)(c))).ToArray)
         Assert.Equal({False, False, True}, {"Permiso", "Permiso2", "Permiso3"}.Select(Function(c) CBool(rows.Rows.Find(opt)(c))).ToArray)
         Assert.Equal(1, db.Query("SELECT * FROM dbPERMITPUESTO WHERE PUESTOPW=61 AND ID_ITEM=" & opt).Rows.Count)
