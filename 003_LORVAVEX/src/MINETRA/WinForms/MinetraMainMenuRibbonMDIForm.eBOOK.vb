@@ -7,9 +7,9 @@ Namespace MINETRA.WinForms
         ''' <summary>
         ''' Runs the menu entry optionCode of the eBOOK administration menu (xEBM100012); optionName
         ''' is the handler that asks. The entry is logged in the bitácora, then the form of this
-        ''' program the code stands for opens: the eBOOK forms as windows of this one, the forms of
-        ''' the main window's keys as they do there. A code whose form is not part of this program is
-        ''' told to the user.
+        ''' program the code stands for opens: the eBOOK forms as windows of this one (the two book
+        ''' updates as its dialogs), the forms of the main window's keys as they do there. A code whose
+        ''' form is not part of this program is told to the user.
         ''' </summary>
         Public Sub PerformOption(ByVal optionName As String, ByVal optionCode As String)
             If Not bEnableEvents Then Return
