@@ -252,6 +252,31 @@ Public Class EbookProcessTests
     End Sub
 
     <Fact>
+    Public Sub BookUpdatesOpenedFromTheEbookMenuGiveTheMenuBackWhenTheyEndThemselves()
+        Dim books As CLS_BookInfo() = SourceAndTarget(False, "NUMERO")
+        Using ui As New Modals, menu As New xEBM100012
+            menu.Show()
+            ' DF runs a whole update; DD is left with Escape. Other windows are left to ui.
+            Using drive As New ModalAnswerer(Function(f)
+                                                 If TypeOf f Is frmUpdateBookFromBook Then
+                                                     PickSource(f, ui, books(0))
+                                                     PickTarget(f, ui, books(1))
+                                                 ElseIf TypeOf f Is frmUpdateExcel Then
+                                                     MainWindowData.PressKey(f, Keys.Escape)
+                                                 End If
+                                                 Return True
+                                             End Function)
+                menu.mnuDF_BookUpdateFromBookBarButtonItem.PerformClick()
+                Assert.Equal({"Proceso terminado correctamente"}, ui.Messages)
+                Assert.True(menu.Enabled)
+                menu.mnuDD_BookUpdateFromExcelBarButtonItem.PerformClick()
+                Assert.True(menu.Enabled)
+            End Using
+        End Using
+        Assert.Equal({"20", "30", "4"}, Column("SELECT COSTO FROM {0} ORDER BY NUM_DOC", books(1)))
+    End Sub
+
+    <Fact>
     Public Sub UpdateBookFromBookRefusesRepeatedSourceKeysAndMismatchedTypes()
         Dim repeated As CLS_BookInfo() = SourceAndTarget(True, "NUMERO")
         Using form As New frmUpdateBookFromBook, ui As New Modals

@@ -383,7 +383,7 @@ Public Class frmUpdateBookFromBook
                 MessageBox.Show("Proceso terminado correctamente", "Aviso")
                 ' Closes the wizard after a successful update. On failure the form stays open with
                 ' the selections intact.
-                Me.Dispose()
+                Me.Close()
             End If
         End If
     End Sub
@@ -445,7 +445,7 @@ Public Class frmUpdateBookFromBook
     ''' </summary>
     Private Sub frmUpdateBookFromBook_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Keys.Escape Then
-            Me.Dispose()
+            Me.Close()
         End If
         Exit Sub
     End Sub

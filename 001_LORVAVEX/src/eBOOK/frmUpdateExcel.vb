@@ -414,12 +414,12 @@ Public Class frmUpdateExcel
             Me.Cursor = Cursors.WaitCursor
             Try
                 ' Building an empty workbook only tests whether SpreadsheetGear can be loaded. On
-                ' failure the form is disposed.
+                ' failure the form is closed.
                 Dim spreadsheet As SpreadsheetGear.IWorkbook = SpreadsheetGear.Factory.GetWorkbook()
             Catch ex As Exception
                 MessageBox.Show("Para utilizar esta opcion se requiere instalar un archivo DLL." & vbCrLf _
                   & "Por favor descarguelo de la pagina de internet de Minetra, en la seccion 'Descargas'", "Aviso")
-                Me.Dispose()
+                Me.Close()
             Finally
                 Me.Cursor = Cursors.Default
             End Try
@@ -756,7 +756,7 @@ Public Class frmUpdateExcel
 
     Private Sub frmUpdateExcel_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         ' Escape works from any panel because the form has KeyPreview set.
-        If e.KeyCode = Keys.Escape Then Me.Dispose()
+        If e.KeyCode = Keys.Escape Then Me.Close()
     End Sub
 
     Private Sub lstSheet_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstSheet.SelectedIndexChanged
