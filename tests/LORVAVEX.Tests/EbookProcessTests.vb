@@ -238,25 +238,11 @@ Public Class EbookProcessTests
     End Sub
 
     <Fact>
-    Public Sub UpdateBookFromBookCopiesTheSourceFieldIntoTheTargetByKey()
-        Dim books As CLS_BookInfo() = SourceAndTarget(False, "NUMERO")
-        Using form As New frmUpdateBookFromBook, ui As New Modals
-            form.Show()
-            PickSource(form, ui, books(0))
-            Assert.True(form.pnlAreaTrabajo2.Enabled)
-            PickTarget(form, ui, books(1))
-            Assert.Equal({"Proceso terminado correctamente"}, ui.Messages)
-            Assert.True(form.IsDisposed)
-        End Using
-        Assert.Equal({"20", "30", "4"}, Column("SELECT COSTO FROM {0} ORDER BY NUM_DOC", books(1)))
-    End Sub
-
-    <Fact>
     Public Sub BookUpdatesOpenedFromTheEbookMenuGiveTheMenuBackWhenTheyEndThemselves()
         Dim books As CLS_BookInfo() = SourceAndTarget(False, "NUMERO")
         Using ui As New Modals, menu As New xEBM100012
             menu.Show()
-            ' DF runs a whole update; DD is left with Escape. Other windows are left to ui.
+            ' DF copies the source field into the target by key; DD is left with Escape. Other windows are left to ui.
             Using drive As New ModalAnswerer(Function(f)
                                                  If TypeOf f Is frmUpdateBookFromBook Then
                                                      PickSource(f, ui, books(0))
