@@ -246,6 +246,7 @@ Public Class EbookProcessTests
             Using drive As New ModalAnswerer(Function(f)
                                                  If TypeOf f Is frmUpdateBookFromBook Then
                                                      PickSource(f, ui, books(0))
+                                                     Assert.True(DirectCast(f, frmUpdateBookFromBook).pnlAreaTrabajo2.Enabled)
                                                      PickTarget(f, ui, books(1))
                                                  ElseIf TypeOf f Is frmUpdateExcel Then
                                                      MainWindowData.PressKey(f, Keys.Escape)
