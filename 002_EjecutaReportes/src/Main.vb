@@ -106,6 +106,7 @@ Module Main
 
                 Else
                     MessageBox.Show("El usuario no existe")
+                    Exit Sub
                 End If
 
             Else

@@ -121,6 +121,27 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub WrongPasswordEndsAtTheMessageWithoutRunningTheReport()
+        Dim id As Integer = NewReport("RptSinUsuario")
+        Dim config As BusinessLayer.CLS_Config99 = [GLOBAL].CONFIG
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim folder As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = db.DataFolder
+        Try
+            Using answers As New ModalAnswerer(AddressOf ModalAnswerer.AnswerOkOrYes, True)
+                GetType(EjecutaReportes.WSxml.ServicioEscribeXML).Assembly.EntryPoint.Invoke(Nothing, {New String() {Login, "otra", id.ToString}})
+                Application.DoEvents()
+                Assert.Equal({": El usuario no existe"}, answers.Seen)
+            End Using
+        Finally
+            Environment.CurrentDirectory = folder
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+            SqlServerFixture.UseConfig(config)
+        End Try
+        Assert.Null(rs.StoredReport("RptSinUsuario"))
+    End Sub
+
+    <Fact>
     Public Sub TemporaryReportXmlIsWrittenShownAndDeleted()
         Dim ws As New EjecutaReportes.WSxml.ServicioEscribeXML With {.Url = rs.BaseUrl & "/WS_EscribeXML/Service1.asmx"}
         Dim ds As New DataSet("dsReporte")
