@@ -289,14 +289,16 @@ Public Class EbookProcessTests
     ''' <summary>
     ''' An invoice book: header TIPOCAMBIO (A), DESCUENTO (B), NETO = ABS(B-A*100)+A/4 (a function whose name holds
     ''' the letters, variables past the 9th character); detail CANTIDAD (C) and PESO (H) totalizable, PRECIO (D),
-    ''' IMPORTE = C*D, IMPORTEMN = E*A (a detail and a header variable). Documents 1 and 2 with two and one detail rows.
+    ''' IMPORTE = C*D, IMPORTEMN = E*A (a detail and a header variable); TASA = 16 (no variable). Documents 1 and 2
+    ''' with two and one detail rows.
     ''' </summary>
     Private Function InvoiceBook(name As String) As CLS_BookInfo
         Dim book As CLS_BookInfo = MakeBook(name, {
             Fld("FOLIO", "CLAVE"), Fld("TIPOCAMBIO", "NUMERO", "E", "A"), Fld("DESCUENTO", "NUMERO", "E", "B"),
             Fld("CANTIDAD", "NUMERO", "D", "C", total:=1), Fld("PRECIO", "NUMERO", "D", "D"),
             Fld("IMPORTE", "NUMERO", "D", "E", "C*D"), Fld("IMPORTEMN", "NUMERO", "D", "F", "E*A"),
-            Fld("NETO", "NUMERO", "E", "G", "ABS(B-A*100)+A/4"), Fld("PESO", "NUMERO", "D", "H", total:=1)})
+            Fld("NETO", "NUMERO", "E", "G", "ABS(B-A*100)+A/4"), Fld("PESO", "NUMERO", "D", "H", total:=1),
+            Fld("TASA", "NUMERO", "E", "I", "16")})
         Exec("INSERT INTO {0} (NUM_DOC, FOLIO, TIPOCAMBIO, DESCUENTO) VALUES (1, 'F1', 20, 7);" &
              "INSERT INTO {0} (NUM_DOC, FOLIO, TIPOCAMBIO, DESCUENTO) VALUES (2, 'F2', 18, 0);" &
              "INSERT INTO {1} (NUM_DOC, CANTIDAD, PRECIO, PESO) VALUES (1, 2, 1.5, 1);" &
@@ -321,6 +323,7 @@ Public Class EbookProcessTests
         Assert.Equal({"5", "4"}, Column("SELECT TOT_CANTIDAD FROM {0} ORDER BY NUM_DOC", book))
         Assert.Equal({"3", "3"}, Column("SELECT TOT_PESO FROM {0} ORDER BY NUM_DOC", book))
         Assert.Equal({"1998", "1804.5"}, Column("SELECT NETO FROM {0} ORDER BY NUM_DOC", book))
+        Assert.Equal({"16", "16"}, Column("SELECT TASA FROM {0} ORDER BY NUM_DOC", book))
         Assert.Equal({"3", "30", "20"}, Column("SELECT IMPORTE FROM {1} ORDER BY CVE_DET", book))
         Assert.Equal({"60", "600", "360"}, Column("SELECT IMPORTEMN FROM {1} ORDER BY CVE_DET", book))
     End Sub

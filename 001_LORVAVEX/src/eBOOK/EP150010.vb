@@ -111,7 +111,7 @@ Partial Public Class EP150010
             For x = 1 To dt.Rows.Count
                 Dim y As Integer = 0
                 Dim i As Integer = 0
-                Dim UsedVars(0) As String
+                Dim UsedVars(-1) As String
                 fields = dt.Rows(x - 1)("FORMULA").ToString.Trim
                 fname = dt.Rows(x - 1)("NOMBRE").ToString.Trim
                 fieldSection = dt.Rows(x - 1)("TIPO_SEC").ToString.Trim
