@@ -492,6 +492,31 @@ Public Class EbookProcessTests
     End Sub
 
     <Fact>
+    Public Sub PagesDeletedInTurnAtTheSameRowStayMarkedAndHidden()
+        Using host As New Form, tabs As New TabControl, ui As New Modals
+            host.Controls.Add(tabs)
+            host.Show()
+            Using form As frmPages = PagesForm(tabs)
+                form.Show()
+                GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, {EventArgs.Empty})
+                Application.DoEvents()
+                SelectRow(form, 2)
+                form.btnUp.PerformClick()
+                ' NOTAS (row 1) is deleted and DATOS moves up into its row: the grid row shows DATOS.
+                SelectRow(form, 1)
+                form.btnBorrar.PerformClick()
+                SelectRow(form, 0)
+                SelectRow(form, 1)
+                Assert.Equal("DATOS", DirectCast(form.PropertyGrid1.SelectedObject, CLS_TemplateHeaderPageInfo).Name)
+                form.btnBorrar.PerformClick()
+                Assert.Equal({"GENERAL"}, TabNames(tabs))
+                form.btnAceptar.PerformClick()
+                Assert.Equal({"GENERAL 1", "DATOS -2", "NOTAS -3"}, form.PageCollection.Select(Function(p) p.Name & " " & p.Id).ToArray())
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PagesKeepsTheMainPageAndPagesWithFields()
         Using host As New Form, tabs As New TabControl, ui As New Modals
             host.Controls.Add(tabs)

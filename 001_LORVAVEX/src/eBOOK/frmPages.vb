@@ -81,9 +81,9 @@ Public Class frmPages
                     dgObjects.Select(dgObjects.CurrentRowIndex)
 
                     For Each objPage As CLS_TemplateHeaderPageInfo In _arrPages
-                        ' Finds the page by Order, which relies on Order matching the grid row
-                        ' index.
-                        If objPage IsNot Nothing AndAlso objPage.Order = dgObjects.CurrentRowIndex Then
+                        ' Finds the page by Order among the pages not deleted (negated Id), which
+                        ' relies on Order matching the grid row index.
+                        If objPage IsNot Nothing AndAlso objPage.Id >= 0 AndAlso objPage.Order = dgObjects.CurrentRowIndex Then
                             PropertyGrid1.SelectedObject = objPage
                         End If
                     Next
@@ -145,6 +145,7 @@ Public Class frmPages
                           "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End Try
                 End If
+                frmName.Dispose()
             End If
         Catch ex As Exception
             MessageBox.Show("Error en la función btnNueva_Click(" & ex.TargetSite.Name & "): " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -238,7 +239,7 @@ Public Class frmPages
 
                             For intIndex As Integer = 0 To _arrPages.Count - 1
                                 If Not _arrPages(intIndex) Is Nothing Then
-                                    If _arrPages(intIndex).Order = dgObjects.CurrentRowIndex Then
+                                    If _arrPages(intIndex).Order = dgObjects.CurrentRowIndex AndAlso _arrPages(intIndex).Id >= 0 Then
                                         ' A page with a positive Id stays in the list with its Id
                                         ' negated, which hides it from the grid and the swaps. Any
                                         ' other page is set to Nothing and later dropped by
