@@ -192,6 +192,8 @@ Public Class EbookProcessTests
             form.txtFileNameOld.Text = file
             form.btnContinuar1.PerformClick()
             form.btnContinuar2.PerformClick()
+            ' The column menu opened from the keyboard, before any click on the sheet.
+            GetType(ContextMenu).GetMethod("OnPopup", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form.ContextMenu1, {EventArgs.Empty})
             form.txtKeyColumn.Text = "A"
             form.txtUpdateColumn.Text = "B"
             form.btnContinuar3.PerformClick()

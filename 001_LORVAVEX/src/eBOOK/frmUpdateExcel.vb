@@ -456,7 +456,8 @@ Public Class frmUpdateExcel
 
     Private Sub ContextMenu1_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles ContextMenu1.Popup
         ' This moves the current cell to the column under the last mouse-down, so MenuItem1 and
-        ' MenuItem2 read the column that was clicked.
+        ' MenuItem2 read the column that was clicked (none when no cell was clicked).
+        If HitInfo Is Nothing OrElse HitInfo.Column < 0 Then Exit Sub
         Dim cur As DataGridCell = New DataGridCell(0, HitInfo.Column)
         DataGrid1.CurrentCell = cur
         Application.DoEvents()
@@ -507,7 +508,7 @@ Public Class frmUpdateExcel
 
             End If
         Catch ex As Exception
-
+            MessageBox.Show("Error al obtener informacion de Book: " & ex.Message, "Error")
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -612,8 +613,9 @@ Public Class frmUpdateExcel
             ' Forza un cambio en el puntero del mouse mientras carga la informacion
             Me.Cursor = Cursors.WaitCursor
             ' The whole batch goes to the server as one text in a single call, with BEGIN and
-            ' COMMIT around it. An empty sheet sends only "BEGIN TRAN;COMMIT TRAN;".
-            whereQuery = "BEGIN TRAN;"
+            ' COMMIT around it; XACT_ABORT makes a failing statement roll back the whole batch. An
+            ' empty sheet sends only "SET XACT_ABORT ON;BEGIN TRAN;COMMIT TRAN;".
+            whereQuery = "SET XACT_ABORT ON;BEGIN TRAN;"
             For i As Integer = 1 To dv.Count
                 dr = dv.Item(i - 1)
 
