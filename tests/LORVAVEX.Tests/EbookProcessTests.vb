@@ -284,6 +284,16 @@ Public Class EbookProcessTests
             Assert.False(form.IsDisposed)
         End Using
         Assert.Equal({"2", "3", "4"}, Column("SELECT COSTO FROM {0} ORDER BY NUM_DOC", mismatched(1)))
+
+        ' A source book whose sample can't be read (its table is gone) counts as empty.
+        Dim lost As CLS_BookInfo() = SourceAndTarget(False, "NUMERO")
+        Exec("DROP TABLE {0}", lost(0))
+        Using form As New frmUpdateBookFromBook, ui As New Modals
+            form.Show()
+            PickSource(form, ui, lost(0))
+            Assert.Equal("El Book Origen no tiene registros. Favor de revisar", ui.Messages.Last)
+            Assert.False(form.pnlAreaTrabajo2.Enabled)
+        End Using
     End Sub
 #End Region
 

@@ -94,6 +94,9 @@ Public Class frmUpdateBookFromBook
                 txtKeyFieldName.Focus()
             End If
         Catch ex As Exception
+            MessageBox.Show("Error al obtener informacion de Book: " & ex.Message, "Error")
+            ' Without its header table the book can't be used; the empty name clears the fields too.
+            txtBookName.Text = ""
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -124,7 +127,8 @@ Public Class frmUpdateBookFromBook
             cls_.DataAdapter.Fill(dt1)
         Catch ex As Exception
             MessageBox.Show("Error al obtener informacion actual de Book: " & ex.Message, "Error")
-            ' On failure the grid keeps whatever DataSource it had before.
+            ' On failure the grid shows the empty table, so the book counts as having no rows.
+            datagrid3.DataSource = dt1
             Exit Sub
         Finally
             Me.Cursor = Cursors.Default
@@ -266,6 +270,8 @@ Public Class frmUpdateBookFromBook
                 txtTargetKeyFieldName.Focus()
             End If
         Catch ex As Exception
+            MessageBox.Show("Error al obtener informacion de Book: " & ex.Message, "Error")
+            txtTargetBookName.Text = ""
         Finally
             Me.Cursor = Cursors.Default
         End Try
