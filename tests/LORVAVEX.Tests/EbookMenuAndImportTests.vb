@@ -578,6 +578,15 @@ Public Class EbookMenuAndImportTests
             Assert.Same(wizard.Paso1WizardPage, pages.SelectedPage)
             Assert.Contains("no existe", modals.Messages.Last())
 
+            ' A workbook that can't be read: its header and nothing else.
+            Dim broken As String = Path.Combine(Path.GetTempPath(), "rota-" & Guid.NewGuid().ToString("N") & ".xls")
+            IO.File.WriteAllBytes(broken, New Byte() {&HD0, &HCF, &H11, &HE0, &HA1, &HB1, &H1A, &HE1}.Concat(New Byte(99) {}).ToArray())
+            wizard.txtFileName.Text = broken
+            NextPage(pages)
+            Assert.Same(wizard.Paso1WizardPage, pages.SelectedPage)
+            Assert.Contains("No es posible obtener la lista de Hojas de Trabajo", modals.Messages.Last())
+            IO.File.Delete(broken)
+
             wizard.txtFileName.Text = WriteXls({"Vacia"})
             NextPage(pages)
             NextPage(pages)

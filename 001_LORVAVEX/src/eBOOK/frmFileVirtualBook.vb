@@ -145,7 +145,7 @@ Public Class frmFileVirtualBook
             End If
             Me.Cursor = Cursors.Default
         Catch ex As Exception
-            MessageBox.Show("No es posible obtener la lista de Hojas de Trabajo. Error: " + ex.Message)
+            Throw New Exception("No es posible obtener la lista de Hojas de Trabajo. Error: " + ex.Message)
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -384,7 +384,7 @@ Public Class frmFileVirtualBook
             templateId = template.insert()
             If templateId <= 0 Then
                 MessageBox.Show("Ocurrio un error al tratar de crear el Book Virtual (Insercion de Plantilla)", "Aviso")
-                Exit Function
+                Return -1
             End If
             With book
                 .DES_BLOQ = txtTemplate.Text.Trim
@@ -393,7 +393,7 @@ Public Class frmFileVirtualBook
                 bookId = .insert
                 If bookId <= 0 Then
                     MessageBox.Show("No fue posible crear el Book Virtual", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    Exit Function
+                    Return -1
                 End If
                 book.CVE_BLOQ = bookId
                 ' The caller opens the book configuration (xEBC100013) for this book.
@@ -402,7 +402,7 @@ Public Class frmFileVirtualBook
                 ' CreateBookStructure needs book.CVE_BLOQ, assigned just above, to name the tables
                 ' it creates.
                 ret = CreateBookStructure(book, templateId, totalIncludedColumns, totalColumns, includedColumns, insertFields, includedTypes)
-                saveConfObject(bookId, templateId, includedColumns)
+                If ret = 0 Then saveConfObject(bookId, templateId, includedColumns)
                 If ret = 0 Then
                     'Crear tabla que almacenara la configuracion para transferencia
                     totalColumnsConstructorString = ""
@@ -1055,6 +1055,9 @@ Public Class frmFileVirtualBook
                         frm.ShowDialog()
                         frm.Dispose()
                         Me.Dispose()
+                    Else
+                        ' generateVirtualBook has told the user why.
+                        e.Valid = False
                     End If
                 Else
                     ' validateGrid has told the user why (a repeated column name).
