@@ -372,6 +372,8 @@ Public Class EbookMenuAndImportTests
             NextPage(import.WizardControl1)
             Assert.True(name = import.txtBookName.Text, String.Join(" | ", modals.Messages))
             NextPage(import.WizardControl1)
+            ' A failed import keeps the wizard on its last step.
+            If Not import.IsDisposed Then Assert.Same(import.Paso4WizardPage, import.WizardControl1.SelectedPage)
             Return modals.Messages
         End Using
     End Function

@@ -605,9 +605,8 @@ Public Class frmExcelImportTrad
             Me.Cursor = Cursors.Default
 
         Catch ex As Exception
-            ' Errors are reported here and not rethrown, so performStep1 and the wizard carry on
-            ' with whatever the list holds.
-            MessageBox.Show("No es posible obtener la lista de Hojas de Trabajo. Error: " & ex.Message)
+            ' Rethrown, so performStep1 passes the message on and the wizard stays on step 1.
+            Throw New Exception("No es posible obtener la lista de Hojas de Trabajo. Error: " & ex.Message)
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -1470,9 +1469,8 @@ Public Class frmExcelImportTrad
             End If
 
         Catch exp As Exception
-            ' Errors are shown here and not rethrown, so Paso4 page validation still passes after
-            ' a failed import.
-            MessageBox.Show("Error en generateBook: " & exp.Message)
+            ' Rethrown, so Paso4 page validation shows the error and keeps the wizard on its page.
+            Throw New Exception("Error en generateBook: " & exp.Message)
 
         Finally
             Me.Cursor = Cursors.Default
@@ -1942,6 +1940,7 @@ Public Class frmExcelImportTrad
             End If
 
         Catch ex As Exception
+            MessageBox.Show("Error al obtener la lista de Books: " & ex.Message, "Error")
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -2215,8 +2214,8 @@ Public Class frmExcelImportTrad
         Try
             Me.Cursor = Cursors.WaitCursor
             If e.Direction = DevExpress.XtraWizard.Direction.Forward Then
-                ' generateBook shows its own errors without rethrowing, so only a failed name
-                ' check keeps the wizard on this page.
+                ' A failed name check or a failed import (generateBook throws) keeps the wizard
+                ' on this page.
                 If validateBookName() Then
                     ' Correr transacciones
                     Me.generateBook()
