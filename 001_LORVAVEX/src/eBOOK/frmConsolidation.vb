@@ -249,7 +249,7 @@ Public Class frmConsolidation
                 lvl = 7
 
                 While True
-                    dRows = dtNewCatalog.Select("cuenta<" + currAccount + " and nivel<=" + lvl.ToString(), "cuenta", DataViewRowState.CurrentRows)
+                    dRows = dtNewCatalog.Select("cuenta<'" + currAccount.Replace("'", "''") + "' and nivel<=" + lvl.ToString(), "cuenta", DataViewRowState.CurrentRows)
 
                     If dRows.Length > 0 Then
                         parentNiv = CInt(dRows(dRows.Length - 1)("nivel").ToString().Trim())
@@ -277,7 +277,8 @@ Public Class frmConsolidation
             Next
 
         Catch ex As Exception
-            MessageBox.Show("Error en funcion getAccAncestors: " + ex.Message)
+            ' Rethrown, so findNewAccounts shows it and no account is inserted without its ancestors.
+            Throw New Exception("Error en funcion getAccAncestors: " + ex.Message)
         End Try
 
     End Sub
@@ -504,11 +505,11 @@ Public Class frmConsolidation
                                  "Aviso", MessageBoxButtons.OK, MessageBoxIcon.None)
                 End If
             Else
-                MessageBox.Show("Hubo un error al tratar de actualizar el catalogo", _
-                                "Aviso", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Throw New Exception("Hubo un error al tratar de actualizar el catalogo")
             End If
         Catch ex As Exception
-            MessageBox.Show("Error en funcion insertNewAccounts: " + ex.Message + vbNewLine + "QUERY=" + queryInsHdr)
+            ' Rethrown, so startProcess shows it and does not list the accounts as inserted.
+            Throw New Exception("Error en funcion insertNewAccounts: " + ex.Message + vbNewLine + "QUERY=" + queryInsHdr)
         End Try
 
     End Sub
