@@ -123,7 +123,7 @@ Public Class xESC240010
 
     Private Sub StartTraining()
         Try
-            If TrainingAreaGridView.GetFocusedRowCellValue(TrainingVersionGridColumn) > "5.2.7.5" Then
+            If New Version(CStr(TrainingAreaGridView.GetFocusedRowCellValue(TrainingVersionGridColumn))) > New Version("5.2.7.5") Then
                 If MessageBox.Show(String.Format("La version de su sistema {0}  esta desactualizada, desea descargar la ultima version de minetra?", "5.2.7.5"), "Información", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                     Dim videos As New MINETRA.WinForms.xVideos
                     videos.Text = "Minetra|Descargas"
@@ -155,6 +155,7 @@ Public Class xESC240010
                     ' that was open before the switch. It is the value UpdateTrainingProject
                     ' receives.
                     Dim projectCode As Integer = LORVAVEX.PROCNASA.GLOBAL.CONFIG.ProjectCode
+                    Dim previousConfig As LORVAVEX.PROCNASA.BusinessLayer.CLS_Config99 = LORVAVEX.PROCNASA.GLOBAL.CONFIG
                     ' UserExits and the log-out entry run while CONFIG still points at the
                     ' previous project, so they must stay ahead of the CONFIG assignment.
                     UserExits(LORVAVEX.PROCNASA.GLOBAL.gUsuario, LORVAVEX.PROCNASA.GLOBAL.CONFIG.PassConnectionString)
@@ -164,8 +165,8 @@ Public Class xESC240010
                     ' after this line leaves it switched and the form still open.
                     LORVAVEX.PROCNASA.GLOBAL.CONFIG = project.GetConnectionStringsObject(trainingProject)
 
-                    ' If the databases cannot be reached, nothing more happens and no message is
-                    ' shown, while CONFIG stays switched.
+                    ' If the databases cannot be reached, CONFIG goes back to the project that was
+                    ' open and the user is told.
                     Dim bOk As Boolean = project.VerifyConnectionToProjectDatabases(trainingProject)
                     If bOk Then
                         ' The current user is created as administrator in the training project,
@@ -187,7 +188,7 @@ Public Class xESC240010
                         oProductInfo = productBAL.GetEntityObject
                         ' Declining the upgrade still continues the switch on the existing
                         ' database.
-                        If oProductInfo.EstuderVersion < "5.2.7.5" Then
+                        If New Version(If(oProductInfo.EstuderVersion = "", "0.0", oProductInfo.EstuderVersion)) < New Version("5.2.7.5") Then
                             If MessageBox.Show(String.Format("Su versión [{0}] difiere " &
                                        "de la versión de la base de datos [{1}]. Es importante que se actualice su base de datos " &
                                        "para poder garantizar el correcto funcionamiento del sistema. {2}{2} ¿Confirma que desea actualizar la base de datos del proyecto?.", "5.2.7.5", oProductInfo.EstuderVersion, vbCrLf),
@@ -220,11 +221,14 @@ Public Class xESC240010
                         LORVAVEX.PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK = LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString
                         LORVAVEX.PROCNASA.GLOBAL.CONFIG.CONN_STRING_PASS = LORVAVEX.PROCNASA.GLOBAL.CONFIG.PassConnectionString
                         LORVAVEX.PROCNASA.GLOBAL.CONFIG.CONN_STRING_SIST = LORVAVEX.PROCNASA.GLOBAL.CONFIG.EstuderConnectionString
-                        registroBitacora.PushBitacora(LORVAVEX.PROCNASA.GLOBAL.gUsuario.ID, CLS_BitacoraInfo.eType.LOG_OUT, "SALIDA DEL SISTEMA")
+                        registroBitacora.PushBitacora(LORVAVEX.PROCNASA.GLOBAL.gUsuario.ID, CLS_BitacoraInfo.eType.Entrada, "ENTRA AL SISTEMA")
                         Dim license As CLS_LicenseInfo = LicenseServiceProxy.GetLicense(LORVAVEX.PROCNASA.GLOBAL.CONFIG.LicenseSerial)
                         project.SaveLicenseToLocalServer(trainingProject, license)
                         ' The form closes only after every step has succeeded.
                         Close()
+                    Else
+                        LORVAVEX.PROCNASA.GLOBAL.CONFIG = previousConfig
+                        MessageBox.Show("No es posible conectarse a las bases de datos del proyecto de entrenamiento.", "Aviso", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     End If
                 End If
 
