@@ -303,7 +303,7 @@ Public Class xESM100010
                         Dim OptionId As Integer = CInt(Value)
                         If OptionId > 0 Then
                             Dim MenuOption As CoreFoundation.Estuder.EntityObjects.CLS_MenuOptionInfo = (New CoreFoundation.Estuder.BusinessLayer.CLS_MENU_FILE).GetMenuOption(OptionId)
-                            SetProgramMessage($"Ejecutando {MenuOption.ShortDescription}...")
+                            SetProgramMessage($"Ejecutando {MenuOption?.ShortDescription}...")
                             If MenuOption IsNot Nothing AndAlso MenuOption.Id > 0 Then
                                 EstuderOption.ExecuteOptionMenu(MenuOption, 1, 0)
 
@@ -502,7 +502,7 @@ Public Class xESM100010
             ' An option id of 0 or less means no start-up option is configured.
             If OptionID > 0 Then
                 Dim MenuOption As CoreFoundation.Estuder.EntityObjects.CLS_MenuOptionInfo = (New CoreFoundation.Estuder.BusinessLayer.CLS_MENU_FILE).GetMenuOption(OptionID)
-                SetProgramMessage($"Ejecutando {MenuOption.ShortDescription}...")
+                SetProgramMessage($"Ejecutando {MenuOption?.ShortDescription}...")
                 If MenuOption IsNot Nothing AndAlso MenuOption.Id > 0 Then
                     EstuderOption.ExecuteOptionMenu(MenuOption, 1, 0)
                 End If
@@ -612,43 +612,43 @@ Public Class xESM100010
             RibbonControl.Items.Clear()
             RibbonControl.StatusBar.ItemLinks.Clear()
             RibbonControl.StatusBar.ItemLinks.Add(blblForma)
-            If RibbonControl.Items.Contains(blblForma) Then
+            If Not RibbonControl.Items.Contains(blblForma) Then
                 RibbonControl.Items.Add(blblForma)
             End If
             RibbonControl.StatusBar.ItemLinks.Add(blblVersion)
-            If RibbonControl.Items.Contains(blblVersion) Then
+            If Not RibbonControl.Items.Contains(blblVersion) Then
                 RibbonControl.Items.Add(blblVersion)
             End If
             RibbonControl.StatusBar.ItemLinks.Add(blblUsuario)
-            If RibbonControl.Items.Contains(blblUsuario) Then
+            If Not RibbonControl.Items.Contains(blblUsuario) Then
                 RibbonControl.Items.Add(blblUsuario)
             End If
             RibbonControl.StatusBar.ItemLinks.Add(blblProyecto)
-            If RibbonControl.Items.Contains(blblProyecto) Then
+            If Not RibbonControl.Items.Contains(blblProyecto) Then
                 RibbonControl.Items.Add(blblProyecto)
             End If
             RibbonControl.StatusBar.ItemLinks.Add(ProgramMessageBarStaticItem)
-            If RibbonControl.Items.Contains(ProgramMessageBarStaticItem) Then
+            If Not RibbonControl.Items.Contains(ProgramMessageBarStaticItem) Then
                 RibbonControl.Items.Add(ProgramMessageBarStaticItem)
             End If
             RibbonControl.StatusBar.ItemLinks.Add(MailboxBarStaticItem)
-            If RibbonControl.Items.Contains(MailboxBarStaticItem) Then
+            If Not RibbonControl.Items.Contains(MailboxBarStaticItem) Then
                 RibbonControl.Items.Add(MailboxBarStaticItem)
             End If
             RibbonControl.StatusBar.ItemLinks.Add(FlagsBarStaticItem)
-            If RibbonControl.Items.Contains(FlagsBarStaticItem) Then
+            If Not RibbonControl.Items.Contains(FlagsBarStaticItem) Then
                 RibbonControl.Items.Add(FlagsBarStaticItem)
             End If
             RibbonControl.StatusBar.ItemLinks.Add(ProgressBarEditItem)
-            If RibbonControl.Items.Contains(ProgressBarEditItem) Then
+            If Not RibbonControl.Items.Contains(ProgressBarEditItem) Then
                 RibbonControl.Items.Add(ProgressBarEditItem)
             End If
             RibbonControl.StatusBar.ItemLinks.Add(AlertBarStaticItem)
-            If RibbonControl.Items.Contains(AlertBarStaticItem) Then
+            If Not RibbonControl.Items.Contains(AlertBarStaticItem) Then
                 RibbonControl.Items.Add(AlertBarStaticItem)
             End If
             RibbonControl.StatusBar.ItemLinks.Add(ActualTimeBarStaticItem)
-            If RibbonControl.Items.Contains(ActualTimeBarStaticItem) Then
+            If Not RibbonControl.Items.Contains(ActualTimeBarStaticItem) Then
                 RibbonControl.Items.Add(ActualTimeBarStaticItem)
             End If
 
@@ -1008,6 +1008,7 @@ Public Class xESM100010
                     Try
                         .Projects = ProjectBAL.DeserializeProjects()
                     Catch ex As Exception
+                        MessageBox.Show($"No fue posible leer la lista de proyectos: {ex.Message}")
                     End Try
                     If .ShowDialog = Windows.Forms.DialogResult.OK Then
                         If .SelectedProject IsNot Nothing Then
@@ -1038,7 +1039,7 @@ Public Class xESM100010
                 ' the user is offered a login for that project instead.
                 If CLS_USUARIO.ExistUsuario_(gUsuario.Login, gUsuario.Password, NewConfiguration.PassConnectionString) Then
                     Dim Product As CoreFoundation.Estuder.EntityObjects.CLS_ProductInfo = (New CoreFoundation.Estuder.BusinessLayer.CLS_ProductInfo With {.ConnectionString = NewConfiguration.EstuderConnectionString}).GetEntityObject
-                    If Product.EstuderVersion < "5.2.7.5" Then
+                    If New Version(If(Product.EstuderVersion = "", "0.0", Product.EstuderVersion)) < New Version("5.2.7.5") Then
                         If MessageBox.Show($"Su versión [5.2.7.5] difiere de la versión de la base de datos [{Product.EstuderVersion}]. Es importante que se actualice su base de datos para poder garantizar el correcto funcionamiento del sistema. {vbCrLf & vbCrLf} ¿Confirma que desea actualizar la base de datos del proyecto?.", "Pregunta", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                             Dim ChkNetBAL1 As New MINETRA.Chk_Net.BusinessLayer.CLS_Project
                             Using ProgressForm As New MINETRA.WinForms.xFrmProgress(ChkNetBAL1.ProgressTable)
@@ -1464,6 +1465,7 @@ Public Class xESM100010
             ' Only Nivel 1 users may run the update from the products dialog.
             xProducts.activeUpdate = If(gUsuario.Nivel = 1, True, False)
             xProducts.ShowDialog()
+            xProducts.Dispose()
 
             ' If the user updated, menus are rebuilt and versions rechecked. If the user declined,
             ' products with TipoInstalacion = 1 are locked together with the products they list.
@@ -1577,11 +1579,13 @@ Public Class xESM100010
                 Dim ExeFile As String = String.Empty
                 For Each Satellite As CoreFoundation.CHK_NET.EntityObjects.CLS_SatelliteInfo In SatellitesList
                     Dim ProductInfo As CoreFoundation.eBook.EntityObjects.InternalBooks.CLS_ProductoSatelliteInfo = ProductsList.Find(Function(x) x.Name = Satellite.ProgramCode)
+                    ' A satellite missing from the product list has nothing to compare with.
+                    If ProductInfo Is Nothing Then Continue For
                     Dim exePath As String = ""
                     If ProductInfo.ExeFile IsNot Nothing AndAlso ProductInfo.ExeFile <> "" Then
                         ' Keeps the path up to and including ".exe" and drops anything after it.
                         ' For example, "Tools\Foo.exe /x" gives "Tools\Foo.exe".
-                        exePath = ProductInfo.ExeFile.Substring(0, ProductInfo.ExeFile.IndexOf(".exe") + 4)
+                        exePath = ProductInfo.ExeFile.Substring(0, ProductInfo.ExeFile.IndexOf(".exe", StringComparison.OrdinalIgnoreCase) + 4)
                     End If
                     Dim versionName As String = ProductInfo.Version
                     Dim versionApplication As String = GetAssemblyVersion(exePath)

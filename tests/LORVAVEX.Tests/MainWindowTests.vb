@@ -54,6 +54,8 @@ Public Class MainWindowTests
                 Assert.Equal(29, Button(w, data.Pedidos).LargeImageIndex)
                 Assert.Equal("LORVAVEX", w.Text)
                 Assert.Equal($"{data.Login} - Usuario 41", w.blblUsuario.Caption)
+                ' The status bar's items are the ribbon's again once the menu is built.
+                Assert.Contains(w.blblUsuario, w.RibbonControl.Items)
                 Assert.Equal(1, data.BitacoraOf("ENTRA AL SISTEMA"))
                 Assert.Empty(answers.Seen)
             Finally
@@ -173,6 +175,8 @@ Public Class MainWindowTests
                                                    Return True
                                                End Function
         Using data As New MainWindowData(db, "46"), answers As New ModalAnswerer(answer)
+            ' ALMACEN, installed but not in the catalogue, has nothing to compare with.
+            Satellite("ALMACEN", "1.0", Now.AddYears(1))
             Satellite("VENTAS", "1.0", Now.AddYears(1))
             ' The installed program (its assembly version 1.0.0.0) is older than the catalogue's 9.0.
             db.Query("INSERT INTO dbPRODUCTOS (NAME, EXEFILE, VERSION, ICON, URL, TIPOINSTALACION, PRODUCTOSPORBLOQUEAR, URLBOLETIN) VALUES ('VENTAS', 'LORVAVEX.exe', '9.0', '', '', 1, '', '')",
