@@ -169,7 +169,7 @@ Partial Friend Class MyApplication
 						End If
 
 						If Not File.Exists("ActiveDirectory.login") Then
-							File.AppendText("ActiveDirectory.login")
+							File.AppendText("ActiveDirectory.login").Close()
 						End If
 
 						Dim user As LORVAVEX.PROCNASA.EntityObjects.CLS_ADUser_Info = LORVAVEX.PROCNASA.BusinessLayer.CLS_ActiveDirectory.GetCurrentUser()
@@ -193,6 +193,8 @@ Partial Friend Class MyApplication
 
 		Catch ex As Exception
 			MessageBox.Show(String.Format("Main : {0}", ex.Message))
+			If SPLASH IsNot Nothing Then SPLASH.Dispose()
+			e.Cancel = True
 		End Try
 	End Sub
 
