@@ -95,6 +95,10 @@ Public Class CLS_ESTUDER
             GetPermisosMenuByUsuario = dt
         Catch ex As Exception
             MessageBox.Show("CLS_ESTUDER.GetPermisosMenuByUsuario : " & ex.Message)
+        Finally
+            If adapter IsNot Nothing Then adapter.Dispose()
+            If Command IsNot Nothing Then Command.Dispose()
+            If Conn IsNot Nothing Then Conn.Dispose()
         End Try
     End Function
 

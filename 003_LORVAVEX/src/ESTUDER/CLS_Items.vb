@@ -30,6 +30,7 @@ Public Class CLS_ITEMS
 
     Public Sub New(ByVal Id As Integer)
         MyBase.New()
+        m_ID = Id
         m_MenuBAL = New BusinessLayer.CLS_MENU()
     End Sub
 #End Region

@@ -129,7 +129,8 @@ Public Class CLS_ITEMS_FILE
             If ActualFile IsNot Nothing Then newRow("FILE01") = ActualFile
             newRow("UrlDocumentation") = UrlDocumentation
             dtLocal.Rows.Add(newRow)
-            Command.DataAdapter.Update(dtLocal)
+            ' The rows stored: 1, or 0 when the insert failed.
+            Return Command.DataAdapter.Update(dtLocal)
         Catch ex As Exception
             MessageBox.Show("Insert: " & ex.Message)
         End Try

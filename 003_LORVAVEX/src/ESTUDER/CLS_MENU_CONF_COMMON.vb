@@ -102,6 +102,7 @@ Public Class CLS_MENU_CONF_COMMON
             End If
 
         Catch ex As Exception
+            MessageBox.Show("Error en la función ayudaBOOKs_(" & ex.TargetSite.Name & "): " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             miConexion.Dispose()
             miComando.Dispose()
@@ -134,6 +135,7 @@ Public Class CLS_MENU_CONF_COMMON
             End If
 
         Catch ex As Exception
+            MessageBox.Show("Error en la función ayudaVIRTUALBOOKs_(" & ex.TargetSite.Name & "): " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             miConexion.Dispose()
             miComando.Dispose()
@@ -161,6 +163,7 @@ Public Class CLS_MENU_CONF_COMMON
             End If
 
         Catch ex As Exception
+            MessageBox.Show("Error en la función ayudaWS_(" & ex.TargetSite.Name & "): " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             miConexion.Dispose()
             miComando.Dispose()
@@ -284,6 +287,7 @@ Public Class CLS_MENU_CONF_COMMON
 
 
         Catch ex As Exception
+            MessageBox.Show("Error en la función ayudaREPORTES_(" & ex.TargetSite.Name & "): " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Sub
@@ -355,6 +359,7 @@ Public Class CLS_MENU_CONF_COMMON
             End If
 
         Catch ex As Exception
+            MessageBox.Show("Error en la función ayudaVISTAs_(" & ex.TargetSite.Name & "): " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             miConexion.Dispose()
             miComando.Dispose()

@@ -92,7 +92,7 @@ Namespace ESTUDER
             ' finds Selected even when it is combined with Focus or other flags.
             If InStr(E.State.ToString, DrawItemState.Selected.ToString) > 0 Then
                 b = New System.Drawing.SolidBrush(SystemColors.HighlightText)
-                E.Graphics.FillRectangle(New System.Drawing.SolidBrush(SystemColors.ActiveCaption), E.Bounds)
+                E.Graphics.FillRectangle(System.Drawing.SystemBrushes.ActiveCaption, E.Bounds)
             Else
                 b = New System.Drawing.SolidBrush(SystemColors.MenuText)
             End If
