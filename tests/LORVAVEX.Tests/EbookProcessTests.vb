@@ -451,6 +451,13 @@ Public Class EbookProcessTests
         Return tabs.TabPages.Cast(Of TabPage).Select(Function(t) t.Text).ToArray()
     End Function
 
+    Private Shared Sub ShowPages(form As frmPages)
+        form.Show()
+        ' The first activation loads the grid (Xvfb without a window manager raises none).
+        GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, {EventArgs.Empty})
+        Application.DoEvents()
+    End Sub
+
     Private Shared Sub SelectRow(form As frmPages, row As Integer)
         form.dgObjects.CurrentCell = New DataGridCell(row, 0)
         Application.DoEvents()
@@ -463,10 +470,7 @@ Public Class EbookProcessTests
             host.Show()
             Using form As frmPages = PagesForm(tabs)
                 Dim pages As List(Of CLS_TemplateHeaderPageInfo) = form.PageCollection
-                form.Show()
-                ' The first activation loads the grid (Xvfb without a window manager raises none).
-                GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, {EventArgs.Empty})
-                Application.DoEvents()
+                ShowPages(form)
 
                 ui.Name("TOTALES")
                 form.btnNueva.PerformClick()
@@ -509,9 +513,7 @@ Public Class EbookProcessTests
             host.Controls.Add(tabs)
             host.Show()
             Using form As frmPages = PagesForm(tabs)
-                form.Show()
-                GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, {EventArgs.Empty})
-                Application.DoEvents()
+                ShowPages(form)
                 SelectRow(form, 2)
                 form.btnUp.PerformClick()
                 ' NOTAS (row 1) is deleted and DATOS moves up into its row: the grid row shows DATOS.
@@ -535,10 +537,7 @@ Public Class EbookProcessTests
             host.Show()
             Using form As frmPages = PagesForm(tabs)
                 tabs.TabPages(1).Controls.Add(New TextBox())
-                form.Show()
-                ' The first activation loads the grid (Xvfb without a window manager raises none).
-                GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(form, {EventArgs.Empty})
-                Application.DoEvents()
+                ShowPages(form)
                 SelectRow(form, 0)
                 form.btnBorrar.PerformClick()
                 SelectRow(form, 1)
