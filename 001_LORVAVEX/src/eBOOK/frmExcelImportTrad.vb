@@ -21,7 +21,7 @@ Public Class frmExcelImportTrad
     ' Declaration area
     Private ds As DataSet                       ' Dataset que contendra los datos del archivo
     Private selectable() As Integer             ' Mantiene el arreglo de renglones desplegados en grid 1
-    Private TexboxColumn() As DataGridTextBoxColumn
+    Private TextBoxColumn() As DataGridTextBoxColumn
     ''' <summary>
     ''' Makes the Activated setup run only once.
     ''' </summary>
@@ -186,7 +186,7 @@ Public Class frmExcelImportTrad
         ' Tag starts as an empty string so performStep1 can call Trim on it before any book is
         ' picked.
         Me.txtBook.Tag = ""
-        Dim st As Integer = CLS_CONFIGIMPORTEXCEL.getBookId()
+        CLS_CONFIGIMPORTEXCEL.getBookId()
 
     End Sub
 
@@ -203,7 +203,7 @@ Public Class frmExcelImportTrad
         ' The menu text goes both to the grid cell and to the open edit box so both show the same
         ' value. The item texts must match the strings compared elsewhere in the form.
         DataGrid2.Item(Me.DataGrid2.CurrentRowIndex, Me.DataGrid2.CurrentCell.ColumnNumber) = sender.Text
-        TexboxColumn(Me.DataGrid2.CurrentCell.ColumnNumber).TextBox.Text = sender.Text
+        TextBoxColumn(Me.DataGrid2.CurrentCell.ColumnNumber).TextBox.Text = sender.Text
 
     End Sub
 
@@ -211,7 +211,7 @@ Public Class frmExcelImportTrad
                         MenuItem6.Click
 
         DataGrid2.Item(Me.DataGrid2.CurrentRowIndex, Me.DataGrid2.CurrentCell.ColumnNumber) = sender.Text
-        TexboxColumn(Me.DataGrid2.CurrentCell.ColumnNumber).TextBox.Text = sender.Text
+        TextBoxColumn(Me.DataGrid2.CurrentCell.ColumnNumber).TextBox.Text = sender.Text
 
     End Sub
 
@@ -325,7 +325,7 @@ Public Class frmExcelImportTrad
             Try
                 ' Creating an empty workbook checks that the spreadsheet library loads; if it does
                 ' not, the form is disposed.
-                Dim test As SpreadsheetGear.IWorkbook = SpreadsheetGear.Factory.GetWorkbook
+                SpreadsheetGear.Factory.GetWorkbook()
             Catch ex As Exception
                 MessageBox.Show("Para utilizar esta opcion se requiere instalar un archivo DLL." & vbCrLf & _
                     "Por favor descarguelo de la pagina de internet de Minetra, en la seccion 'Descargas'", "Aviso")
@@ -472,9 +472,6 @@ Public Class frmExcelImportTrad
             Exit Sub
         End If
 
-        Dim fileExtension As String
-
-        fileExtension = UCase(Path.GetExtension(txtFileName.Text.Trim))
         MessageBox.Show("A continuacion se abrira el archivo de Excel o DBF." & vbCrLf &
             "Si requiere hacer modificaciones no olvide salvarlas y cerrar Excel o el programa que este usando." & vbCrLf &
             "Al terminar presione el boton 'Continuar'", "Aviso")
@@ -635,13 +632,11 @@ Public Class frmExcelImportTrad
             selectedSheetTable = ds.Tables(sheetIndex)
 
             ' Crea el dataset en base de informacion de libro de excel
-            Dim rowIndex As Integer
             Dim colIndex As Integer
-            ' Despite its name, this holds the column count.
-            Dim totRows As Integer = selectedSheetTable.Columns.Count
+            Dim totCols As Integer = selectedSheetTable.Columns.Count
 
             ' Desplegando datos en DataGrid 1
-            For colIndex = 1 To totRows
+            For colIndex = 1 To totCols
                 ' Columns are renamed with getExcelColumnName of their 1-based position, because
                 ' NoColumnHeaders left generic names. These names become the default field names
                 ' below.
@@ -775,68 +770,68 @@ Public Class frmExcelImportTrad
             gridStyle.GridColumnStyles.Clear()
             ' The upper bound equals Count, so slot 5 is never filled; only indexes 0 to 4 are
             ' used.
-            ReDim TexboxColumn(mappingsTable.Columns.Count)
+            ReDim TextBoxColumn(mappingsTable.Columns.Count)
             For colIndex = 0 To mappingsTable.Columns.Count - 1
 
                 If colIndex = 0 Then
-                    TexboxColumn(colIndex) = New DataGridTextBoxColumn()
-                    TexboxColumn(colIndex).HeaderText = mappingsTable.Columns(colIndex).ColumnName
-                    TexboxColumn(colIndex).MappingName = mappingsTable.Columns(colIndex).ColumnName
-                    TexboxColumn(colIndex).NullText = ""
-                    TexboxColumn(colIndex).ReadOnly = True
-                    TexboxColumn(colIndex).Width = 70
-                    TexboxColumn(colIndex).TextBox.MaxLength = 4
-                    gridStyle.GridColumnStyles.Add(TexboxColumn(colIndex))
+                    TextBoxColumn(colIndex) = New DataGridTextBoxColumn()
+                    TextBoxColumn(colIndex).HeaderText = mappingsTable.Columns(colIndex).ColumnName
+                    TextBoxColumn(colIndex).MappingName = mappingsTable.Columns(colIndex).ColumnName
+                    TextBoxColumn(colIndex).NullText = ""
+                    TextBoxColumn(colIndex).ReadOnly = True
+                    TextBoxColumn(colIndex).Width = 70
+                    TextBoxColumn(colIndex).TextBox.MaxLength = 4
+                    gridStyle.GridColumnStyles.Add(TextBoxColumn(colIndex))
                 End If
                 If colIndex = 1 Then
-                    TexboxColumn(colIndex) = New DataGridTextBoxColumn()
-                    TexboxColumn(colIndex).HeaderText = mappingsTable.Columns(colIndex).ColumnName
-                    TexboxColumn(colIndex).MappingName = mappingsTable.Columns(colIndex).ColumnName
-                    TexboxColumn(colIndex).NullText = ""
+                    TextBoxColumn(colIndex) = New DataGridTextBoxColumn()
+                    TextBoxColumn(colIndex).HeaderText = mappingsTable.Columns(colIndex).ColumnName
+                    TextBoxColumn(colIndex).MappingName = mappingsTable.Columns(colIndex).ColumnName
+                    TextBoxColumn(colIndex).NullText = ""
                     ' Incluir cannot be typed into. It changes only through ContextMenu2 or
                     ' IncColumn_Keydown, which write the exact strings the rest of the form
                     ' compares against.
-                    TexboxColumn(colIndex).ReadOnly = True
-                    TexboxColumn(colIndex).Width = 100
-                    TexboxColumn(colIndex).TextBox.MaxLength = 20
-                    TexboxColumn(colIndex).TextBox.ContextMenu = Me.ContextMenu2
-                    gridStyle.GridColumnStyles.Add(TexboxColumn(colIndex))
-                    AddHandler TexboxColumn(colIndex).TextBox.KeyDown, AddressOf Me.IncColumn_Keydown
-                    AddHandler TexboxColumn(colIndex).TextBox.Leave, AddressOf Me.IncColumn_LEAVE
+                    TextBoxColumn(colIndex).ReadOnly = True
+                    TextBoxColumn(colIndex).Width = 100
+                    TextBoxColumn(colIndex).TextBox.MaxLength = 20
+                    TextBoxColumn(colIndex).TextBox.ContextMenu = Me.ContextMenu2
+                    gridStyle.GridColumnStyles.Add(TextBoxColumn(colIndex))
+                    AddHandler TextBoxColumn(colIndex).TextBox.KeyDown, AddressOf Me.IncColumn_Keydown
+                    AddHandler TextBoxColumn(colIndex).TextBox.Leave, AddressOf Me.IncColumn_LEAVE
                 End If
                 If colIndex = 2 Then
-                    TexboxColumn(colIndex) = New DataGridTextBoxColumn()
-                    TexboxColumn(colIndex).HeaderText = mappingsTable.Columns(colIndex).ColumnName
-                    TexboxColumn(colIndex).MappingName = mappingsTable.Columns(colIndex).ColumnName
-                    TexboxColumn(colIndex).NullText = ""
-                    TexboxColumn(colIndex).Width = 200
-                    TexboxColumn(colIndex).TextBox.MaxLength = 50
-                    gridStyle.GridColumnStyles.Add(TexboxColumn(colIndex))
+                    TextBoxColumn(colIndex) = New DataGridTextBoxColumn()
+                    TextBoxColumn(colIndex).HeaderText = mappingsTable.Columns(colIndex).ColumnName
+                    TextBoxColumn(colIndex).MappingName = mappingsTable.Columns(colIndex).ColumnName
+                    TextBoxColumn(colIndex).NullText = ""
+                    TextBoxColumn(colIndex).Width = 200
+                    TextBoxColumn(colIndex).TextBox.MaxLength = 50
+                    gridStyle.GridColumnStyles.Add(TextBoxColumn(colIndex))
                 End If
                 If colIndex = 3 Then
-                    TexboxColumn(colIndex) = New DataGridTextBoxColumn()
-                    TexboxColumn(colIndex).HeaderText = mappingsTable.Columns(colIndex).ColumnName
-                    TexboxColumn(colIndex).MappingName = mappingsTable.Columns(colIndex).ColumnName
-                    TexboxColumn(colIndex).NullText = ""
+                    TextBoxColumn(colIndex) = New DataGridTextBoxColumn()
+                    TextBoxColumn(colIndex).HeaderText = mappingsTable.Columns(colIndex).ColumnName
+                    TextBoxColumn(colIndex).MappingName = mappingsTable.Columns(colIndex).ColumnName
+                    TextBoxColumn(colIndex).NullText = ""
                     ' Tipo changes only through ContextMenu1 or typeColumn_Keydown, for the same
                     ' reason.
-                    TexboxColumn(colIndex).ReadOnly = True
-                    TexboxColumn(colIndex).Width = 100
-                    TexboxColumn(colIndex).TextBox.MaxLength = 20
-                    TexboxColumn(colIndex).TextBox.ContextMenu = Me.ContextMenu1
-                    gridStyle.GridColumnStyles.Add(TexboxColumn(colIndex))
-                    AddHandler TexboxColumn(colIndex).TextBox.KeyDown, AddressOf Me.typeColumn_Keydown
-                    AddHandler TexboxColumn(colIndex).TextBox.Leave, AddressOf Me.IncColumn_LEAVE
+                    TextBoxColumn(colIndex).ReadOnly = True
+                    TextBoxColumn(colIndex).Width = 100
+                    TextBoxColumn(colIndex).TextBox.MaxLength = 20
+                    TextBoxColumn(colIndex).TextBox.ContextMenu = Me.ContextMenu1
+                    gridStyle.GridColumnStyles.Add(TextBoxColumn(colIndex))
+                    AddHandler TextBoxColumn(colIndex).TextBox.KeyDown, AddressOf Me.typeColumn_Keydown
+                    AddHandler TextBoxColumn(colIndex).TextBox.Leave, AddressOf Me.IncColumn_LEAVE
                 End If
                 If colIndex = 4 Then
-                    TexboxColumn(colIndex) = New DataGridTextBoxColumn()
-                    TexboxColumn(colIndex).HeaderText = mappingsTable.Columns(colIndex).ColumnName
-                    TexboxColumn(colIndex).MappingName = mappingsTable.Columns(colIndex).ColumnName
-                    TexboxColumn(colIndex).NullText = ""
-                    TexboxColumn(colIndex).ReadOnly = True
-                    TexboxColumn(colIndex).Width = 100
-                    TexboxColumn(colIndex).TextBox.MaxLength = 20
-                    gridStyle.GridColumnStyles.Add(TexboxColumn(colIndex))
+                    TextBoxColumn(colIndex) = New DataGridTextBoxColumn()
+                    TextBoxColumn(colIndex).HeaderText = mappingsTable.Columns(colIndex).ColumnName
+                    TextBoxColumn(colIndex).MappingName = mappingsTable.Columns(colIndex).ColumnName
+                    TextBoxColumn(colIndex).NullText = ""
+                    TextBoxColumn(colIndex).ReadOnly = True
+                    TextBoxColumn(colIndex).Width = 100
+                    TextBoxColumn(colIndex).TextBox.MaxLength = 20
+                    gridStyle.GridColumnStyles.Add(TextBoxColumn(colIndex))
                 End If
             Next colIndex
 
@@ -906,12 +901,11 @@ Public Class frmExcelImportTrad
     ''' <remarks></remarks>
     Private Function validateGrid() As Boolean
 
-        Dim cont As Integer
         Dim k As Integer
 
         Dim totColsIncluded As Integer = 0
         Dim columnName As String
-        Dim mensaje As String = ""
+        Dim columnNames As String = ""
 
         Try
             Me.Cursor = Cursors.WaitCursor
@@ -949,7 +943,7 @@ Public Class frmExcelImportTrad
 
                     ' Builds "a,b,c," with a trailing comma, the layout the duplicate check below
                     ' expects.
-                    mensaje = mensaje & columnName.Trim & ","
+                    columnNames = columnNames & columnName.Trim & ","
                 End If
 
             Next k
@@ -960,17 +954,17 @@ Public Class frmExcelImportTrad
 
             ' Validando que no haya columnas repetidas
 
-            Dim splittedMessage() As String = mensaje.Split(CType(",", Char))
+            Dim splittedNames() As String = columnNames.Split(","c)
 
             ' Splitting "a,b,c," gives four elements, the last one empty. Running k and j only to
             ' Length - 1 compares each pair of real names once and skips the empty tail. ToUpper
             ' makes the check ignore case, so "Total" and "TOTAL" collide.
-            For k = 1 To splittedMessage.Length - 1
+            For k = 1 To splittedNames.Length - 1
                 Dim j As Integer
-                For j = k + 1 To splittedMessage.Length - 1
-                    If splittedMessage(k - 1).ToUpper = splittedMessage(j - 1).ToUpper Then
+                For j = k + 1 To splittedNames.Length - 1
+                    If splittedNames(k - 1).ToUpper = splittedNames(j - 1).ToUpper Then
                         DataGrid2.CurrentRowIndex = k - 1
-                        Throw New Exception("El nombre de la columna '" & splittedMessage(k - 1) & "' esta repetido. Por favor cambielo")
+                        Throw New Exception("El nombre de la columna '" & splittedNames(k - 1) & "' esta repetido. Por favor cambielo")
                     End If
                 Next j
             Next k
@@ -1024,42 +1018,30 @@ Public Class frmExcelImportTrad
         Dim insertEnc As String = ""                    ' Instruccion SQL
         Dim insertEncVals As String = ""                ' Instruccion SQL, valores a insertar
         Dim insertEncCons As String = ""
-        Dim method As Integer = 0                       ' Metodo de importacion (inicial)
+        Dim queryResult As Integer = 0                  ' Resultado de la ultima instruccion SQL
         Dim inc As String
 
         ' Variables para construccion de QUERY
-        Dim total As Integer
         Dim i As Integer
         Dim colIndex As Integer
         Dim includedCols() As Integer = Nothing
         Dim includedTypes() As String = Nothing
         Dim includedColsCount As Integer
         Dim totCols As Integer
-        Dim query As String = ""                        ' Reservando buffer de 5000 para meter entradas en bulk
-        Dim queryBuffer(4999) As String
-        Dim ruta As String = ""
-        Dim resp As Integer
-        Dim foldRespId As Integer
+        Dim query As String = ""
         Dim rows As Integer
-        Dim gt As Double = 0
-        Dim batchLenght As Integer = 500
-        Dim displayedKey As String
+        Dim batchLength As Integer = 500
         Dim startRow As Integer
-        Dim endRow As Integer
         Dim totErrors As Integer = 0
         Dim selectedRows As String = ""
-        Dim splittedMessage() As String
         Dim msg As String
 
         ' Variables auxiliares para desempacar en aristas del programa
-        Dim fieldType As String
-        Dim trimmedValue As String
         Dim dblValue As Double
-        Dim scanedValue As String
-        Dim dateOK As Boolean
+        Dim scannedValue As String
+        Dim dateInvalid As Boolean
         Dim dateValue As Date
         Dim dateCompound As String
-        Dim dateTmp As String
         Dim fieldSlashIndex As Integer
         Dim fieldSecondSlashIndex As Integer
         Dim fieldMonth As String
@@ -1084,7 +1066,7 @@ Public Class frmExcelImportTrad
             Next
 
             ' Splitting de Selected Rows
-            Dim rowsSelected() As String = selectedRows.Split(CType(",", Char))
+            Dim rowsSelected() As String = selectedRows.Split(","c)
 
             ' Iterando para meter a arreglo de renglones seleccionados
             For i = 1 To rowsSelected.Length - 1
@@ -1174,7 +1156,6 @@ Public Class frmExcelImportTrad
                 Next
 
                 Dim deleteQuery As String
-                Dim resultsCount As Integer
 
                 ' Borrar informacion si es necesario
                 If chkApplyZap.Checked Then
@@ -1182,7 +1163,7 @@ Public Class frmExcelImportTrad
                     deleteQuery = "delete dbENC" & bookCode & ";"
 
                     Me.SetProgramMessage("Eliminando informacion existente")
-                    resultsCount = SqlHelper.ExecuteNonQuery(deleteQuery, CONFIG.SystemConnectionString)
+                    SqlHelper.ExecuteNonQuery(deleteQuery, CONFIG.SystemConnectionString)
                     Me.SetProgramMessage("")
 
                 End If
@@ -1190,7 +1171,7 @@ Public Class frmExcelImportTrad
             End If
 
             ' ************************* Realizando importacion
-            batchLenght = getBatchLength(DataGrid1.DataSource.count)
+            batchLength = getBatchLength(DataGrid1.DataSource.count)
             startRow = 1
 
             ' This is the fixed part of each INSERT: book key, both timestamps from the server,
@@ -1199,17 +1180,14 @@ Public Class frmExcelImportTrad
             insertEncCons = "insert into dbENC" & bookCode & " (cve_bloq,fha_alta,fha_cambio,usuario,ultimousr,actualizado,numdocpadre,blqpadre,cont_enc" _
                     & insertEnc & ") values (" & bookCode & ",getDate(),getDate(),'" & Replace(Configuracion.gUSUARIO.Iniciales, "'", "''") & "','" _
                     & Replace(Configuracion.gUSUARIO.Iniciales, "'", "''") & "',0,0,0,1"
-            displayedKey = ""
 
             ' Desplegando primera llave
             msg = "Procesando renglones " & CStr(startRow) & " al " &
-                IIf(startRow + batchLenght - 1 < DataGrid1.DataSource.count, startRow + batchLenght - 1, DataGrid1.DataSource.count)
+                IIf(startRow + batchLength - 1 < DataGrid1.DataSource.count, startRow + batchLength - 1, DataGrid1.DataSource.count)
 
             ' The upper bound shown is capped at the row count. With 250 rows and batch 100, the
             ' last range reads 201 to 250.
             Me.SetProgramMessage(msg)
-
-            Dim tot() As Double   ' Para controlar las cifras de control al momento de la importacion
 
             ' Importando selecciones
             For rows = 1 To DataGrid1.DataSource.count
@@ -1235,10 +1213,10 @@ Public Class frmExcelImportTrad
                         End If
 
                         If includedTypes(colIndex - 1) = "Numero" Then
-                            scanedValue = CLS_EXCEL_SUPPORT.sqlEscape(DataGrid1.Item(rows - 1, includedCols(colIndex - 1)).ToString().Trim())
+                            scannedValue = CLS_EXCEL_SUPPORT.sqlEscape(DataGrid1.Item(rows - 1, includedCols(colIndex - 1)).ToString().Trim())
                             ' Non-numeric text, including an empty cell, is stored as 0.
-                            If IsNumeric(scanedValue) Then
-                                dblValue = CDbl(scanedValue)
+                            If IsNumeric(scannedValue) Then
+                                dblValue = CDbl(scannedValue)
                                 insertEncVals &= "," & CStr(dblValue)
                             Else
                                 insertEncVals &= ",0"
@@ -1246,9 +1224,8 @@ Public Class frmExcelImportTrad
                         End If
 
                         If includedTypes(colIndex - 1) = "Fecha" Then
-                            ' dateOK is True when the value could not be parsed; only False writes
-                            ' a date, every other path writes null.
-                            dateOK = False
+                            ' Only a value parsed as a date is written; every other path writes null.
+                            dateInvalid = False
                             dateCompound = CLS_EXCEL_SUPPORT.sqlEscape(DataGrid1.Item(rows - 1, includedCols(colIndex - 1)).ToString().Trim())
                             If dateCompound.Length > 0 Then
 
@@ -1257,7 +1234,7 @@ Public Class frmExcelImportTrad
                                 ' A value without a slash is not treated as a date and is stored
                                 ' as null.
                                 If fieldSlashIndex <= 0 Then
-                                    dateOK = True
+                                    dateInvalid = True
                                 Else
                                     ' Scanning for dateDay
                                     fieldMonth = dateCompound.Substring(0, fieldSlashIndex - 1)
@@ -1268,7 +1245,7 @@ Public Class frmExcelImportTrad
                                     ' year from 7 on.
                                     fieldSecondSlashIndex = InStr(fieldSlashIndex + 1, dateCompound, "/")
                                     If fieldSecondSlashIndex <= 0 Then
-                                        dateOK = True
+                                        dateInvalid = True
                                     Else
                                         fieldDay = dateCompound.Substring(fieldSlashIndex, fieldSecondSlashIndex - fieldSlashIndex - 1)
                                         fieldYear = dateCompound.Substring(fieldSecondSlashIndex)
@@ -1278,13 +1255,13 @@ Public Class frmExcelImportTrad
                                             fieldMonth = dateCompound.Substring(fieldSlashIndex, fieldSecondSlashIndex - fieldSlashIndex - 1)
                                         End If
                                         If Not IsNumeric(fieldYear) Then
-                                            dateOK = True
+                                            dateInvalid = True
                                         End If
                                         If Not IsNumeric(fieldMonth) Then
-                                            dateOK = True
+                                            dateInvalid = True
                                         End If
                                         If Not IsNumeric(fieldDay) Then
-                                            dateOK = True
+                                            dateInvalid = True
                                         End If
 
                                         Try
@@ -1293,20 +1270,19 @@ Public Class frmExcelImportTrad
                                             ' value becomes null.
                                             dateValue = New Date(CInt(fieldYear), CInt(fieldMonth), CInt(fieldDay))
                                         Catch ex As Exception
-                                            dateOK = True
+                                            dateInvalid = True
                                         End Try
 
                                         If IsNothing(dateValue) Then
-                                            dateOK = True
+                                            dateInvalid = True
                                         End If
 
                                     End If
                                 End If
-                                If Not dateOK Then
+                                If Not dateInvalid Then
                                     ' The parsed date is written back into the insert as
                                     ' month/day/year text.
-                                    dateTmp = Format(dateValue, "MM/dd/yyyy")
-                                    insertEncVals &= ",'" & dateTmp & "'"
+                                    insertEncVals &= ",'" & Format(dateValue, "MM/dd/yyyy") & "'"
                                 Else
                                     ' valor no valido
                                     insertEncVals &= ",null"
@@ -1325,23 +1301,22 @@ Public Class frmExcelImportTrad
                     query &= insertEncCons & insertEncVals & ");"
 
                     ' Grabando renglones
-                    If (rows Mod batchLenght = 0) Then
+                    If (rows Mod batchLength = 0) Then
                         ' The flush test uses the grid row number, not the number of buffered
                         ' statements, and runs only when that row is selected. With 250 rows the
                         ' batch is 100, so flushes happen at rows 100 and 200 if those rows are
                         ' selected; everything else goes out in the final send.
-                        Dim endLoc As Integer = rows
-                        msg = "Grabando renglones " & CStr(startRow) & " al " & CStr(endLoc)
+                        msg = "Grabando renglones " & CStr(startRow) & " al " & CStr(rows)
                         Me.SetProgramMessage(msg)
-                        method = SqlHelper.ExecuteNonQuery(query, CONFIG.SystemConnectionString)
-                        If method < 0 Then Throw New Exception("No fue posible grabar los renglones del archivo en el book")
+                        queryResult = SqlHelper.ExecuteNonQuery(query, CONFIG.SystemConnectionString)
+                        If queryResult < 0 Then Throw New Exception("No fue posible grabar los renglones del archivo en el book")
 
                         ' Reseteando query
                         query = ""
                         ' startRow only feeds the progress text.
                         startRow = rows + 1
                         msg = "Procesando renglones " & CStr(startRow) & " al " &
-                            IIf(startRow + batchLenght - 1 < DataGrid1.DataSource.count, startRow + batchLenght - 1, DataGrid1.DataSource.count)
+                            IIf(startRow + batchLength - 1 < DataGrid1.DataSource.count, startRow + batchLength - 1, DataGrid1.DataSource.count)
                         Me.SetProgramMessage(msg)
                     End If
                 End If
@@ -1351,9 +1326,8 @@ Public Class frmExcelImportTrad
             ' Agregando query para los ultimos renglones
             If query.Length > 0 Then
                 ' Sends whatever remains after the last flushed batch.
-                endRow = DataGrid1.DataSource.count
-                method = SqlHelper.ExecuteNonQuery(query, CONFIG.SystemConnectionString)
-                If method < 0 Then Throw New Exception("No fue posible grabar los renglones del archivo en el book")
+                queryResult = SqlHelper.ExecuteNonQuery(query, CONFIG.SystemConnectionString)
+                If queryResult < 0 Then Throw New Exception("No fue posible grabar los renglones del archivo en el book")
             End If
 
             msg = "Actualizando datos de book"
@@ -1364,7 +1338,7 @@ Public Class frmExcelImportTrad
             query = "Update dbENC" & bookCode & " set num_doc=cve_enc;" &
                     "UPDATE dbCONF_BLOQ set FOL_ACT=FOL_ACT+" & DataGrid1.DataSource.count & " Where cve_bloq=" & bookCode & ";"
 
-            method = SqlHelper.ExecuteNonQuery(query, CONFIG.SystemConnectionString)
+            queryResult = SqlHelper.ExecuteNonQuery(query, CONFIG.SystemConnectionString)
             Me.SetProgramMessage("")
 
             ' Insertando informacion en maestra
@@ -1374,11 +1348,11 @@ Public Class frmExcelImportTrad
                 ' an update keeps the existing registration.
                 query = "insert into dbMAESTRA (cve_bloq,id_doc,tab_enc,tab_det) values (" &
                     bookCode & "," & templateCode & ",'dbENC" & bookCode & "','dbDET" & bookCode & "');"
-                method = SqlHelper.ExecuteNonQuery(query, CONFIG.SystemConnectionString)
+                queryResult = SqlHelper.ExecuteNonQuery(query, CONFIG.SystemConnectionString)
 
             End If
 
-            method = 1
+            queryResult = 1
 
             ' Requerimiento 7095. Copiado de archivo en base de datos (this time it works)
             If chkKeepOriginal.Checked Then
@@ -1416,11 +1390,11 @@ Public Class frmExcelImportTrad
             End If
 
             ' Salvando objeto de configuracion en base de datos
-            method = 0
-            ' method was just set to 0, so the method = 0 checks below always hold.
+            queryResult = 0
+            ' queryResult was just set to 0, so the queryResult = 0 checks below always hold.
             If Not useConfObject Then
 
-                If method = 0 Then
+                If queryResult = 0 Then
 
                     If totErrors <> 0 Then
                         Dim rta As DialogResult = MessageBox.Show("El Book de Captura se creo correctamente, sin embargo, ocurrio por lo menos un error en la importacion de datos del archivo Excel o DBF." &
@@ -1446,7 +1420,7 @@ Public Class frmExcelImportTrad
 
             Else
 
-                If method = 0 Then
+                If queryResult = 0 Then
 
                     If totErrors <> 0 Then
                         MessageBox.Show("Ocurrio por lo menos un error en la importacion de datos del archivo Excel o DBF.", "Aviso")
@@ -1709,7 +1683,7 @@ Public Class frmExcelImportTrad
 
         Dim totCols As Integer
 
-        Dim counter As Integer
+        Dim bookCode As Integer
         ' Debemos manejar totales de valores de tipo 'delta r' and 'delta C' de acuerdo a 
         ' las columnas que elija el usuario. Estos no se relacionan con las columnas originales
         ' del archivo de Excel o DBF.
@@ -1720,8 +1694,6 @@ Public Class frmExcelImportTrad
         ' Valores iniciales para data entry engine en plantillla
         Dim renglonIni As Integer = 5
         Dim columnaIni As Integer = 5
-        Dim renglon As Integer
-        Dim columna As Integer
 
         Dim renglonIncr As Integer = 20
         Dim columnaIncr As Integer = 240
@@ -1732,7 +1704,6 @@ Public Class frmExcelImportTrad
         Dim letra As String = ""        ' Letra asignada a columnas numericas
         Dim ordenCalculo As Integer = 0 ' Orden de calculo de columnas numericas
         Dim sqlCreateTable As String = ""       ' Instruccion SQL a construir
-        Dim x As Integer                ' Apoyo para instruccion SQL
         Dim ancho As Integer = 112
         Dim sqlType As String = ""
 
@@ -1746,12 +1717,12 @@ Public Class frmExcelImportTrad
             book.EXCEL = True
 
             ' Insertando registros necesarios para la captura de nuevo book
-            counter = book.insert()
+            bookCode = book.insert()
 
             ' 0 or less means the insert failed, the same test the caller applies.
-            If counter <= 0 Then
+            If bookCode <= 0 Then
                 MessageBox.Show("Ocurrio un error al tratar de importar el archivo (Insercion de Book)", "Aviso")
-                Return counter
+                Return bookCode
             End If
 
             ' Solo si se tienen que crear nuevas columnas
@@ -1811,7 +1782,7 @@ Public Class frmExcelImportTrad
             Next modVal
 
             ' Tables are named after the new book key, so key 42 gives dbENC42 and dbDET42.
-            sqlCreateTable = "CREATE TABLE dbENC" & counter & " (" & book.sqlCamposENC
+            sqlCreateTable = "CREATE TABLE dbENC" & bookCode & " (" & book.sqlCamposENC
 
             ' generando listado de campos a incluir
             ' Loop entre grid para Seleccionar unicamente las columnas incluidas
@@ -1865,13 +1836,13 @@ Public Class frmExcelImportTrad
             totalColumns = DataGrid2.DataSource.count
 
             ' Construyendo instruccion SQL para creacion de tabla
-            Dim insertTable As String = sqlCreateTable & "CREATE TABLE dbDET" & counter & " (" & book.sqlCamposDET & ");"
+            Dim insertTable As String = sqlCreateTable & "CREATE TABLE dbDET" & bookCode & " (" & book.sqlCamposDET & ");"
 
             ' Ejecutando instruccion SQL
-            x = SqlHelper.ExecuteNonQuery(insertTable, CONFIG.SystemConnectionString)
+            SqlHelper.ExecuteNonQuery(insertTable, CONFIG.SystemConnectionString)
 
             ' Both CREATE TABLE statements are sent in one call before returning the key.
-            Return counter
+            Return bookCode
 
         Catch ex As Exception
             MessageBox.Show("Error en CreateBookStructure: " & ex.Message)
@@ -1910,12 +1881,6 @@ Public Class frmExcelImportTrad
     ''' Despliega la ayuda de books y asigna el book seleccionado
     ''' </summary>
     Private Sub BookHelp()
-
-        Dim order As String = ""
-        Dim f As String = ""
-
-        Dim dataBroker As CLS_EXCEL_IMPORT_LIST
-        Dim dataReader As DataTable = New DataTable
 
         ' Ayuda de Books
 
@@ -1960,9 +1925,6 @@ Public Class frmExcelImportTrad
             ' Despliega Formas de Ayudas
             Dim Acceso As CLS_DATA = New CLS_DATA(CONFIG.SystemConnectionString)
             Dim dstemporal As New DataSet("dstemporal")
-            Dim tmpdsAyuda As New DataSet("dsAyuda")
-            Dim dsGRL As New DataSet("dsGRL")
-            Dim dsPadre As New DataSet("dsPadre")
             Dim row As DataRow = Nothing
             Dim CampoCve As String = ""
             Dim CampoDes As String = ""
@@ -1971,16 +1933,9 @@ Public Class frmExcelImportTrad
             Dim CampoDes2 As String = ""
             Dim CampoDes3 As String = ""
             Dim CampoDes4 As String = ""
-            Dim cadena As String
             Dim CampoSQL As Char()
             Dim SQLTemp As String = ""
-            Dim dscamposngrid As DataSet
-            Dim strCampos As String
-            Dim strSQLTemp As String
 
-            ' Obtiene el DataSet donde se guardara informacion del campo ngrid
-            Dim Acceso2 As CLS_DATA = New CLS_DATA(CONFIG.SystemConnectionString)
-            Dim dsNCampo As New DataSet("DSNCampo")
             ' obtiene informaccion del grid (La tabla la toma del tab, por lo que es el "TAB" que va en curso.
             ' en la forma para la cual se cargar el grid
 
@@ -2104,7 +2059,7 @@ Public Class frmExcelImportTrad
         Dim IEOwner As IEnumerator
         ' The table name is quoted with single quotes doubled. If several owners match, the last
         ' row wins; if none match, the result is empty. Owner dbo and table TAB give "dbo.TAB".
-        SQLEnc = "SELECT U.NAME FROM SYSUSERS U, SYSOBJECTS O WHERE O.NAME='" & Replace(tabEst, "'", "''") & "'" & ""
+        SQLEnc = "SELECT U.NAME FROM SYSUSERS U, SYSOBJECTS O WHERE O.NAME='" & Replace(tabEst, "'", "''") & "'"
         SQLEnc &= " AND U.UID=O.UID"
         Acceso.SetDataAdapter_(SQLEnc)
         ' Fill the DataSet
@@ -2112,7 +2067,7 @@ Public Class frmExcelImportTrad
         IEOwner = dsOwner.Tables("Owner").Rows.GetEnumerator
 
         Do While IEOwner.MoveNext
-            ownerTable = CType(IEOwner.Current, DataRow)(0) & "." & CStr(tabEst)
+            ownerTable = CType(IEOwner.Current, DataRow)(0) & "." & tabEst
         Loop
 
         Return ownerTable
