@@ -17,7 +17,7 @@ Public Class frmFileVirtualBook
     ''' </summary>
     Dim ds As DataSet
     Dim selectable() As Integer
-    Dim TexboxColumn() As DataGridTextBoxColumn
+    Dim TextBoxColumn() As DataGridTextBoxColumn
     ''' <summary>
     ''' True until the first Activated event.
     ''' </summary>
@@ -88,9 +88,9 @@ Public Class frmFileVirtualBook
         Return ret
     End Function
     Private Sub loadWorkSheets(ByRef dataSet As System.Data.DataSet, ByVal fileName As String)
-        Dim count, i, colIndex As Integer
-        Dim objSheet As ISheets
-        Dim ws As SpreadsheetGear.IWorkbook
+        Dim count, i, itemIndex As Integer
+        Dim sheets As ISheets
+        Dim workBook As SpreadsheetGear.IWorkbook
         Dim sheetConfigured As Boolean = False
         ' Removes the designer's placeholder entries HOJA1 and HOJA2.
         Me.lstSheet.Items.Clear()
@@ -99,20 +99,20 @@ Public Class frmFileVirtualBook
             ' Only the ".XLS" extension (any case) is read as a workbook. Any other file is
             ' treated as DBF with a single pseudo-sheet named DbfSheetName.
             If UCase(Path.GetExtension(fileName)) = ".XLS" Then
-                ws = Factory.GetWorkbook(fileName)
-                objSheet = ws.Sheets
+                workBook = Factory.GetWorkbook(fileName)
+                sheets = workBook.Sheets
                 ' No headers and no column types means the first row is data and every value is
                 ' formatted text.
-                dataSet = ws.GetDataSet(SpreadsheetGear.Data.GetDataFlags.FormattedText Or SpreadsheetGear.Data.GetDataFlags.NoColumnHeaders Or SpreadsheetGear.Data.GetDataFlags.NoColumnTypes)
-                count = objSheet.Count
+                dataSet = workBook.GetDataSet(SpreadsheetGear.Data.GetDataFlags.FormattedText Or SpreadsheetGear.Data.GetDataFlags.NoColumnHeaders Or SpreadsheetGear.Data.GetDataFlags.NoColumnTypes)
+                count = sheets.Count
                 ReDim selectable(count)
                 i = 1
                 Do While i <= count
-                    Dim sheetName As String = objSheet(i - 1).Name.Trim
-                    colIndex = Me.lstSheet.Items.Add(sheetName)
+                    Dim sheetName As String = sheets(i - 1).Name.Trim
+                    itemIndex = Me.lstSheet.Items.Add(sheetName)
                     If useConfObject Then
                         If sheetName = ConfObject.WorkSheetName Then
-                            lstSheet.SelectedIndex = colIndex
+                            lstSheet.SelectedIndex = itemIndex
                             sheetConfigured = True
                         End If
                     End If
@@ -120,10 +120,10 @@ Public Class frmFileVirtualBook
                 Loop
             Else
                 count = 1
-                colIndex = Me.lstSheet.Items.Add(DbfSheetName)
+                itemIndex = Me.lstSheet.Items.Add(DbfSheetName)
                 If useConfObject Then
                     If DbfSheetName = ConfObject.WorkSheetName Then
-                        lstSheet.SelectedIndex = colIndex
+                        lstSheet.SelectedIndex = itemIndex
                         sheetConfigured = True
                     End If
                 End If
@@ -283,78 +283,78 @@ Public Class frmFileVirtualBook
 
 
             ' The array has one spare slot. Indexes 0 to 4 must match grid column numbers, because
-            ' the menu handlers look up TexboxColumn by CurrentCell.ColumnNumber.
-            ReDim TexboxColumn(hdrTb.Columns.Count)
+            ' the menu handlers look up TextBoxColumn by CurrentCell.ColumnNumber.
+            ReDim TextBoxColumn(hdrTb.Columns.Count)
 
             For n = 0 To hdrTb.Columns.Count - 1
 
                 If n = 0 Then   ' CREO UNA COLUMNA PARA EL CAMPO 1 
-                    TexboxColumn(n) = New DataGridTextBoxColumn
-                    TexboxColumn(n).HeaderText = hdrTb.Columns(n).ColumnName
-                    TexboxColumn(n).MappingName = hdrTb.Columns(n).ColumnName
-                    TexboxColumn(n).NullText = ""
-                    TexboxColumn(n).ReadOnly = True
-                    TexboxColumn(n).Width = 70
-                    TexboxColumn(n).TextBox.MaxLength = 4
-                    ts.GridColumnStyles.Add(TexboxColumn(n))
+                    TextBoxColumn(n) = New DataGridTextBoxColumn
+                    TextBoxColumn(n).HeaderText = hdrTb.Columns(n).ColumnName
+                    TextBoxColumn(n).MappingName = hdrTb.Columns(n).ColumnName
+                    TextBoxColumn(n).NullText = ""
+                    TextBoxColumn(n).ReadOnly = True
+                    TextBoxColumn(n).Width = 70
+                    TextBoxColumn(n).TextBox.MaxLength = 4
+                    ts.GridColumnStyles.Add(TextBoxColumn(n))
                 End If
 
                 ' The column is read-only to direct typing. Its value changes only through
                 ' IncColumn_Keydown and ContextMenu2.
                 If n = 1 Then   ' CREO UNA COLUMNA PARA EL CAMPO 2 
-                    TexboxColumn(n) = New DataGridTextBoxColumn
-                    TexboxColumn(n).HeaderText = hdrTb.Columns(n).ColumnName
-                    TexboxColumn(n).MappingName = hdrTb.Columns(n).ColumnName
-                    TexboxColumn(n).NullText = ""
-                    TexboxColumn(n).ReadOnly = True
-                    TexboxColumn(n).Width = 100
+                    TextBoxColumn(n) = New DataGridTextBoxColumn
+                    TextBoxColumn(n).HeaderText = hdrTb.Columns(n).ColumnName
+                    TextBoxColumn(n).MappingName = hdrTb.Columns(n).ColumnName
+                    TextBoxColumn(n).NullText = ""
+                    TextBoxColumn(n).ReadOnly = True
+                    TextBoxColumn(n).Width = 100
 
-                    TexboxColumn(n).TextBox.MaxLength = 20
-                    TexboxColumn(n).TextBox.ContextMenu = Me.ContextMenu2
-                    ts.GridColumnStyles.Add(TexboxColumn(n))
+                    TextBoxColumn(n).TextBox.MaxLength = 20
+                    TextBoxColumn(n).TextBox.ContextMenu = Me.ContextMenu2
+                    ts.GridColumnStyles.Add(TextBoxColumn(n))
 
-                    AddHandler TexboxColumn(n).TextBox.KeyDown, AddressOf IncColumn_Keydown
-                    AddHandler TexboxColumn(n).TextBox.Leave, AddressOf IncColumn_LEAVE
+                    AddHandler TextBoxColumn(n).TextBox.KeyDown, AddressOf IncColumn_Keydown
+                    AddHandler TextBoxColumn(n).TextBox.Leave, AddressOf IncColumn_LEAVE
                 End If
 
                 ' Nombre Campo is the only editable column, limited to 50 characters.
                 If n = 2 Then   ' CREO UNA COLUMNA PARA EL CAMPO 3 
-                    TexboxColumn(n) = New DataGridTextBoxColumn
-                    TexboxColumn(n).HeaderText = hdrTb.Columns(n).ColumnName
-                    TexboxColumn(n).MappingName = hdrTb.Columns(n).ColumnName
-                    TexboxColumn(n).NullText = ""
-                    TexboxColumn(n).Width = 200
-                    TexboxColumn(n).TextBox.MaxLength = 50
-                    ts.GridColumnStyles.Add(TexboxColumn(n))
+                    TextBoxColumn(n) = New DataGridTextBoxColumn
+                    TextBoxColumn(n).HeaderText = hdrTb.Columns(n).ColumnName
+                    TextBoxColumn(n).MappingName = hdrTb.Columns(n).ColumnName
+                    TextBoxColumn(n).NullText = ""
+                    TextBoxColumn(n).Width = 200
+                    TextBoxColumn(n).TextBox.MaxLength = 50
+                    ts.GridColumnStyles.Add(TextBoxColumn(n))
                 End If
 
                 ' The value changes only through typeColumn_Keydown or the context menu.
                 If n = 3 Then   ' CREO UNA COLUMNA PARA EL CAMPO 4 
-                    TexboxColumn(n) = New DataGridTextBoxColumn
-                    TexboxColumn(n).HeaderText = hdrTb.Columns(n).ColumnName
-                    TexboxColumn(n).MappingName = hdrTb.Columns(n).ColumnName
-                    TexboxColumn(n).NullText = ""
-                    TexboxColumn(n).ReadOnly = True
-                    TexboxColumn(n).Width = 100
-                    TexboxColumn(n).TextBox.MaxLength = 20
-                    TexboxColumn(n).TextBox.ContextMenu = Me.ContextMenu1
-                    ts.GridColumnStyles.Add(TexboxColumn(n))
-                    AddHandler TexboxColumn(n).TextBox.KeyDown, AddressOf typeColumn_Keydown
-                    AddHandler TexboxColumn(n).TextBox.Leave, AddressOf IncColumn_LEAVE
+                    TextBoxColumn(n) = New DataGridTextBoxColumn
+                    TextBoxColumn(n).HeaderText = hdrTb.Columns(n).ColumnName
+                    TextBoxColumn(n).MappingName = hdrTb.Columns(n).ColumnName
+                    TextBoxColumn(n).NullText = ""
+                    TextBoxColumn(n).ReadOnly = True
+                    TextBoxColumn(n).Width = 100
+                    TextBoxColumn(n).TextBox.MaxLength = 20
+                    TextBoxColumn(n).TextBox.ContextMenu = Me.ContextMenu1
+                    ts.GridColumnStyles.Add(TextBoxColumn(n))
+                    AddHandler TextBoxColumn(n).TextBox.KeyDown, AddressOf typeColumn_Keydown
+                    AddHandler TextBoxColumn(n).TextBox.Leave, AddressOf IncColumn_LEAVE
                 End If
 
                 If n = 4 Then   ' CREO UNA COLUMNA PARA EL CAMPO 5 
-                    TexboxColumn(n) = New DataGridTextBoxColumn
-                    TexboxColumn(n).HeaderText = hdrTb.Columns(n).ColumnName
-                    TexboxColumn(n).MappingName = hdrTb.Columns(n).ColumnName
-                    TexboxColumn(n).NullText = ""
-                    TexboxColumn(n).ReadOnly = True
-                    TexboxColumn(n).Width = 80
-                    TexboxColumn(n).TextBox.MaxLength = 5
-                    TexboxColumn(n).TextBox.ContextMenu = Me.ContextMenu1
-                    ts.GridColumnStyles.Add(TexboxColumn(n))
-                    AddHandler TexboxColumn(n).TextBox.KeyDown, AddressOf keyColumn_Keydown
-                    AddHandler TexboxColumn(n).TextBox.Leave, AddressOf IncColumn_LEAVE
+                    TextBoxColumn(n) = New DataGridTextBoxColumn
+                    TextBoxColumn(n).HeaderText = hdrTb.Columns(n).ColumnName
+                    TextBoxColumn(n).MappingName = hdrTb.Columns(n).ColumnName
+                    TextBoxColumn(n).NullText = ""
+                    TextBoxColumn(n).ReadOnly = True
+                    TextBoxColumn(n).Width = 80
+                    TextBoxColumn(n).TextBox.MaxLength = 5
+                    TextBoxColumn(n).TextBox.ContextMenu = Me.ContextMenu1
+                    ts.GridColumnStyles.Add(TextBoxColumn(n))
+                    AddHandler TextBoxColumn(n).TextBox.KeyDown, AddressOf keyColumn_Keydown
+                    AddHandler TextBoxColumn(n).TextBox.Leave, AddressOf IncColumn_LEAVE
                 End If
 
             Next
@@ -367,10 +367,10 @@ Public Class frmFileVirtualBook
             Me.Cursor = Cursors.Default
         End Try
     End Function
-    Private Function generateVirtualBook(ByRef templateIdX As Integer) As Integer
+    Private Function generateVirtualBook(ByRef virtualBookId As Integer) As Integer
         Dim template As New MINETRA.CoreFoundation.eBook.CLS_PLANTILLA
         Dim book As New MINETRA.CoreFoundation.eBook.CLS_BLOQUE, templateId, bookId, totalIncludedColumns, totalColumns As Integer
-        Dim totalColumnsConstructorString As String = ""
+        Dim transferConstructorString As String = ""
         Dim insertFields As String = ""
         Dim includedColumns() As Integer = Nothing
         Dim includedTypes() As String = Nothing
@@ -378,7 +378,7 @@ Public Class frmFileVirtualBook
         Try
             Me.Cursor = Cursors.WaitCursor
             ' Starts at 0 so the caller sees 0 unless the book insert succeeds.
-            templateIdX = 0
+            virtualBookId = 0
             template.DESC_DOC = txtTemplate.Text.Trim
             template.CommonTemplate = 1
             templateId = template.insert()
@@ -397,26 +397,25 @@ Public Class frmFileVirtualBook
                 End If
                 book.CVE_BLOQ = bookId
                 ' The caller opens the book configuration (xEBC100013) for this book.
-                templateIdX = bookId
-                ret = 0
+                virtualBookId = bookId
                 ' CreateBookStructure needs book.CVE_BLOQ, assigned just above, to name the tables
                 ' it creates.
                 ret = CreateBookStructure(book, templateId, totalIncludedColumns, totalColumns, includedColumns, insertFields, includedTypes)
                 If ret = 0 Then saveConfObject(bookId, templateId, includedColumns)
                 If ret = 0 Then
                     'Crear tabla que almacenara la configuracion para transferencia
-                    totalColumnsConstructorString = ""
+                    transferConstructorString = ""
                     Dim key As String
                     ' One transfer-settings row is written per key column. Quotes are doubled so
                     ' the file name, sheet name and key stay valid SQL literals. All INSERTs are
                     ' sent together in a single batch.
                     For Each key In keyColNames
                         If key.Trim.Length > 0 Then
-                            totalColumnsConstructorString = totalColumnsConstructorString & "INSERT INTO dbCONF_TRANSFVIRTUAL(UCVE_BLOQ, UKEYCOL, UUSE_FILE,UFILE_NAME,UWORK_SHEET) VALUES(" & bookId & ",'" & key.Replace("'", "''") & "',1,'" & txtFileName.Text.Trim.Replace("'", "''") & "','" & lstSheet.Items(lstSheet.SelectedIndex).ToString.Replace("'", "''") & "');" & vbCrLf
+                            transferConstructorString = transferConstructorString & "INSERT INTO dbCONF_TRANSFVIRTUAL(UCVE_BLOQ, UKEYCOL, UUSE_FILE,UFILE_NAME,UWORK_SHEET) VALUES(" & bookId & ",'" & key.Replace("'", "''") & "',1,'" & txtFileName.Text.Trim.Replace("'", "''") & "','" & lstSheet.Items(lstSheet.SelectedIndex).ToString.Replace("'", "''") & "');" & vbCrLf
                         End If
                     Next
                     Try
-                        If LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(totalColumnsConstructorString, LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString) < 0 Then
+                        If LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(transferConstructorString, LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString) < 0 Then
                             MessageBox.Show("Ocurrió un error al crear la tabla de configuración de transferencia, por lo que no es posible continuar. ", "Error", MessageBoxButtons.OK, MessageBoxIcon.Hand)
                             Me.Cursor = Cursors.Default
                             Return -1
@@ -764,7 +763,7 @@ Public Class frmFileVirtualBook
             MessageBox.Show("La ruta del archivo se excedió el número máximo de caracteres perimitidos.", "Aviso", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
     End Sub
-    Private Sub frmExcelImport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmFileVirtualBook_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         FormNameBarStaticItem.Caption = Me.Name
         txtTemplate.Tag = ""
         ' The form closes when no book ID is configured for this option.
@@ -779,11 +778,11 @@ Public Class frmFileVirtualBook
     ''' </summary>
     Private Sub MenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem1.Click, MenuItem2.Click, MenuItem3.Click, MenuItem4.Click
         DataGrid2.Item(DataGrid2.CurrentRowIndex, DataGrid2.CurrentCell.ColumnNumber) = sender.Text
-        TexboxColumn(DataGrid2.CurrentCell.ColumnNumber).TextBox.Text = sender.Text
+        TextBoxColumn(DataGrid2.CurrentCell.ColumnNumber).TextBox.Text = sender.Text
     End Sub
     Private Sub MenuItem5_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem5.Click, MenuItem6.Click
         DataGrid2.Item(DataGrid2.CurrentRowIndex, DataGrid2.CurrentCell.ColumnNumber) = sender.Text
-        TexboxColumn(DataGrid2.CurrentCell.ColumnNumber).TextBox.Text = sender.Text
+        TextBoxColumn(DataGrid2.CurrentCell.ColumnNumber).TextBox.Text = sender.Text
     End Sub
     Private Sub typeColumn_Keydown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         If e.KeyCode = Keys.C Then
@@ -883,7 +882,7 @@ Public Class frmFileVirtualBook
     ''' Runs only on the first activation. Creating an empty workbook fails when SpreadsheetGear
     ''' cannot load, and the form then closes.
     ''' </summary>
-    Private Sub frmExcelImport_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub frmFileVirtualBook_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         'Provoca overload de Excel la primera vez (Esto no funciona), causa el que se detenga la primer
         'llamada a la ventana de configuracion de Libros
 
@@ -906,7 +905,7 @@ Public Class frmFileVirtualBook
     ''' <summary>
     ''' Works from any control because the designer sets KeyPreview to True.
     ''' </summary>
-    Private Sub frmExcelImport_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub frmFileVirtualBook_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         If e.KeyCode = Keys.Escape Then
             Me.Dispose()
         End If

@@ -21,7 +21,7 @@ Public Class frmUpdateBookFromBook
     Dim headerTableName As String = ""
     Private ds As DataSet
     Dim selectable() As Integer
-    Private TexboxColumn As DataGridTextBoxColumn()
+    Private TextBoxColumn As DataGridTextBoxColumn()
     Private inicio As Boolean = True
     Private useConfObject As Boolean = True
     Private filesArray() As String
@@ -72,7 +72,6 @@ Public Class frmUpdateBookFromBook
     End Sub
 
     Private Sub BookNameHelp()
-        Dim BookHelp As New DataTable
         Dim Book As DataRow
         Try
             Book = ayudaF4x_(CLS_BLOQUE.GetAllDescBloques(), txtBookName.Text, "Ayuda de Books", "des_bloq", "Descripcion", "cve_bloq", "Clave", "", "", "", "")
@@ -149,7 +148,6 @@ Public Class frmUpdateBookFromBook
     End Sub
 
     Private Sub KeyFieldNameHelp()
-        Dim keyFieldHelp As New DataTable
         Dim keyField As DataRow
         Dim oTemplateBook As New CLS_BLOQUE(CInt(txtBookName.Tag))
         keyField = ayudaF4x_(oTemplateBook.GetAllTemplateFields, txtKeyFieldName.Text, "Ayuda de Campos", "nombre", "Descripcion", "tipocampo", "Tipo", "tiposec", "Seccion", "", "")
@@ -181,7 +179,6 @@ Public Class frmUpdateBookFromBook
     End Sub
 
     Private Sub FieldNameHelp()
-        Dim fieldNameHelp As New DataTable
         Dim fieldName As DataRow
         Dim oTemplateBook As New CLS_BLOQUE(CInt(txtBookName.Tag))
         fieldName = ayudaF4x_(oTemplateBook.GetCamposPlantilla(), txtFieldName.Text, "Ayuda de Campos", "nombre", "Descripcion", "tipocampo", "Tipo", "tiposec", "Seccion", "", "")
@@ -251,14 +248,13 @@ Public Class frmUpdateBookFromBook
     End Sub
 
     Private Sub TargetBookNameHelp()
-        Dim sourceBookHelp As New DataTable
-        Dim sourceBook As DataRow
+        Dim targetBook As DataRow
         Try
-            sourceBook = ayudaF4x_(CLS_BLOQUE.GetAllDescBloques(), txtTargetBookName.Text, "Ayuda de Books", "des_bloq", "Descripcion", "cve_bloq", "Clave", "", "", "", "")
-            If Not sourceBook Is Nothing Then
+            targetBook = ayudaF4x_(CLS_BLOQUE.GetAllDescBloques(), txtTargetBookName.Text, "Ayuda de Books", "des_bloq", "Descripcion", "cve_bloq", "Clave", "", "", "", "")
+            If Not targetBook Is Nothing Then
                 Me.Cursor = Cursors.WaitCursor
-                txtTargetBookName.Text = sourceBook("DES_BLOQ").ToString.Trim
-                txtTargetBookName.Tag = sourceBook("CVE_BLOQ").ToString.Trim
+                txtTargetBookName.Text = targetBook("DES_BLOQ").ToString.Trim
+                txtTargetBookName.Tag = targetBook("CVE_BLOQ").ToString.Trim
                 ' Unlike the source side, no header table name is stored here. performUpdate reads
                 ' it again from TAB_ENC.
                 showBookSample(txtTargetBookName.Tag, DataGrid4)
@@ -335,7 +331,6 @@ Public Class frmUpdateBookFromBook
     End Sub
 
     Private Sub targetKeyFieldNameHelp()
-        Dim keyFieldHelp As New DataTable
         Dim keyField As DataRow
         Dim oTemplateBook As New CLS_BLOQUE(CInt(txtTargetBookName.Tag))
         keyField = ayudaF4x_(oTemplateBook.GetAllTemplateFields, txtTargetKeyFieldName.Text, "Ayuda de Campos", "nombre", "Descripcion", "tipocampo", "Tipo", "tiposec", "Seccion", "", "")
@@ -358,7 +353,6 @@ Public Class frmUpdateBookFromBook
     End Sub
 
     Private Sub targetFieldNameHelp()
-        Dim fieldNameHelp As New DataTable
         Dim fieldName As DataRow
         Dim oTemplateBook As New CLS_BLOQUE(CInt(txtTargetBookName.Tag))
         fieldName = ayudaF4x_(oTemplateBook.GetCamposPlantilla(), txtTargetFieldName.Text, "Ayuda de Campos", "nombre", "Descripcion", "tipocampo", "Tipo", "tiposec", "Seccion", "", "")
@@ -453,7 +447,6 @@ Public Class frmUpdateBookFromBook
         If e.KeyCode = Keys.Escape Then
             Me.Close()
         End If
-        Exit Sub
     End Sub
 
     Private Sub txtTargetBookName_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTargetBookName.DoubleClick

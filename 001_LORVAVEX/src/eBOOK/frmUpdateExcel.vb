@@ -23,7 +23,7 @@ Public Class frmUpdateExcel
     ''' </summary>
     Dim ds As DataSet
     Dim selectable As Integer()
-    Dim TexboxColumn As DataGridTextBoxColumn()
+    Dim TextBoxColumn As DataGridTextBoxColumn()
     Dim inicio As Boolean = True
     Dim useConfObject As Boolean = True
     Dim filesArray As String()
@@ -144,7 +144,7 @@ Public Class frmUpdateExcel
             ' Lee el Workbook
             spreadWorkBook = SpreadsheetGear.Factory.GetWorkbook(fileName)
             ' Lee los datos de todas las hojas de trabajo del workbook
-            dataSet = spreadWorkBook.GetDataSet(CType(7, SpreadsheetGear.Data.GetDataFlags))
+            dataSet = spreadWorkBook.GetDataSet(SpreadsheetGear.Data.GetDataFlags.FormattedText Or SpreadsheetGear.Data.GetDataFlags.NoColumnHeaders Or SpreadsheetGear.Data.GetDataFlags.NoColumnTypes)
             ' Obtiene la cantidad de hojas de trabajo que contiene
             numberOfWS = dataSet.Tables.Count
             ' Redimenciona el vector donde guarda los datos de los libros seleccionables (
@@ -181,17 +181,16 @@ Public Class frmUpdateExcel
     ' Creado y validado 20030718
     Private Function readWorkSheet(ByRef ds As DataSet) As Boolean
         Dim tb As New DataTable
-        Dim tb1 As New DataTable
-        Dim fieldNumber As Integer
+        Dim sheetIndex As Integer
         Dim counter As Integer
         Try
             ' Obtiene la hoja de trabajo a utilizar del dataset
-            fieldNumber = lstSheet.SelectedIndex
+            sheetIndex = lstSheet.SelectedIndex
             ' Forza un cambio en el puntero del mouse mientras carga la informacion
             Me.Cursor = Cursors.WaitCursor
             ' The columns are renamed on the table inside ds. Going back and reading the same
             ' sheet again just reapplies the same names.
-            tb = ds.Tables(fieldNumber)
+            tb = ds.Tables(sheetIndex)
             ' Aqui se debe hacer la corrección de nombre de columna si esta
             ' en blanco. Ponerle otro nombre y reportarlo
             With tb
@@ -215,7 +214,7 @@ Public Class frmUpdateExcel
             Me.Cursor = Cursors.Default
         End Try
     End Function
-    Private Sub frmExcelImport_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmUpdateExcel_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         pnlAreaTrabajo1.Enabled = True
         pnlAreaTrabajo1.BringToFront()
         pnlAreaTrabajo2.Enabled = False
@@ -406,7 +405,7 @@ Public Class frmUpdateExcel
     ' Creado el 20030801
     ' Verifica que el usuario tenga SpreadGear instalado, ya que es necesario 
     ' para el funcionamiento de esta opcion
-    Private Sub frmExcelImport_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub frmUpdateExcel_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         ' Activated fires every time the form regains focus, so the flag limits this check to the
         ' first activation.
         If inicio Then
@@ -415,7 +414,7 @@ Public Class frmUpdateExcel
             Try
                 ' Building an empty workbook only tests whether SpreadsheetGear can be loaded. On
                 ' failure the form is closed.
-                Dim spreadsheet As SpreadsheetGear.IWorkbook = SpreadsheetGear.Factory.GetWorkbook()
+                SpreadsheetGear.Factory.GetWorkbook()
             Catch ex As Exception
                 MessageBox.Show("Para utilizar esta opcion se requiere instalar un archivo DLL." & vbCrLf _
                   & "Por favor descarguelo de la pagina de internet de Minetra, en la seccion 'Descargas'", "Aviso")
@@ -479,7 +478,6 @@ Public Class frmUpdateExcel
 
     Private Sub BookNameHelp()
 
-        Dim dt As New DataTable
         Dim drSel As DataRow
 
         Try
@@ -515,7 +513,6 @@ Public Class frmUpdateExcel
     End Sub
 
     Private Sub FieldNameHelp()
-        Dim dt As New DataTable
         Dim drSel As DataRow
         Dim cBloq As CLS_BLOQUE = New CLS_BLOQUE(CInt(txtBookName.Tag))
         ' This overwrites the table name that doUpdateBook will use.
@@ -599,15 +596,14 @@ Public Class frmUpdateExcel
             Return False
         End If
 
-        ' The 1 converts to True.
-        Return 1
+        Return True
     End Function
     Private Function doUpdateBook() As Boolean
-        Dim whereQuery As String
+        Dim updateQuery As String
         Dim dv As DataView = DataGrid1.DataSource
         Dim dr As DataRowView
         Dim updateKeyField As String
-        Dim recOk As Integer
+        Dim queryResult As Integer
         Dim errUpdateQuery As Boolean = False
         Try
             ' Forza un cambio en el puntero del mouse mientras carga la informacion
@@ -615,7 +611,7 @@ Public Class frmUpdateExcel
             ' The whole batch goes to the server as one text in a single call, with BEGIN and
             ' COMMIT around it; XACT_ABORT makes a failing statement roll back the whole batch. An
             ' empty sheet sends only "SET XACT_ABORT ON;BEGIN TRAN;COMMIT TRAN;".
-            whereQuery = "SET XACT_ABORT ON;BEGIN TRAN;"
+            updateQuery = "SET XACT_ABORT ON;BEGIN TRAN;"
             For i As Integer = 1 To dv.Count
                 dr = dv.Item(i - 1)
 
@@ -624,7 +620,7 @@ Public Class frmUpdateExcel
                     updateKeyField = dr.Item(txtKeyColumn.Tag)
                     ' Each statement also stamps FHA_CAMBIO and ULTIMOUSR. Both values are written
                     ' as quoted text, so an empty update cell stores '' rather than NULL.
-                    whereQuery = whereQuery & _
+                    updateQuery = updateQuery & _
                     "UPDATE " & headerTableName.Trim & " SET FHA_CAMBIO=getDate()," & _
                     "ULTIMOUSR='" & SqlText(Configuracion.gUSUARIO.Login) & "'," & txtFieldName.Tag.trim & _
                     " = '" & SqlText(dr.Item(txtUpdateColumn.Tag)) & "'" & _
@@ -633,11 +629,11 @@ Public Class frmUpdateExcel
                 End If
 
             Next
-            whereQuery = whereQuery & "COMMIT TRAN;"
+            updateQuery = updateQuery & "COMMIT TRAN;"
             Try
-                recOk = LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(whereQuery, LORVAVEX.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString)
+                queryResult = LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(updateQuery, LORVAVEX.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString)
                 ' Cuando hay error no impacta ningun registros
-                If recOk Then
+                If queryResult Then
                     errUpdateQuery = True
                 End If
             Catch ex As Exception
@@ -675,7 +671,6 @@ Public Class frmUpdateExcel
 
     End Sub
     Private Sub keyFieldNameHelp()
-        Dim dt As New DataTable
         Dim drSel As DataRow
         Dim cBloq As CLS_BLOQUE = New CLS_BLOQUE(CInt(txtBookName.Tag))
         headerTableName = cBloq.TAB_ENC
@@ -728,13 +723,13 @@ Public Class frmUpdateExcel
         query = query & " from " & headerTableName & ";"
         Dim data As LORVAVEX.PROCNASA.DataAccess.CLS_DATA
         data = New LORVAVEX.PROCNASA.DataAccess.CLS_DATA(LORVAVEX.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString)
-        CType(data, LORVAVEX.PROCNASA.DataAccess.CLS_SQL_DATA).SetDataAdapter_(query)
+        data.SetDataAdapter_(query)
         dtInfo = New DataTable("DataSource")
         '' DEBE CARGAR EL DataTable conteniendo 10 registros del Book 
         Try
             Me.Cursor = Cursors.WaitCursor
 
-            CType(data, LORVAVEX.PROCNASA.DataAccess.CLS_SQL_DATA).DataAdapter.Fill(dtInfo)
+            data.DataAdapter.Fill(dtInfo)
         Catch ex As Exception
             MessageBox.Show("Error al obtener informacion actual de Book: " & ex.Message, "Error")
             ' On failure DataGrid3 keeps whatever it showed before.
