@@ -90,7 +90,6 @@ Public Class CTRL_COMMONTEMPLATEPROMPTS
     End Function
     Private Sub loadPrompts()
         Try
-            Dim i As Integer = 1
             Dim grdColumn As DataGridBoolColumn
             ' With a template id of 0 or less, only the Book and Etiqueta columns appear.
             If TemplateId_ > 0 Then
@@ -109,7 +108,6 @@ Public Class CTRL_COMMONTEMPLATEPROMPTS
                             ' column name built above.
                             grdColumn.MappingName = "PROMPT" & row("NUM_DOC")
                             Me.DataGridTableStyle1.GridColumnStyles.Add(grdColumn)
-                            i += 1
                         Next
                     End If
                 End If

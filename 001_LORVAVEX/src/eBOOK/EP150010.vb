@@ -127,7 +127,6 @@ Partial Public Class EP150010
                     End If
                 Next
                 Dim pos As Integer = 1
-                Dim rows As Integer = 0
                 Dim tbPos As New DataTable
                 Dim colUsedVar As New DataColumn("usedVar")
                 tbPos.Columns.Add(colUsedVar)
@@ -147,7 +146,6 @@ FindNextVarPos_:
                         drUsedPos("usedVar") = UsedVars(y - 1)
                         drUsedPos("position") = i
                         tbPos.Rows.Add(drUsedPos)
-                        rows += 1
                         pos = i + UsedVars(y - 1).Length
                         GoTo FindNextVarPos_
                     End If
@@ -209,16 +207,12 @@ FindNextVarPos_:
         sql = "BEGIN TRAN;declare @key01 int, @value01 money" & vbNewLine
         Try
             For x = 1 To dt.Rows.Count
-                Dim Vars(0) As String 'siempre tendrà 1 solo field
                 Dim fname As String = dt.Rows(x - 1)("NOMBRE").ToString.Trim
                 Dim fieldSection As String = dt.Rows(x - 1)("TIPO_SEC").ToString.Trim
                 If fieldSection <> "E" Then
-                    'Vars tendrá el campo a totalizar
                     found = True
                     sql &= "declare c cursor forward_only for select num_doc, sum(" & fname & ") as sum01 "
                     sql &= "from " & detailTableName & " where num_doc>0 group by num_doc" & vbNewLine
-                    Dim sqlTotalize As String
-                    sqlTotalize = "select sum(x." & fname & ") from " & detailTableName & " x, " & masterTableName & " y where x.num_doc>0 and x.num_doc=y.num_doc and x.num_doc=e.num_doc"
                     sql &= "open c" & vbNewLine &
                         " fetch c into @key01, @value01" & vbNewLine
                     sql &= "while (@@FETCH_STATUS=0) begin " & vbNewLine
@@ -229,7 +223,7 @@ FindNextVarPos_:
             If Not found Then Exit Sub
             sql &= "COMMIT TRAN;"
             Try
-                Dim f As Integer = PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(sql, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
+                PROCNASA.DataAccess.SqlHelper.ExecuteNonQuery(sql, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
             Catch ex As Exception
                 MessageBox.Show("Error en funcion EvalTotals: " & ex.Message)
             End Try
@@ -266,7 +260,6 @@ FindNextVarPos_:
     End Sub
     Private Function bookHelp(ByRef bookName As String) As String
 
-        Dim dt As New DataTable
         Dim dr As DataRow
         Dim cveBook As String = ""
 

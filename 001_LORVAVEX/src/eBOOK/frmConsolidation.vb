@@ -175,29 +175,29 @@ Public Class frmConsolidation
             dtNewAccounts = SqlHelper.ExecuteDatatable(sql, PROCNASA.GLOBAL.CONFIG.SystemConnectionString)
 
             ' Validar anexar a las cuentas una lista de ancestros
-            Dim colCta1 As New DataColumn("cta1")
-            dtNewAccounts.Columns.Add(colCta1)
+            Dim colCta As New DataColumn("cta1")
+            dtNewAccounts.Columns.Add(colCta)
 
-            colCta1 = New DataColumn("cta2")
-            dtNewAccounts.Columns.Add(colCta1)
+            colCta = New DataColumn("cta2")
+            dtNewAccounts.Columns.Add(colCta)
 
-            colCta1 = New DataColumn("cta3")
-            dtNewAccounts.Columns.Add(colCta1)
+            colCta = New DataColumn("cta3")
+            dtNewAccounts.Columns.Add(colCta)
 
-            colCta1 = New DataColumn("cta4")
-            dtNewAccounts.Columns.Add(colCta1)
+            colCta = New DataColumn("cta4")
+            dtNewAccounts.Columns.Add(colCta)
 
-            colCta1 = New DataColumn("cta5")
-            dtNewAccounts.Columns.Add(colCta1)
+            colCta = New DataColumn("cta5")
+            dtNewAccounts.Columns.Add(colCta)
 
-            colCta1 = New DataColumn("cta6")
-            dtNewAccounts.Columns.Add(colCta1)
+            colCta = New DataColumn("cta6")
+            dtNewAccounts.Columns.Add(colCta)
 
-            colCta1 = New DataColumn("cta7")
-            dtNewAccounts.Columns.Add(colCta1)
+            colCta = New DataColumn("cta7")
+            dtNewAccounts.Columns.Add(colCta)
 
-            colCta1 = New DataColumn("cta8")
-            dtNewAccounts.Columns.Add(colCta1)
+            colCta = New DataColumn("cta8")
+            dtNewAccounts.Columns.Add(colCta)
 
             getAccAncestors(dtNewAccounts)
 
@@ -543,7 +543,6 @@ Public Class frmConsolidation
     End Sub
 
     Private Function bookHelp(ByRef bookName As String) As String
-        Dim dt As New DataTable
         Dim dr As DataRow
         Dim bookId As String = ""
 
@@ -591,13 +590,11 @@ Public Class frmConsolidation
         Dim BOOK As LORVAVEX.MINETRA.CoreFoundation.eBOOK.BusinessLayer.CLS_Book
         Dim bkMaster As LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.CLS_BookInfo
         Dim bkSlave As LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.CLS_BookInfo
-        Dim aux As Integer
 
 
         If IsNumeric(sMasterBook) Then
             Try
-                aux = CInt(sMasterBook)
-                MasterBookIdReq = aux
+                MasterBookIdReq = CInt(sMasterBook)
             Catch ex As Exception
                 MasterBookIdReq = 0
             End Try
@@ -607,8 +604,7 @@ Public Class frmConsolidation
 
         If IsNumeric(sNewBook) Then
             Try
-                aux = CInt(sNewBook)
-                NewBookIdReq = aux
+                NewBookIdReq = CInt(sNewBook)
             Catch ex As Exception
                 NewBookIdReq = 0
             End Try

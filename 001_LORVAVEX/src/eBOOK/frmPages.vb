@@ -172,7 +172,6 @@ Public Class frmPages
                     End If
                     ' Reloads the grid so a renamed page shows its new name at once.
                     Call loadObjectTable()
-                    objPage = Nothing
                 End If
             End If
         Catch ex As Exception
