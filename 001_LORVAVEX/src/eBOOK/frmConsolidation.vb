@@ -116,7 +116,7 @@ Public Class frmConsolidation
                 Return True
             End If
             ' Marcar  cuentas errneas en Hoteles 
-            Dim bookNameHOC As String
+            Dim catEmpresaTableName As String
 
             If catEmpresa.Trim() <> "" And cveEmpresa.Trim() <> "" Then
 
@@ -129,14 +129,14 @@ Public Class frmConsolidation
                     MessageBox.Show(Application.ProductName & ": El Catalogo de Empresas (parametro 1) está vacío")
                     Exit Try
                 End If
-                bookNameHOC = bkCatEmpresa.HeaderTableName()
+                catEmpresaTableName = bkCatEmpresa.HeaderTableName()
 
                 Dim sqlUpdate As String
                 Dim sets As String = ""
                 Dim campoEmpresa As String
                 campoEmpresa = "CLAVEHOTEL"
                 sets = "ConsolidaCtas = 'ERROR', FhaConsolCtas = GETDATE()"
-                sqlUpdate = "UPDATE " + bookNameHOC + " SET " + sets + " WHERE " + campoEmpresa + "= '" + cveEmpresa.Replace("'", "''") + "' AND NUM_DOC > 0;"
+                sqlUpdate = "UPDATE " + catEmpresaTableName + " SET " + sets + " WHERE " + campoEmpresa + "= '" + cveEmpresa.Replace("'", "''") + "' AND NUM_DOC > 0;"
 
 
 
@@ -144,7 +144,7 @@ Public Class frmConsolidation
                 Try
                     If SqlHelper.ExecuteNonQuery(sqlUpdate, PROCNASA.GLOBAL.CONFIG.SystemConnectionString) = 0 Then
                     Else
-                        MessageBox.Show("Error el ejecutar query " & bookNameHOC)
+                        MessageBox.Show("Error el ejecutar query " & catEmpresaTableName)
                     End If
 
                 Catch ex As System.Exception

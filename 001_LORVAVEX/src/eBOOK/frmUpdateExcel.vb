@@ -403,7 +403,7 @@ Public Class frmUpdateExcel
         lblNotice1Old.Text = ""
     End Sub
     ' Creado el 20030801
-    ' Verifica que el usuario tenga SpreadGear instalado, ya que es necesario 
+    ' Verifica que el usuario tenga SpreadsheetGear instalado, ya que es necesario 
     ' para el funcionamiento de esta opcion
     Private Sub frmUpdateExcel_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         ' Activated fires every time the form regains focus, so the flag limits this check to the
