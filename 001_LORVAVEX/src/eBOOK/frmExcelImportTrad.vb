@@ -1354,7 +1354,7 @@ Public Class frmExcelImportTrad
 
             queryResult = 1
 
-            ' Requerimiento 7095. Copiado de archivo en base de datos (this time it works)
+            ' Copiado de archivo en base de datos
             If chkKeepOriginal.Checked Then
 
                 ' The whole file is read into memory. performStep1 allows this option only for
@@ -1472,12 +1472,12 @@ Public Class frmExcelImportTrad
             ReDim columnName(DataGrid2.DataSource.Count - 1)
             ReDim columnType(DataGrid2.DataSource.Count - 1)
 
-            ' 2. Objeto book
+            ' Objeto book
             ConfObject.BookName = txtBookName.Text.Trim
             ConfObject.bookCode = bookCode
             ConfObject.templateCode = templateCode
 
-            ' 5. Complementando Objeto
+            ' Complementando Objeto
             ConfObject.lastFileImported = txtFileName.Text.Trim
             ConfObject.lastImportDate = Now()
             ' Stored so the next import preselects the same sheet.
@@ -1579,7 +1579,6 @@ Public Class frmExcelImportTrad
                 Throw New Exception("El archivo especificado no tiene un formato valido")
             End If
 
-            ' Experimento seccion 2MB - 8MB
             If vnTamArchivo > 3000000 Then
                 ' Files over 3,000,000 bytes cannot be stored with the book. A file of 3,000,001
                 ' bytes unchecks and disables the option.
