@@ -14,7 +14,7 @@ Public Class FrmReporteWeb
             _Parametros = Value
         End Set
     End Property
-    Private Sub RW100011_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FrmReporteWeb_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' The title uses NombreReporteB when XMLBase is False, the same case in which Closing
         ' deletes the server's temporary XML.

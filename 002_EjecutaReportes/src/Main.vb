@@ -5,7 +5,6 @@ Imports LORVAVEX.PROCNASA
 Imports LORVAVEX.PROCNASA.BusinessLayer.CLS_Config99
 Imports LORVAVEX.PROCNASA.DataAccess
 Imports LORVAVEX.PROCNASA.Classes
-Imports LORVAVEX.LORVAVEX_WIN
 Imports LORVAVEX.MINETRA
 Imports LORVAVEX.MINETRA.WinForms.eBook
 #End Region
@@ -99,7 +98,7 @@ Module Main
                 If CLS_USUARIO.ExistUsuario_(params(0), params(1)) Then
 
                     If CLS_USUARIO.ExistUsuario_(params(0), params(1)) Then
-                        ModConfig.gUsuario = CLS_USUARIO.GetUsuaurioByLogin_(params(0))
+                        ModConfig.gUsuario = CLS_USUARIO.GetUsuarioByLogin_(params(0))
                     Else
                         MessageBox.Show("No existe el usuario", "Aviso", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     End If
@@ -110,7 +109,7 @@ Module Main
                 End If
 
             Else
-                ModConfig.gUsuario = CLS_USUARIO.GetUsuaurioByLogin_("LORVAVEX")
+                ModConfig.gUsuario = CLS_USUARIO.GetUsuarioByLogin_("LORVAVEX")
             End If
             LORVAVEX.PROCNASA.GLOBAL.gUsuario = ModConfig.gUsuario
 
@@ -239,67 +238,66 @@ Module Main
 
             If vars.getSessionId() Then
 
-                Const codeName As String = ModuleName 'REPORTE.
                 Dim noExists As Boolean
 
                 Dim varValue As String
 
-                varValue = vars.getVar(codeName & "REPORT_ID", noExists)
+                varValue = vars.getVar(ModuleName & "REPORT_ID", noExists)
                 If varValue.Length > 0 Then
                     Try : IDReporte = varValue : Catch ex As Exception : End Try
                 End If
 
-                varValue = vars.getVar(codeName & "FILTER_RESP01", noExists)
+                varValue = vars.getVar(ModuleName & "FILTER_RESP01", noExists)
                 If varValue.Length > 0 Then
                     Try : filterResponse01 = varValue : Catch ex As Exception : End Try
                 End If
 
-                varValue = vars.getVar(codeName & "FILTER_RESP02", noExists)
+                varValue = vars.getVar(ModuleName & "FILTER_RESP02", noExists)
                 If varValue.Length > 0 Then
                     Try : filterResponse02 = varValue : Catch ex As Exception : End Try
                 End If
 
-                varValue = vars.getVar(codeName & "FILTER_RESP03", noExists)
+                varValue = vars.getVar(ModuleName & "FILTER_RESP03", noExists)
                 If varValue.Length > 0 Then
                     Try : filterResponse03 = varValue : Catch ex As Exception : End Try
                 End If
 
-                varValue = vars.getVar(codeName & "FILTER_RESP04", noExists)
+                varValue = vars.getVar(ModuleName & "FILTER_RESP04", noExists)
                 If varValue.Length > 0 Then
                     Try : filterResponse04 = varValue : Catch ex As Exception : End Try
                 End If
 
-                varValue = vars.getVar(codeName & "FILTER_RESP05", noExists)
+                varValue = vars.getVar(ModuleName & "FILTER_RESP05", noExists)
                 If varValue.Length > 0 Then
                     Try : filterResponse05 = varValue : Catch ex As Exception : End Try
                 End If
 
-                varValue = vars.getVar(codeName & "FILTER_RESP06", noExists)
+                varValue = vars.getVar(ModuleName & "FILTER_RESP06", noExists)
                 If varValue.Length > 0 Then
                     Try : filterResponse06 = varValue : Catch ex As Exception : End Try
                 End If
 
-                varValue = vars.getVar(codeName & "FILTER_RESP07", noExists)
+                varValue = vars.getVar(ModuleName & "FILTER_RESP07", noExists)
                 If varValue.Length > 0 Then
                     Try : filterResponse07 = varValue : Catch ex As Exception : End Try
                 End If
 
-                varValue = vars.getVar(codeName & "FILTER_RESP08", noExists)
+                varValue = vars.getVar(ModuleName & "FILTER_RESP08", noExists)
                 If varValue.Length > 0 Then
                     Try : filterResponse08 = varValue : Catch ex As Exception : End Try
                 End If
 
-                varValue = vars.getVar(codeName & "FILTER_RESP09", noExists)
+                varValue = vars.getVar(ModuleName & "FILTER_RESP09", noExists)
                 If varValue.Length > 0 Then
                     Try : filterResponse09 = varValue : Catch ex As Exception : End Try
                 End If
 
-                varValue = vars.getVar(codeName & "FILTER_RESP10", noExists)
+                varValue = vars.getVar(ModuleName & "FILTER_RESP10", noExists)
                 If varValue.Length > 0 Then
                     Try : filterResponse10 = varValue : Catch ex As Exception : End Try
                 End If
 
-                varValue = vars.getVar(codeName & "START_PROCESS", noExists)
+                varValue = vars.getVar(ModuleName & "START_PROCESS", noExists)
                 If varValue.Length > 0 Then
                     Try : startProcess = varValue : Catch ex As Exception : End Try
                 End If

@@ -1,11 +1,5 @@
 Public Class RP100010
 
-#Region "General Declarations"
-
-    Dim i As Integer = 0
-
-#End Region
-
 #Region "Form Load"
 
 

@@ -60,7 +60,7 @@ Public Class AdministrationKeysTests
     ''' </summary>
     Private Sub WithMainWindow(nivel As Integer, body As Action(Of xESM100010, DialogDriver))
         db.Query("UPDATE dbUSUARIOS SET SESIONESPW=0 WHERE LOGINPW='LORVAVEX'", PROCNASA.[GLOBAL].CONFIG.PassConnectionString)
-        Dim user As Classes.CLS_USUARIO = Classes.CLS_USUARIO.GetUsuaurioByLogin_("LORVAVEX")
+        Dim user As Classes.CLS_USUARIO = Classes.CLS_USUARIO.GetUsuarioByLogin_("LORVAVEX")
         user.Nivel = nivel
         PROCNASA.[GLOBAL].gUsuario = user
         Using driver As New DialogDriver
@@ -127,7 +127,7 @@ Public Class AdministrationKeysTests
     Public Sub F12StoresTheFileOfAFileOptionAndKeepsItWhenTheFileIsGoneLater()
         Dim path As String = IO.Path.Combine(db.DataFolder, "manual.txt")
         IO.File.WriteAllText(path, "manual")
-        PROCNASA.[GLOBAL].gUsuario = Classes.CLS_USUARIO.GetUsuaurioByLogin_("LORVAVEX")
+        PROCNASA.[GLOBAL].gUsuario = Classes.CLS_USUARIO.GetUsuarioByLogin_("LORVAVEX")
         Using f As New xESC100013, driver As New DialogDriver
             driver.Known(f)
             f.Show()

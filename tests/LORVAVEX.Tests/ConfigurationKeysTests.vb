@@ -47,7 +47,7 @@ Public Class ConfigurationKeysTests
     ''' <summary>The main window opened for the built-in user LORVAVEX (level 1), as the start does.</summary>
     Private Function OpenWindow() As xESM100010
         db.Query("UPDATE dbUSUARIOS SET SESIONESPW = 0 WHERE LOGINPW = 'LORVAVEX'", PROCNASA.[GLOBAL].CONFIG.PassConnectionString)
-        PROCNASA.[GLOBAL].gUsuario = CLS_USUARIO.GetUsuaurioByLogin_("LORVAVEX")
+        PROCNASA.[GLOBAL].gUsuario = CLS_USUARIO.GetUsuarioByLogin_("LORVAVEX")
         Dim window As New xESM100010
         WithModals(Sub()
                        window.Show()
@@ -142,7 +142,7 @@ Public Class ConfigurationKeysTests
                 End Function)
             Assert.Empty(messages)
             Assert.True(canLogIn)
-            Dim user As CLS_USUARIO = CLS_USUARIO.GetUsuaurioByLogin_("PRUEBAF8")
+            Dim user As CLS_USUARIO = CLS_USUARIO.GetUsuarioByLogin_("PRUEBAF8")
             Assert.Equal({2, 3, 4}, {user.Nivel, user.PositionCode, user.GroupCode})
             Assert.Equal("PF8", user.Iniciales)
             Assert.False(CLS_USUARIO.ExistUsuario_("PRUEBAF8", "clave8"))
@@ -167,7 +167,7 @@ Public Class ConfigurationKeysTests
                     form.GroupNumericUpDown.Controls.OfType(Of TextBox).Single().Text = "5"
                     Return Finish(form, AddressOf form.SaveButton.PerformClick)
                 End Function)
-            Dim user As CLS_USUARIO = CLS_USUARIO.GetUsuaurioByLogin_("PRUEBAPUESTO")
+            Dim user As CLS_USUARIO = CLS_USUARIO.GetUsuarioByLogin_("PRUEBAPUESTO")
             Assert.Equal({3, 5}, {user.PositionCode, user.GroupCode})
         Finally
             CloseWindow(window)

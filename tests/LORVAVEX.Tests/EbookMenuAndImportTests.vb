@@ -24,7 +24,7 @@ Public Class EbookMenuAndImportTests
     Public Sub New(fixture As SqlServerFixture)
         db = fixture
         SqlServerFixture.UseConfig(PROCNASA.[GLOBAL].CONFIG)
-        [GLOBAL].gUsuario = Classes.CLS_USUARIO.GetUsuaurioByLogin_("LORVAVEX")
+        [GLOBAL].gUsuario = Classes.CLS_USUARIO.GetUsuarioByLogin_("LORVAVEX")
         ' The start sets the culture of the Estuder configuration; sheets show dates and numbers in it.
         Thread.CurrentThread.CurrentCulture = New CultureInfo("es-MX")
     End Sub

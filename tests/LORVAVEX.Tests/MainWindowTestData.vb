@@ -165,7 +165,7 @@ Public NotInheritable Class MainWindowData
         db.Query($"INSERT INTO dbACCESODIRECTO (NOMBRE, DESCRIPCION, ARCHIVO, FILENAME, IDFILE, USUARIO) VALUES ('De otro usuario', 'x', '', '', {Facturas}, 'OTRO{code}')")
         db.Query($"INSERT INTO dbALERTAS_CONF (DESCRIPCION, INICPW, FECHA) VALUES ('Revisar el cierre {code}', '{Iniciales}', getdate() - 1)", [GLOBAL].CONFIG.SystemConnectionString)
 
-        [GLOBAL].gUsuario = Classes.CLS_USUARIO.GetUsuaurioByLogin_(Login)
+        [GLOBAL].gUsuario = Classes.CLS_USUARIO.GetUsuarioByLogin_(Login)
     End Sub
 
     Private Function Item(parent As Integer, clave As String, opcion As String, executable As Boolean, program As String) As Integer

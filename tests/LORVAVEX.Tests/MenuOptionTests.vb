@@ -31,7 +31,7 @@ Public Class MenuOptionTests
                      "INSERT INTO dbPERMITPROY (INICPW, ID_PROYECTO) VALUES ('" & Iniciales & "', 0)", PROCNASA.[GLOBAL].CONFIG.PassConnectionString)
             s_Ready = True
         End If
-        PROCNASA.[GLOBAL].gUsuario = Classes.CLS_USUARIO.GetUsuaurioByLogin_(Login)
+        PROCNASA.[GLOBAL].gUsuario = Classes.CLS_USUARIO.GetUsuarioByLogin_(Login)
         m_Work = Path.Combine(Path.GetTempPath(), "lorvavex-opciones-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(m_Work, "bin"))
         Environment.CurrentDirectory = m_Work

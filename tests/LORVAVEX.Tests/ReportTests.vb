@@ -87,7 +87,7 @@ Public Class ReportTests
 
     <Fact>
     Public Sub SessionIdAloneRunsAsLorvavexWithTheSessionValues()
-        Assert.NotNull(CLS_USUARIO.GetUsuaurioByLogin_("LORVAVEX"))
+        Assert.NotNull(CLS_USUARIO.GetUsuarioByLogin_("LORVAVEX"))
         Dim id As Integer = NewReport("RptSesion")
         NewSession(9101, "REPORT_ID", id.ToString, "FILTER_RESP01", "BETA")
         Assert.Equal("/rpt/Default.aspx?Nombre=RptSesion&Cliente=BETA", Run("SESSIONID=9101"))
@@ -117,7 +117,7 @@ Public Class ReportTests
         Assert.True(CLS_USUARIO.ExistUsuario_(Login, Password))
         Assert.False(CLS_USUARIO.ExistUsuario_(Login, "otra"))
         Assert.False(CLS_USUARIO.ExistUsuario_("NADIE", Password))
-        Assert.Null(CLS_USUARIO.GetUsuaurioByLogin_("NADIE"))
+        Assert.Null(CLS_USUARIO.GetUsuarioByLogin_("NADIE"))
     End Sub
 
     <Fact>

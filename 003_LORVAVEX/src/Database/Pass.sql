@@ -1,7 +1,7 @@
 -- Pass database: users and their sessions, project permissions.
 -- Reached through CONFIG.PassConnectionString (CONN_STRING_PASS).
 
--- read by CLS_USUARIO (ExistUsuario_, GetUsuaurioByLogin_, GetUsuarioByActiveDirectoryGUID_, GetAllUsuario_), UserEnters/UserExits (SESIONESPW, INISESPW) and ABCP CLS_User.CreateAdminUser; BAJAPW = 1: disabled by the users administration (F8), ExistUsuario_ refuses its login
+-- read by CLS_USUARIO (ExistUsuario_, GetUsuarioByLogin_, GetUsuarioByActiveDirectoryGUID_, GetAllUsuario_), UserEnters/UserExits (SESIONESPW, INISESPW) and ABCP CLS_User.CreateAdminUser; BAJAPW = 1: disabled by the users administration (F8), ExistUsuario_ refuses its login
 CREATE TABLE dbUSUARIOS (
     ID int IDENTITY(1,1) PRIMARY KEY,
     LOGINPW varchar(50) NOT NULL,

@@ -27,7 +27,7 @@ Namespace PROCNASA.Classes
         End Function
 
         ''' <summary>The user of that login, or Nothing.</summary>
-        Public Shared Function GetUsuaurioByLogin_(ByVal login As String) As CLS_USUARIO
+        Public Shared Function GetUsuarioByLogin_(ByVal login As String) As CLS_USUARIO
             Return FirstUser(DataAccess.CLS_QUERY.Table_("SELECT * FROM dbUSUARIOS WHERE LOGINPW=@Login", [GLOBAL].CONFIG.PassConnectionString,
                                    New SqlParameter("@Login", If(login, "").Trim)))
         End Function

@@ -26,7 +26,7 @@ Namespace MINETRA.WinForms.ABCP.Classes
                     target.CONN_STRING_PASS = target.PassConnectionString
                     target.CONN_STRING_BOOK = target.SystemConnectionString
                 End If
-                Dim user As PROCNASA.Classes.CLS_USUARIO = PROCNASA.Classes.CLS_USUARIO.GetUsuaurioByLogin_(dialog.Login)
+                Dim user As PROCNASA.Classes.CLS_USUARIO = PROCNASA.Classes.CLS_USUARIO.GetUsuarioByLogin_(dialog.Login)
                 If user Is Nothing Then Return False
                 PROCNASA.GLOBAL.gUsuario = user
                 Return True
