@@ -22,13 +22,12 @@ Public Class XtraFormProducts
         Panel.AutoScroll = True
         ' Vertical offset of the next card. Each card is 69 high plus a 5 gap, so it advances by
         ' 74: the third card sits at 3 + 2*74 = 151.
-        Dim i As Object = 3
-        Dim j As Object = 1
+        Dim cardTop As Integer = 3
         For Each product As CLS_ProductoSatelliteInfo In ProductList
             Dim panel1 As System.Windows.Forms.Panel
             panel1 = New System.Windows.Forms.Panel
             panel1.Size = New Size(388, 69)
-            panel1.Location = New Point(3, i)
+            panel1.Location = New Point(3, cardTop)
             panel1.Padding = New Padding(2)
             ' TipoInstalacion 1 marks a required update and uses red tones; any other value is
             ' optional and uses blue.
@@ -143,7 +142,7 @@ Public Class XtraFormProducts
             ' Icon holds Base64 image data. A string that is not valid Base64 or image data throws
             ' here and ends the Load.
             If Not String.IsNullOrEmpty(product.Icon) Then
-                Dim img As Object = Image.FromStream(New MemoryStream(Convert.FromBase64String(product.Icon)))
+                Dim img As Image = Image.FromStream(New MemoryStream(Convert.FromBase64String(product.Icon)))
                 Dim pictureBox1 = New PictureBox
                 pictureBox1.Location = New Point(5, 5)
                 pictureBox1.Size = New Size(59, 58)
@@ -155,7 +154,7 @@ Public Class XtraFormProducts
             ' Added last so it is at the back of the z-order, with the labels and icon drawn over
             ' it.
             panel1.Controls.Add(panel2)
-            i += 74
+            cardTop += 74
         Next
         UpdateSimpleButton.[Select]()
     End Sub

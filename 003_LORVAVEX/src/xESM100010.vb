@@ -25,7 +25,7 @@ Public Class xESM100010
     ''' </summary>
     Dim dtFile As DataTable
     ''' <summary>
-    ''' Permission rows per item, filled by SetMenuConfiguration and read by HasPermision.
+    ''' Permission rows per item, filled by SetMenuConfiguration and read by HasPermission.
     ''' </summary>
     Dim dtPermisos As DataTable
     Dim SelectedLink As NavBarItemLink
@@ -122,11 +122,11 @@ Public Class xESM100010
                     If (e.KeyCode = Keys.F12) And (gUsuario.Nivel = 1) Then
                         ExecuteMenuConfig()
                     ElseIf e.KeyCode = Keys.F1 Then
-                        PerfomEstuderDocumentationForm()
+                        PerformEstuderDocumentationForm()
                     ElseIf e.KeyCode = Keys.F11 And (gUsuario.Nivel = 1) Then
                         PerformBackupProject()
                     ElseIf (e.KeyCode = Keys.F5) And (gUsuario.Nivel = 1) Then
-                        PerfomEstuderGeneralConfiguration()
+                        PerformEstuderGeneralConfiguration()
                     ElseIf e.KeyCode = Keys.F9 Then
                         Call PerformProjectOrLicenseSelection()
                         CheckSatelliteMenus()
@@ -251,7 +251,7 @@ Public Class xESM100010
             End Try
         End If
     End Sub
-    Private Sub CtrL_Alertas1_ActionComplited(Sender As Object, e As EventArgs) Handles CtrL_Alertas1.ActionComplited
+    Private Sub CtrL_Alertas1_ActionCompleted(Sender As Object, e As EventArgs) Handles CtrL_Alertas1.ActionCompleted
         ActivateButtons()
     End Sub
     ''' <summary>
@@ -355,8 +355,7 @@ Public Class xESM100010
                         ' A positive IDFILE makes the shortcut run a menu option. Otherwise
                         ' ARCHIVO is a file path.
                         If .IDFILE > 0 Then
-                            Dim OptionId As Integer = .IDFILE
-                            Dim MenuOption As CoreFoundation.Estuder.EntityObjects.CLS_MenuOptionInfo = (New CoreFoundation.Estuder.BusinessLayer.CLS_MENU_FILE).GetMenuOption(OptionId)
+                            Dim MenuOption As CoreFoundation.Estuder.EntityObjects.CLS_MenuOptionInfo = (New CoreFoundation.Estuder.BusinessLayer.CLS_MENU_FILE).GetMenuOption(.IDFILE)
                             If MenuOption IsNot Nothing AndAlso MenuOption.Id > 0 Then
                                 EstuderOption.ExecuteOptionMenu(MenuOption, 1, 0)
                                 Dim Bitacora As New CoreFoundation.Estuder.BusinessLayer.CLS_Bitacora
@@ -515,7 +514,7 @@ Public Class xESM100010
         Try
             AlertControl = CtrL_Alertas1
             Dim Alert As New CLS_AlertasConfigBAL
-            Dim Alertas As New List(Of CLS_AlertasConfigInfo)
+            Dim Alertas As List(Of CLS_AlertasConfigInfo)
             Alertas = Alert.VerifyNewAlerts()
             ' With alerts pending, the list control stays hidden and only the status bar item
             ' appears. ActivateAlertControl later swaps the item for the list.
@@ -572,13 +571,13 @@ Public Class xESM100010
                 SetProgramMessage("Verificando usuarios conectados...")
                 Dim LastLogin As String = ""
                 ' LastLogin is filled by UserEnters and becomes gUsuario.IniSesion.
-                Dim Duplicción As Integer = UserEnters(gUsuario, CONFIG.CONN_STRING_PASS, LastLogin, ESTUDER.GLOBAL.gIsLicenseLibrary)
+                Dim Duplicidad As Integer = UserEnters(gUsuario, CONFIG.CONN_STRING_PASS, LastLogin, ESTUDER.GLOBAL.gIsLicenseLibrary)
 
                 gUsuario.IniSesion = LastLogin
                 ' UserEnters' result decides what happens next. -1 means the user could not be
                 ' validated, 0 means no other signed-in session, 1 to 21 shows a warning and
                 ' continues, and anything else ends the program.
-                Select Case Duplicción
+                Select Case Duplicidad
                     Case -1
                         ' End stops the process immediately, so FormClosing does not run and no
                         ' exit record is written.
@@ -653,7 +652,7 @@ Public Class xESM100010
             End If
 
             m_PermitionBAL = New CoreFoundation.Estuder.BusinessLayer.CLS_MenuPermitions
-            ' dtPermisos must be loaded before LoadApplicationMenu, because HasPermision reads it
+            ' dtPermisos must be loaded before LoadApplicationMenu, because HasPermission reads it
             ' for every row.
             dtPermisos = m_PermitionBAL.GetAllUserPermitionsV2(gUsuario.Iniciales, gUsuario.PositionCode, gUsuario.GroupCode)
             SetProgramMessage($"Cargando configuracion de: {gUsuario.Nombre}")
@@ -671,8 +670,8 @@ Public Class xESM100010
             ' Requires m_MenuBAL, which InitData creates.
             dtMenu = m_MenuBAL.GetMenuForUserMenu(gUsuario)
 
-            Dim m_FileBAL As New CoreFoundation.Estuder.BusinessLayer.CLS_MENU_FILE
-            dtFile = m_FileBAL.GetOptionTableForUser(gUsuario)
+            Dim FileBAL As New CoreFoundation.Estuder.BusinessLayer.CLS_MENU_FILE
+            dtFile = FileBAL.GetOptionTableForUser(gUsuario)
             MenuOptions = New Dictionary(Of Object, CoreFoundation.Estuder.EntityObjects.CLS_MenuInfo)
             If dtMenu IsNot Nothing AndAlso dtMenu.Rows.Count > 0 Then
                 SetProgramMessage("Configurando el menu...")
@@ -712,42 +711,42 @@ Public Class xESM100010
                 If FoundRows IsNot Nothing AndAlso FoundRows.Length > 0 Then
                     For Each row As DataRow In FoundRows
                         Dim rowId As Integer = CInt(row("Id"))
-                        If HasPermision(rowId) Then
+                        If HasPermission(rowId) Then
                             ' Activa00 = 0 marks a row that holds other options. It is built as a
                             ' BarSubItem and filled recursively. Any other value, including
                             ' DBNull, builds a clickable button.
                             If Not IsDBNull(row("Activa00")) AndAlso row("Activa00") = 0 Then
-                                Dim ParentButonItem As New BarSubItem
+                                Dim ParentButtonItem As New BarSubItem
                                 ' Offsetting by 1000 keeps generated item ids, for positive row
                                 ' ids, above the fixed ids 49 to 57 that the designer items use.
-                                ParentButonItem.Id = rowId + 1000
-                                ParentButonItem.Name = $"Button{row("Id").ToString.Trim}"
+                                ParentButtonItem.Id = rowId + 1000
+                                ParentButtonItem.Name = $"Button{row("Id").ToString.Trim}"
                                 ' Mnemonic letters count only the rows the user may see, so the
                                 ' third permitted row gets "&C. ". The letter advances by
                                 ' character code, which means the character after Z is "[".
-                                ParentButonItem.Caption = $"&{Caracter}. {row("Opcion00").ToString.Trim}"
-                                ParentButonItem.Description = row("Descri00").ToString.Trim
-                                ParentButonItem.Tag = rowId 'Id de la opcion
+                                ParentButtonItem.Caption = $"&{Caracter}. {row("Opcion00").ToString.Trim}"
+                                ParentButtonItem.Description = row("Descri00").ToString.Trim
+                                ParentButtonItem.Tag = rowId 'Id de la opcion
                                 ' Indices 30 and 11 are the "folder.png" entries of the large and
                                 ' small image collections.
-                                ParentButonItem.LargeImageIndex = 30
-                                ParentButonItem.ImageIndex = 11
-                                ParentButonItem.MenuDrawMode = MenuDrawMode.LargeImagesTextDescription
-                                ParentButonItem.AllowRightClickInMenu = False
+                                ParentButtonItem.LargeImageIndex = 30
+                                ParentButtonItem.ImageIndex = 11
+                                ParentButtonItem.MenuDrawMode = MenuDrawMode.LargeImagesTextDescription
+                                ParentButtonItem.AllowRightClickInMenu = False
 
                                 ' Every created item is registered with its menu info.
                                 ' DisableSatellite walks this map by ProgramCode to switch items
                                 ' off.
-                                MenuOptions.Add(ParentButonItem, m_MenuBAL.GetMenuInfo(row))
+                                MenuOptions.Add(ParentButtonItem, m_MenuBAL.GetMenuInfo(row))
 
-                                RibbonControl.Items.Add(ParentButonItem)
+                                RibbonControl.Items.Add(ParentButtonItem)
                                 If GetType(ApplicationMenu).Equals(ParentMenu.GetType) Then
-                                    CType(ParentMenu, ApplicationMenu).ItemLinks.Add(ParentButonItem)
+                                    CType(ParentMenu, ApplicationMenu).ItemLinks.Add(ParentButtonItem)
                                 ElseIf GetType(BarSubItem).Equals(ParentMenu.GetType) Then
-                                    CType(ParentMenu, BarSubItem).ItemLinks.Add(ParentButonItem)
-                                    CType(ParentMenu, BarSubItem).LinksPersistInfo.Add(New LinkPersistInfo(ParentButonItem))
+                                    CType(ParentMenu, BarSubItem).ItemLinks.Add(ParentButtonItem)
+                                    CType(ParentMenu, BarSubItem).LinksPersistInfo.Add(New LinkPersistInfo(ParentButtonItem))
                                 End If
-                                CreateMenuSubItems(dtMenu, Nothing, CInt(row("Id")), ParentButonItem)
+                                CreateMenuSubItems(dtMenu, Nothing, CInt(row("Id")), ParentButtonItem)
                             Else
                                 ' A leaf option is a BarButtonItem whose Tag, the option id, is
                                 ' read back by MenuItem_Click. GetMenuButton also reads it when
@@ -806,17 +805,17 @@ Public Class xESM100010
     ''' without Return and a Boolean defaults to False. It needs dtPermisos, which
     ''' SetMenuConfiguration loads.
     ''' </summary>
-    Private Function HasPermision(ItemId As Integer) As Boolean
+    Private Function HasPermission(ItemId As Integer) As Boolean
         Try
             ' Permiso, Permiso2 and Permiso3 are tested as booleans, and any one being true grants
             ' the item.
-            Dim row As String = $"ID_ITEM = {ItemId} and (Permiso or Permiso2 or Permiso3)"
-            Dim rowsFound() As DataRow = dtPermisos.Select(row, "", DataViewRowState.CurrentRows)
+            Dim PermissionFilter As String = $"ID_ITEM = {ItemId} and (Permiso or Permiso2 or Permiso3)"
+            Dim rowsFound() As DataRow = dtPermisos.Select(PermissionFilter, "", DataViewRowState.CurrentRows)
             If rowsFound IsNot Nothing AndAlso rowsFound.Length > 0 Then
                 Return True
             End If
         Catch ex As Exception
-            MessageBox.Show($"HasPermision: {ex.Message}")
+            MessageBox.Show($"HasPermission: {ex.Message}")
         End Try
     End Function
     Private Function GetOptionImage(MenuId As Integer) As Image
@@ -872,11 +871,11 @@ Public Class xESM100010
                                 Dim RGroup As New RibbonPageGroup(RowGroup("Description").ToString.Trim)
                                 rPage.Groups.Add(RGroup)
 
-                                Dim FoundButons() As DataRow = dtRibbonConfig.Select($"ParentId = {RowGroup("Id")}", "Order",
+                                Dim FoundButtons() As DataRow = dtRibbonConfig.Select($"ParentId = {RowGroup("Id")}", "Order",
                                                                                      DataViewRowState.CurrentRows)
-                                If FoundButons IsNot Nothing AndAlso FoundButons.Length > 0 Then
-                                    For Each FBtn As DataRow In FoundButons
-                                        If HasPermision(CInt(FBtn("MenuOptionId"))) Then
+                                If FoundButtons IsNot Nothing AndAlso FoundButtons.Length > 0 Then
+                                    For Each FBtn As DataRow In FoundButtons
+                                        If HasPermission(CInt(FBtn("MenuOptionId"))) Then
                                             ' The ribbon reuses the button built for the
                                             ' application menu, found by its Tag, so
                                             ' SetMenuConfiguration must run first. Options built
@@ -930,10 +929,9 @@ Public Class xESM100010
                 If GetType(BarButtonItem).Equals(ctrl.GetType) Then
                     Dim btn As BarButtonItem = CType(ctrl, BarButtonItem)
                     If btn.Tag IsNot Nothing AndAlso IsNumeric(btn.Tag) AndAlso CInt(btn.Tag) = MenuId Then
-                        MenuButton = CType(ctrl, BarButtonItem)
+                        MenuButton = btn
                         Exit For
                     End If
-                    btn = Nothing
                 End If
             Next
         Catch ex As Exception
@@ -1026,27 +1024,27 @@ Public Class xESM100010
             'Modificado para que marque el bloqueo del proyecto
             UserExits(gUsuario, CONFIG.CONN_STRING_PASS)
 
-            Dim ChekNetBAL As New CoreFoundation.Chk_Net.BusinessLayer.CLS_Project
-            Dim NewConfiguration As PROCNASA.BusinessLayer.CLS_Config99 = ChekNetBAL.GetConnectionStringsObject(SelectedProject)
+            Dim ProjectBAL As New CoreFoundation.Chk_Net.BusinessLayer.CLS_Project
+            Dim NewConfiguration As PROCNASA.BusinessLayer.CLS_Config99 = ProjectBAL.GetConnectionStringsObject(SelectedProject)
             ' Permission is checked against the selected project's Id, not against
             ' CONFIG.ProjectCode.
             If Not (New CoreFoundation.ABCP.BusinessLayer.CLS_ProjectPermit).UserHasPermitionToProject(gUsuario.Iniciales, SelectedProject.Id) Then
                 MessageBox.Show($"No tiene permiso para entrar a este proyecto, por favor contacte a su administrador del sistema.")
                 Exit Sub
             End If
-            If ChekNetBAL.VerifyConnectionToProjectDatabases(SelectedProject) Then
+            If ProjectBAL.VerifyConnectionToProjectDatabases(SelectedProject) Then
                 ' The login must already exist in the new project's password database. Otherwise
                 ' the user is offered a login for that project instead.
                 If CLS_USUARIO.ExistUsuario_(gUsuario.Login, gUsuario.Password, NewConfiguration.PassConnectionString) Then
                     Dim Product As CoreFoundation.Estuder.EntityObjects.CLS_ProductInfo = (New CoreFoundation.Estuder.BusinessLayer.CLS_ProductInfo With {.ConnectionString = NewConfiguration.EstuderConnectionString}).GetEntityObject
-                    If New Version(If(Product.EstuderVersion = "", "0.0", Product.EstuderVersion)) < New Version("5.2.7.5") Then
+                    If New Version(If(Product.EstuderVersion = "", "0.0", Product.EstuderVersion)) < New Version(MINETRA.Chk_Net.BusinessLayer.CLS_Project.DatabaseVersion) Then
                         If MessageBox.Show($"Su versión [5.2.7.5] difiere de la versión de la base de datos [{Product.EstuderVersion}]. Es importante que se actualice su base de datos para poder garantizar el correcto funcionamiento del sistema. {vbCrLf & vbCrLf} ¿Confirma que desea actualizar la base de datos del proyecto?.", "Pregunta", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-                            Dim ChkNetBAL1 As New MINETRA.Chk_Net.BusinessLayer.CLS_Project
-                            Using ProgressForm As New MINETRA.WinForms.xFrmProgress(ChkNetBAL1.ProgressTable)
+                            Dim ProjectUpgradeBAL As New MINETRA.Chk_Net.BusinessLayer.CLS_Project
+                            Using ProgressForm As New MINETRA.WinForms.xFrmProgress(ProjectUpgradeBAL.ProgressTable)
                                 ProgressForm.ProgressBarControl1.Properties.Maximum = 11
                                 ProgressForm.Show()
                                 Application.DoEvents()
-                                ChkNetBAL1.VerifyProjectDatabases(SelectedProject)
+                                ProjectUpgradeBAL.VerifyProjectDatabases(SelectedProject)
                                 ProgressForm.Close()
                             End Using
                         End If
@@ -1117,7 +1115,7 @@ Public Class xESM100010
             ' Shortcuts are loaded after the menus because option shortcuts borrow their icon from
             ' the menu button with the same option id.
             GetShortcutConfiguration()
-            ChekWizardConfigurationInfo()
+            CheckWizardConfigurationInfo()
             ' This is the last step because it may open a configured start-up option, so
             ' everything else is loaded first.
             LoadOptionType()
@@ -1127,7 +1125,7 @@ Public Class xESM100010
             SetProgramMessage("")
         End Try
     End Function
-    Private Function ChekWizardConfigurationInfo() As Boolean
+    Private Function CheckWizardConfigurationInfo() As Boolean
         Try
             Cursor = Cursors.WaitCursor
             m_GeneralConfigBAL = New CoreFoundation.Estuder.BusinessLayer.CLS_ClientConfiguration
@@ -1209,7 +1207,6 @@ Public Class xESM100010
                         UBAcceso.Hint = Acceso.DESCRIPCION
                         'Find if the shortcut has an icon
                         Dim ShortcutImage As Image = Nothing
-                        Dim NBItem As NavBarItem = UBAcceso
                         ' Option shortcuts borrow the icon of the menu button for that option. If
                         ' the user cannot see that option, no button is found and the shortcut has
                         ' no icon. File shortcuts use their own stored image.
@@ -1221,10 +1218,10 @@ Public Class xESM100010
                         Else
                             ShortcutImage = Acceso.obten_Imagen
                         End If
-                        NBItem.LargeImage = ShortcutImage
-                        NBItem.SmallImage = ShortcutImage
+                        UBAcceso.LargeImage = ShortcutImage
+                        UBAcceso.SmallImage = ShortcutImage
                         'End Find
-                        NBItem.Tag = Acceso
+                        UBAcceso.Tag = Acceso
                         AddHandler UBAcceso.LinkClicked, AddressOf ShortcutNavBarItem_LinkClicked
                     End If
                 Next
@@ -1431,15 +1428,15 @@ Public Class xESM100010
     End Sub
     Private Sub OcultarPaginasGruposVacios()
         For Each PG As RibbonPage In RibbonControl.Pages
-            Dim Hl As Boolean = False
+            Dim HasLinks As Boolean = False
             For Each PGG As RibbonPageGroup In PG.Groups
                 If PGG.ItemLinks.Count > 0 Then
-                    Hl = True
+                    HasLinks = True
                 Else
                     PGG.Visible = False
                 End If
             Next
-            PG.Visible = Hl
+            PG.Visible = HasLinks
         Next
     End Sub
     ''' <summary>

@@ -6,17 +6,16 @@ Imports LORVAVEX.MINETRA.CoreFoundation.Chk_Net.BusinessLayer
 Imports LORVAVEX.MINETRA.CoreFoundation.Estuder.EntityObjects
 Imports LORVAVEX.MINETRA.CoreFoundation.Estuder.BusinessLayer
 Imports LORVAVEX.PROCNASA.Classes
-Imports LORVAVEX.MINETRA.CoreFoundation.ABCP.EntityObjects
 Imports LORVAVEX.MINETRA.CoreFoundation.ABCP.BusinessLayer
 Imports DevExpress.XtraBars
 
 Namespace ESTUDER
 Public Class xESC240010
     ''' <summary>
-    ''' Full list from the licence service. GridTraingSatellites holds the subset bound to the grid.
+    ''' Full list from the licence service. GridTrainingSatellites holds the subset bound to the grid.
     ''' </summary>
     Dim TrainingSatellitesInfo As List(Of CLS_TrainingSatelliteInfo)
-    Dim GridTraingSatellites As New List(Of CLS_TrainingSatelliteInfo)
+    Dim GridTrainingSatellites As New List(Of CLS_TrainingSatelliteInfo)
     ''' <summary>
     ''' Must be set before the form loads, because Load and StartTraining call it with no Nothing
     ''' check.
@@ -31,7 +30,7 @@ Public Class xESC240010
         End Set
     End Property
 
-    Private Sub xESC330010_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub xESC240010_Load(sender As Object, e As EventArgs) Handles Me.Load
         ' Both flags are cleared during the load so handlers guarded by bEnableEvents ignore
         ' input. Finally restores them whatever the outcome.
         If bStart Then
@@ -44,24 +43,24 @@ Public Class xESC240010
                 Try
                     TrainingSatellitesInfo = m_LicenseServiceProxy.GetTrainingSatellites
                     Dim SatelliteBal As New CLS_SatelliteBAL
-                    Dim sattelitesInfo As New List(Of CLS_SatelliteInfo)
-                    sattelitesInfo = SatelliteBal.GetSatellites
+                    Dim satellitesInfo As New List(Of CLS_SatelliteInfo)
+                    satellitesInfo = SatelliteBal.GetSatellites
                     ' With no installed programs, or no list from the service, the grid stays
                     ' empty and the click handlers are never attached.
-                    If sattelitesInfo.Count >= 1 AndAlso TrainingSatellitesInfo IsNot Nothing Then
+                    If satellitesInfo.Count >= 1 AndAlso TrainingSatellitesInfo IsNot Nothing Then
                         ' Keeps only training programs whose ProgramCode matches an installed
                         ' program. String.Compare with no options is case-sensitive. Exit For adds
                         ' each training entry at most once, even if several installed entries
                         ' share its code.
                         For Each trainingSatellite As CLS_TrainingSatelliteInfo In TrainingSatellitesInfo
-                            For Each standardSattelite As CLS_SatelliteInfo In sattelitesInfo
-                                If String.Compare(trainingSatellite.ProgramCode, standardSattelite.ProgramCode) = 0 Then
-                                    GridTraingSatellites.Add(trainingSatellite)
+                            For Each standardSatellite As CLS_SatelliteInfo In satellitesInfo
+                                If String.Compare(trainingSatellite.ProgramCode, standardSatellite.ProgramCode) = 0 Then
+                                    GridTrainingSatellites.Add(trainingSatellite)
                                     Exit For
                                 End If
                             Next
                         Next
-                        TrainingAreaGridControl.DataSource = GridTraingSatellites
+                        TrainingAreaGridControl.DataSource = GridTrainingSatellites
                         TrainingAreaGridView.BestFitColumns()
 
                         AddHandler TrainingRepositoryItemHyperLinkEdit.Click, AddressOf StartTraining
@@ -188,7 +187,7 @@ Public Class xESC240010
                         oProductInfo = productBAL.GetEntityObject
                         ' Declining the upgrade still continues the switch on the existing
                         ' database.
-                        If New Version(If(oProductInfo.EstuderVersion = "", "0.0", oProductInfo.EstuderVersion)) < New Version("5.2.7.5") Then
+                        If New Version(If(oProductInfo.EstuderVersion = "", "0.0", oProductInfo.EstuderVersion)) < New Version(MINETRA.Chk_Net.BusinessLayer.CLS_Project.DatabaseVersion) Then
                             If MessageBox.Show(String.Format("Su versión [{0}] difiere " &
                                        "de la versión de la base de datos [{1}]. Es importante que se actualice su base de datos " &
                                        "para poder garantizar el correcto funcionamiento del sistema. {2}{2} ¿Confirma que desea actualizar la base de datos del proyecto?.", "5.2.7.5", oProductInfo.EstuderVersion, vbCrLf),

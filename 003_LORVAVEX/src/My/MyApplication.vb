@@ -41,7 +41,6 @@ Partial Friend Class MyApplication
 			LORVAVEX.PROCNASA.GLOBAL.CONFIG.CONN_STRING_SIST = LORVAVEX.PROCNASA.GLOBAL.CONFIG.EstuderConnectionString
 			LORVAVEX.PROCNASA.GLOBAL.CONFIG.CONN_STRING_PASS = LORVAVEX.PROCNASA.GLOBAL.CONFIG.PassConnectionString
 			LORVAVEX.PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK = LORVAVEX.PROCNASA.GLOBAL.CONFIG.SystemConnectionString
-			LORVAVEX.PROCNASA.GLOBAL.CONFIG = LORVAVEX.PROCNASA.GLOBAL.CONFIG
 
 
 			'***************************************************************************************************
@@ -56,7 +55,6 @@ Partial Friend Class MyApplication
 			SPLASH.lblInfo.Text = "Probando conexiones..."
 			My.Application.DoEvents()
 
-			Dim inicio As Date = Now()
 
 			If LORVAVEX.PROCNASA.GLOBAL.CONFIG.ProjectName = "" Then
 				SPLASH.Dispose()
@@ -71,7 +69,6 @@ Partial Friend Class MyApplication
 				End
 			End If
 
-			Dim fin As Date = Now()
 
 			SPLASH.lblInfo.Text = "Obteniendo información de Licencia..."
 			My.Application.DoEvents()
@@ -79,7 +76,6 @@ Partial Friend Class MyApplication
 			{
 				.ConnectionString = LORVAVEX.PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK
 			}
-			inicio = Now
 			If Not license.ReadLicInfo(LORVAVEX.PROCNASA.GLOBAL.CONFIG.LicenseObjectId) Then
 				SPLASH.Dispose()
 				MessageBox.Show("El sistema no puede leer información de licenciamiento. ", "Aviso", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -92,7 +88,6 @@ Partial Friend Class MyApplication
 				LORVAVEX.ESTUDER.GLOBAL.gLicenseSerial = LORVAVEX.PROCNASA.GLOBAL.CONFIG.LicenseSerial
 			End If
 
-			inicio = Now
 			LORVAVEX.ESTUDER.GLOBAL.gIsLicenseLibrary = license.isLibrary
 
 			SPLASH.lblInfo.Text = "Se obtuvo información de Licencia..."
@@ -128,7 +123,6 @@ Partial Friend Class MyApplication
 
 			SPLASH.lblInfo.Text = "Obteniendo Información General..."
 			My.Application.DoEvents()
-			inicio = Now
 
 			'********************************************************************
 			'   Obtine la Configuracion del sistema (BD de Desarrollo)
@@ -139,7 +133,6 @@ Partial Friend Class MyApplication
 				End
 			End If
 
-			fin = Now
 
 			'*****************************************************************************
 			' At this moment the application has been initializad sfather database
@@ -198,17 +191,17 @@ Partial Friend Class MyApplication
 		End Try
 	End Sub
 
-	Private Shared Function NeedChangeInstance(e As ApplicationServices.StartupEventArgs) As String
-		Dim needToChange As String = CStr(False)
+	Private Shared Function NeedChangeInstance(e As ApplicationServices.StartupEventArgs) As Boolean
+		Dim needToChange As Boolean = False
 
 		If e.CommandLine.Count = 0 Then
-			needToChange = CStr(False)
+			needToChange = False
 		Else
 			Dim parameterAux As String = String.Join(" ", e.CommandLine)
 			Dim parameter As String = parameterAux.Replace("""", "").Replace("[ACTIVE_DIRECTORY_LOGIN]", "").Trim()
 
 			If String.IsNullOrEmpty(parameter) Then
-				needToChange = CStr(False)
+				needToChange = False
 			Else
 				Dim parameterFile As FileInfo = New FileInfo(parameter)
 
@@ -229,7 +222,7 @@ Partial Friend Class MyApplication
 						}
 						newProcess.Start()
 
-						needToChange = CStr(True)
+						needToChange = True
 						Return needToChange
 					End If
 				End If

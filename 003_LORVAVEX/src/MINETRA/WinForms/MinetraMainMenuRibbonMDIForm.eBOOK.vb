@@ -35,7 +35,7 @@ Namespace MINETRA.WinForms
                         ShowOptionForm(New Global.LORVAVEX.eBOOK.frmConsolidation)
                     Case "AG"
                         ' Configuración General: the F5 general configuration.
-                        PerfomEstuderGeneralConfiguration()
+                        PerformEstuderGeneralConfiguration()
                     Case "UA"
                         ' Configuración de Usuarios: the F8 users.
                         PerformABCPForm()

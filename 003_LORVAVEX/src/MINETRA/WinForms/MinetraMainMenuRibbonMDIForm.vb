@@ -93,14 +93,13 @@ Namespace MINETRA.WinForms
         ''' status bar indicator comes back while alerts are pending and the list is hidden.
         ''' </summary>
         Public Sub ActivateButtons()
-            Dim List As Global.LORVAVEX.MINETRA.WinForms.eBOOK.Controls.CTRL_Alertas = AlertControl
-            If List Is Nothing Then
+            If AlertControl Is Nothing Then
                 AlertBarStaticItem.Visibility = BarItemVisibility.Never
                 Return
             End If
-            If Not List.controlIsVisible Then List.Visible = False
-            Dim Pending As Boolean = List.Alertas IsNot Nothing AndAlso List.Alertas.Count > 0
-            AlertBarStaticItem.Visibility = If(Pending AndAlso Not List.Visible, BarItemVisibility.Always, BarItemVisibility.Never)
+            If Not AlertControl.controlIsVisible Then AlertControl.Visible = False
+            Dim Pending As Boolean = AlertControl.Alertas IsNot Nothing AndAlso AlertControl.Alertas.Count > 0
+            AlertBarStaticItem.Visibility = If(Pending AndAlso Not AlertControl.Visible, BarItemVisibility.Always, BarItemVisibility.Never)
         End Sub
 
         Private Sub AlertBarStaticItem_ItemClick(sender As Object, e As ItemClickEventArgs) Handles AlertBarStaticItem.ItemClick

@@ -15,8 +15,7 @@ Namespace MINETRA.WinForms
 
         Private Sub ProgressTable_RowChanged(sender As Object, e As DataRowChangeEventArgs)
             If IsDisposed OrElse e.Action <> DataRowAction.Add Then Return
-            Dim bar As DevExpress.XtraEditors.ProgressBarControl = ProgressBarControl1
-            bar.Position = Math.Min(bar.Properties.Maximum, m_ProgressTable.Rows.Count)
+            ProgressBarControl1.Position = Math.Min(ProgressBarControl1.Properties.Maximum, m_ProgressTable.Rows.Count)
             If m_ProgressTable.Columns.Contains("Descripcion") Then StepLabel.Text = e.Row("Descripcion").ToString
             Refresh()
         End Sub

@@ -4,12 +4,12 @@ Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.InternalBooks
 Namespace MINETRA.WinForms.eBOOK.Controls
     ''' <summary>
     ''' The list of the user's pending alerts shown in the main window. The user marks an alert as
-    ''' attended or closes the list; ActionComplited is raised after either.
+    ''' attended or closes the list; ActionCompleted is raised after either.
     ''' </summary>
     Public Class CTRL_Alertas
         Private m_Alertas As List(Of CLS_AlertasConfigInfo)
 
-        Public Event ActionComplited(sender As Object, e As EventArgs)
+        Public Event ActionCompleted(sender As Object, e As EventArgs)
 
         ''' <summary>True while the list is meant to be shown.</summary>
         Public Property controlIsVisible As Boolean
@@ -45,7 +45,7 @@ Namespace MINETRA.WinForms.eBOOK.Controls
                 Dim AlertasBAL As New CLS_AlertasConfigBAL
                 AlertasBAL.MarkAsAttended(m_Alertas(index).Id)
                 GetActiveAlerts()
-                RaiseEvent ActionComplited(Me, EventArgs.Empty)
+                RaiseEvent ActionCompleted(Me, EventArgs.Empty)
             Catch ex As Exception
                 MessageBox.Show($"CTRL_Alertas: {ex.Message}")
             Finally
@@ -56,7 +56,7 @@ Namespace MINETRA.WinForms.eBOOK.Controls
         Private Sub CerrarButton_Click(sender As Object, e As EventArgs) Handles CerrarButton.Click
             controlIsVisible = False
             Visible = False
-            RaiseEvent ActionComplited(Me, EventArgs.Empty)
+            RaiseEvent ActionCompleted(Me, EventArgs.Empty)
         End Sub
     End Class
 End Namespace

@@ -9,7 +9,7 @@ Namespace MINETRA.WinForms
         ''' F1: the documentation page of this program and window, at the address of the setting
         ''' DocumentationUrl ({0} the program, {1} the window).
         ''' </summary>
-        Public Sub PerfomEstuderDocumentationForm()
+        Public Sub PerformEstuderDocumentationForm()
             Using viewer As New xVideos
                 viewer.Text = "Documentación"
                 viewer.Url = String.Format(My.Settings.DocumentationUrl, Uri.EscapeDataString(My.Resources.AssemblyName), Uri.EscapeDataString(Name))
@@ -25,7 +25,7 @@ Namespace MINETRA.WinForms
         End Sub
 
         ''' <summary>F5: the general (client) configuration.</summary>
-        Public Sub PerfomEstuderGeneralConfiguration()
+        Public Sub PerformEstuderGeneralConfiguration()
             Using form As New Estuder.Forms.xGeneralConfiguration
                 form.ShowDialog(Me)
             End Using
