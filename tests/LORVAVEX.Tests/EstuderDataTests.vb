@@ -46,7 +46,7 @@ Public Class EstuderDataTests
         db.Query("INSERT INTO dbPERMITMENU (INICPW, ID_ITEM, PERMISO) VALUES ('ADM', " & child & ", 1)")
 
         Dim item As New CLS_ITEMS With {.ID = root}
-        item.Deleted()
+        item.Delete()
 
         Assert.Null(CLS_ITEMS.GetItemById_(child.ToString))
         Assert.Equal(0, CLS_ITEMS_FILE.GetAllFiles_(child).Rows.Count)

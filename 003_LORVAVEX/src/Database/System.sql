@@ -71,7 +71,7 @@ CREATE TABLE dbEFCONF20 (
 )
 GO
 
--- read only by frmExcelImportTrad.DespliegaAyudaF4, which nothing calls
+-- listed (TAB_ID, DESCRIP) by the F4 help picker xEBC140012; the whole row is read only by frmExcelImportTrad.DespliegaAyudaF4, which nothing calls
 CREATE TABLE dbTAB_EST (
     TAB_ID int IDENTITY(1,1) PRIMARY KEY,
     DESCRIP varchar(100) NULL,

@@ -161,11 +161,11 @@ Public Class CLS_ITEMS
     ''' <summary>
     ''' Deletes this item through the business layer, using its current ID.
     ''' </summary>
-    Public Sub Deleted()
-        Deleted(m_ID)
+    Public Sub Delete()
+        Delete(m_ID)
     End Sub
 
-    Public Sub Deleted(ByVal Id As Integer)
+    Public Sub Delete(ByVal Id As Integer)
         Try
             m_MenuBAL.Delete(Id)
         Catch ex As Exception

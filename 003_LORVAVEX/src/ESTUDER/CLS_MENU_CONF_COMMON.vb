@@ -1,11 +1,7 @@
 Imports System.Data.SqlClient
-Imports LORVAVEX.PROCNASA.CONFIG
-Imports LORVAVEX.CLIENT.CLIPROJEC.CONFIG
 Imports LORVAVEX.PROCNASA.GLOBAL
 Imports LORVAVEX.PROCNASA.Funciones
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook
-Imports LORVAVEX.MINETRA.CoreFoundation.Estuder.DataMigration
-Imports LORVAVEX.MINETRA.CoreFoundation.CLIENT
 Imports LORVAVEX.MINETRA.WinForms.eBook
 
 Namespace ESTUDER
@@ -18,46 +14,45 @@ Public Class CLS_MENU_CONF_COMMON
         ' This cast runs before the dispatch, so sender must be a TextBox for every element type.
         ' That includes LISTA, SUBSET and OLAPCUBE, which pass sender on without a cast.
         Dim txtControl As TextBox = CType(sender, TextBox) 'Control que mandó llamar a la ayuda (TextBox)
-        Dim s_Path As String 'Aquí guardamos el path del archivo que el usuario elija
 
         If elementType = "BOOK" Then
             'Con F4 se invoca a la ayuda adecuada
-            ayudaBOOKs_(CType(sender, TextBox))
+            ayudaBOOKs_(txtControl)
         ElseIf elementType = "TABLA" Then
             'Con F4 se invoca a la ayuda adecuada
-            BooksPlusViewsHelp(CType(sender, TextBox))
+            BooksPlusViewsHelp(txtControl)
         ElseIf elementType = "REPORTE" Then
             'Con F4 se invoca a la ayuda adecuada
-            ayudaREPORTES_(CType(sender, TextBox))
+            ayudaREPORTES_(txtControl)
         ElseIf elementType = "VISTA" Then
             'Con F4 se invoca a la ayuda adecuada
-            ayudaVISTAs_(CType(sender, TextBox))
+            ayudaVISTAs_(txtControl)
         ElseIf elementType = "TABLERO" Then
             'Con F4 se invoca a la ayuda adecuada
-            ayudaTABLEROS_(CType(sender, TextBox))
+            ayudaTABLEROS_(txtControl)
         ElseIf elementType = "TAB_EX" Then
             'Con F4 se invoca a la ayuda adecuada
-            DashboardHelp_(CType(sender, TextBox))
+            DashboardHelp_(txtControl)
         ElseIf elementType = "WEB" Then
 
         ElseIf elementType = "IMPORTAR" Then
-            TemplateHelp(CType(sender, TextBox))
+            TemplateHelp(txtControl)
         ElseIf elementType = "REF_WS" Then
             ' REF_WS and MOD_WS open the same list of work-area books.
-            ayudaWS_(CType(sender, TextBox))
+            ayudaWS_(txtControl)
         ElseIf elementType = "MOD_WS" Then 'Copia de la ayuda de referencias WS
-            ayudaWS_(CType(sender, TextBox))
+            ayudaWS_(txtControl)
         ElseIf elementType = "LISTA" Then
             TaskListHelp(sender)
         ElseIf elementType = "CALCS" Then
             'Con F4 se invoca a la ayuda adecuada
-            ayudaBOOKs_(CType(sender, TextBox))
+            ayudaBOOKs_(txtControl)
         ElseIf elementType = "DELREC" Then
             'Con F4 se invoca a la ayuda adecuada
-            ayudaBOOKs_(CType(sender, TextBox))
+            ayudaBOOKs_(txtControl)
         ElseIf elementType = "ACT_BV" Then
             'Con F4 se invoca a la ayuda adecuada
-            ayudaVIRTUALBOOKs_(CType(sender, TextBox))
+            ayudaVIRTUALBOOKs_(txtControl)
         ElseIf elementType = "SUBSET" Then
             'Con F4 se invoca a la ayuda adecuada
             CLS_BasicHelps.SubSetHelp(sender)
@@ -66,14 +61,13 @@ Public Class CLS_MENU_CONF_COMMON
             CLS_BasicHelps.OLAPCubeHelp(sender)
         ElseIf elementType = "CAPTURA" Then
             'Con F4 se invoca a la ayuda adecuada
-            ayudaCAPTURAS_(CType(sender, TextBox))
+            ayudaCAPTURAS_(txtControl)
         Else
             'Si no es tipo book ni tipo campo se procede a mandar a llamar a la ayuda de selección de archivos
             If ofdFile.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 ' File elements keep the full path in Text and leave Tag untouched. A cancelled
                 ' dialog changes nothing.
-                s_Path = ofdFile.FileName
-                txtControl.Text = s_Path
+                txtControl.Text = ofdFile.FileName
             End If
         End If
     End Sub
@@ -171,7 +165,6 @@ Public Class CLS_MENU_CONF_COMMON
     End Sub
 
     Private Shared Sub TemplateHelp(ByRef txtarchivo0 As TextBox)
-        Dim dtFill As DataTable = New DataTable()
         'Llamada a la ayuda de F4
         Try
             ' The list is searched by "desc_doc" but read back as "DESC_DOC". DataRow column
@@ -454,7 +447,6 @@ Public Class CLS_MENU_CONF_COMMON
     End Sub
 
     Private Shared Sub ayudaCAPTURAS_(ByRef txtarchivo0 As TextBox)
-        Dim dtFill As DataTable = New DataTable()
         'Llamada a la ayuda de F4
         Try
             Dim oPolicyBAL = New MINETRA.CoreFoundation.eBook.BusinessLayer.InternalBooks.CLS_PolicyBAL

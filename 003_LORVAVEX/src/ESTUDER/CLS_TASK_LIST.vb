@@ -372,7 +372,7 @@ Namespace ESTUDER
                     NextItemSucc_(i - 1) = IIf(IsDBNull(dt.Rows(i - 1)("NEXT_ITEM_SUCC")), 0, dt.Rows(i - 1)("NEXT_ITEM_SUCC"))
                     ' The step the list stops at when this one fails; a NULL becomes 0 (this step).
                     NextItemFail_(i - 1) = IIf(IsDBNull(dt.Rows(i - 1)("NEXT_ITEM_FAIL")), 0, dt.Rows(i - 1)("NEXT_ITEM_FAIL"))
-                    Dim irs As Integer = IIf(IsDBNull(dt.Rows(i - 1)("RUN_STATUS")), 0, dt.Rows(i - 1)("RUN_STATUS"))
+                    Dim irs As Integer = IIf(IsDBNull(dt.Rows(i - 1)("RUN_STATUS")), ItemRunStatusPending, dt.Rows(i - 1)("RUN_STATUS"))
                     ItemRunStatus_(i - 1) = irs
                     ' A NULL LAST_RUN becomes Nothing, which is DateTime.MinValue for a DateTime
                     ' element.
@@ -591,18 +591,14 @@ salir_getTaskList:
         Public Shared Function getPriorModuleVars(ByVal moduleNames() As String, ByVal varMode As String) As DataTable
             Dim dt As DataTable
             Dim dt_aux As DataTable = Nothing
-            Dim modList As String = ""
             Try
                 For i = 1 To moduleNames.Length()
-                    modList += "'" + SqlText(moduleNames(i - 1)) + "'"
-                    If i <> moduleNames.Length Then modList += ","
                     dt = SqlHelper.ExecuteDatatable("select " + i.ToString + " as index1,* from dbSESS_VARS_CAT where module_name='" + SqlText(moduleNames(i - 1)) + "' and var_mode = '" + SqlText(varMode) + "' order by var_name", CONFIG.CONN_STRING_SIST)
                     If i = 1 Then dt_aux = dt.Clone
                     For j = 1 To dt.Rows.Count
                         dt_aux.ImportRow(dt.Rows(j - 1))
                     Next
                 Next
-                Dim cmd As String = "select * from dbSESS_VARS_CAT where module_name in (" + modList + ") and var_mode = '" + SqlText(varMode) + "' order by module_name,var_name"
                 getPriorModuleVars = dt_aux
             Catch ex As Exception
                 MessageBox.Show("Error en funcion CLS_TASK_LIST.getPriorModuleVars")

@@ -105,7 +105,7 @@ Module MOD_FUNCIONES
                     Dim myDate As DateTime
                     Dim _date As String
                     Dim fFic As FileInfo
-                    Dim fName_ As String
+                    Dim tempFolder As String
                     Dim oDir As DirectoryInfo
 
                     ' GetFileName keeps only the name part of ARCHIVO01, so the file is always
@@ -124,8 +124,8 @@ Module MOD_FUNCIONES
 
                     myBinaryData = CType(oDT.Rows(0).Item("FILE01"), Byte())
 
-                    fName_ = System.Environment.CurrentDirectory & "\MINETRATEMP\"
-                    oDir = New DirectoryInfo(fName_)
+                    tempFolder = System.Environment.CurrentDirectory & "\MINETRATEMP\"
+                    oDir = New DirectoryInfo(tempFolder)
 
                     If Not oDir.Exists Then
                         oDir.Create()
@@ -133,13 +133,9 @@ Module MOD_FUNCIONES
 
                     ' Example: a timestamp in the form yyyyMMddHHmmss, then item 12, then
                     ' "plano.pdf", gives that timestamp followed by "12plano.pdf".
-                    fName = fName_ & _date & menuItemId & fName01
+                    fName = tempFolder & _date & menuItemId & fName01
 
                     fFic = New FileInfo(fName)
-
-                    If fFic.Exists Then
-                        Dim tam As Integer = fFic.Length
-                    End If
 
                     ' An existing file with the same name is reused as-is and not rewritten.
                     If Not fFic.Exists Then

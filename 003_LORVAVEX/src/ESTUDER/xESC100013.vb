@@ -224,10 +224,9 @@ Namespace ESTUDER
             Try
                 If MessageBox.Show($"¿Eliminar la opción «{Field(m_Item, "OPCION00")}» con sus subopciones, archivos y permisos?", Text,
                                    MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Return
-                Dim parent As Integer = m_ParentId
                 Dim item As New CLS_ITEMS
-                item.Deleted(m_Id)
-                LoadTree(parent)
+                item.Delete(m_Id)
+                LoadTree(m_ParentId)
             Catch ex As Exception
                 MessageBox.Show($"btnEliminar_Click: {ex.Message}")
             End Try

@@ -111,7 +111,7 @@ Namespace MINETRA.CoreFoundation.eBook
         ''' </summary>
         Public Shared Function QueryDBF(ByVal tableAlias As String, ByVal catalogFolder As String) As DataTable
             Dim fileName As String = FindDbf(tableAlias, catalogFolder)
-            Dim encoding As Encoding = Encoding.GetEncoding(1252)
+            Dim textEncoding As Encoding = Encoding.GetEncoding(1252)
             Dim bytes As Byte() = File.ReadAllBytes(fileName)
             If bytes.Length < 32 Then Throw New InvalidDataException("El archivo '" & fileName & "' no es un DBF válido.")
             Dim recordCount As Integer = BitConverter.ToInt32(bytes, 4)
@@ -123,7 +123,7 @@ Namespace MINETRA.CoreFoundation.eBook
             Dim fieldLengths As New List(Of Integer)
             Dim position As Integer = 32
             While position + 32 <= headerLength AndAlso bytes(position) <> &HD
-                Dim name As String = encoding.GetString(bytes, position, 11).Split(ChrW(0))(0).Trim()
+                Dim name As String = textEncoding.GetString(bytes, position, 11).Split(ChrW(0))(0).Trim()
                 Dim type As Char = ChrW(bytes(position + 11))
                 Dim columnType As Type
                 Select Case Char.ToUpperInvariant(type)
@@ -150,7 +150,7 @@ Namespace MINETRA.CoreFoundation.eBook
                 Dim row As DataRow = table.NewRow()
                 Dim offset As Integer = start + 1
                 For f As Integer = 0 To fieldTypes.Count - 1
-                    Dim text As String = encoding.GetString(bytes, offset, fieldLengths(f)).TrimEnd(ChrW(0)).Trim()
+                    Dim text As String = textEncoding.GetString(bytes, offset, fieldLengths(f)).TrimEnd(ChrW(0)).Trim()
                     offset += fieldLengths(f)
                     If text.Length = 0 Then Continue For
                     Select Case fieldTypes(f)
